@@ -94,7 +94,7 @@ Public Class frmMain
     Private dirLastMouse As DIRECTION = DIRECTION.C
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Runs on every close, including the Me.Close from the CLOSE menu action.
-        Finit()
+        mdlGame.Finit()
     End Sub
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With Me
@@ -228,7 +228,7 @@ Public Class frmMain
         keyCode_Eat = Convert.ToInt32(My.Settings.KeyEat)
         keyCode_Jet = Convert.ToInt32(My.Settings.KeyJet)
         keyCode_Wear = Convert.ToInt32(My.Settings.KeyWear)
-        Init()
+        mdlGame.Init()
         DisplayMenu(MENU_NO.TITLE)
         ' Input is accepted only from here on. ProcessDialogKey ignores keys until Init and
         ' the title menu are done.

@@ -219,6 +219,9 @@ Module mdlDraw
         End Try
     End Sub
 
+    Public Sub Init()
+    End Sub
+
     Public Sub Finit()
         Dim i As Integer
         If gMapBase IsNot Nothing Then gMapBase.Dispose()

@@ -663,6 +663,7 @@ Module mdlGame
             cCommon = New clsCommon
             cTwitter = New clsTwitterLib()
             cTwitter.Init(My.Settings.at, My.Settings.ats) '作成したトークンをセット
+            Call mdlStatic.InitStatic()
             Call mdlDraw.Init()
 
             cRD = New clsRankData

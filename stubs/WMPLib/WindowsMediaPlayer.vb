@@ -1,0 +1,7 @@
+Namespace Global.WMPLib
+    Public Class WindowsMediaPlayer
+        Public URL As String
+        Public settings As Object
+        Public controls As Object
+    End Class
+End Namespace
