@@ -656,7 +656,7 @@ Public Class clsFloor
         item_index = 0
 
         If model <= 0 Then
-            model = GetItemModelNo(iFloorNo) ''階に応じてアイテムテーブルから
+            model = GetItemModelNo(FloorNo) ''階に応じてアイテムテーブルから
         End If
 
         ' Slots run from 1 to FLOOR_ITEM_MAX. 0 is kept for "none", both in flrItem and as the

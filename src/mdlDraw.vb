@@ -220,6 +220,61 @@ Module mdlDraw
     End Sub
 
     Public Sub Init()
+        ' チップ画像は実行ファイル(prjDungeon.exe)横の img\maptip.png と img\charatip.png から切り出す。
+        ' どちらも FLOORTIP_WIDTH 角のチップを左上から横へ順に並べたシート（列数はシートの幅で決まる）。
+        ' StartupPath でなく BaseDirectory を使う（テストでは起動したプログラムが別の場所にあるため）。
+        Dim strDir As String = AppDomain.CurrentDomain.BaseDirectory
+        recTip = New Rectangle(0, 0, FLOORTIP_WIDTH, FLOORTIP_WIDTH)
+        Dim cutTips = Function(ByVal name As String, ByVal n As Integer) As Bitmap()
+                          Dim tips(n - 1) As Bitmap, i As Integer, cols As Integer
+                          Using sheet As New Bitmap(IO.Path.Combine(strDir, "img", name))
+                              cols = sheet.Width \ FLOORTIP_WIDTH
+                              For i = 0 To n - 1
+                                  tips(i) = New Bitmap(FLOORTIP_WIDTH, FLOORTIP_WIDTH)
+                                  Using g As Graphics = Graphics.FromImage(tips(i))
+                                      g.DrawImage(sheet, recTip, New Rectangle((i Mod cols) * FLOORTIP_WIDTH, _
+                                                  (i \ cols) * FLOORTIP_WIDTH, FLOORTIP_WIDTH, FLOORTIP_WIDTH), GraphicsUnit.Pixel)
+                                  End Using
+                              Next i
+                          End Using
+                          Return tips
+                      End Function
+        imgMapTip = cutTips("maptip.png", iMapTips)
+        imgCharaTip = cutTips("charatip.png", iCharaTips)
+        Call Make8DirImage(imgCharaTip(ctArrow(0)), imgCharaTip(ctArrow(1)), imgArrow)
+        Call Make8DirImage(imgCharaTip(ctFireArrow(0)), imgCharaTip(ctFireArrow(1)), imgFireArrow)
+        Call Make8DirImage(imgCharaTip(ctDart(0)), imgCharaTip(ctDart(1)), imgDart)
+
+        '暗がりフィルタ（黒を半透明で重ねる）
+        imgDark = New Bitmap(FLOORTIP_V_WIDTH, FLOORTIP_V_WIDTH)
+        Using g As Graphics = Graphics.FromImage(imgDark)
+            g.Clear(Color.Black)
+        End Using
+        cmDark = New ColorMatrix()
+        cmDark.Matrix33 = 0.5F
+        iaDark = New ImageAttributes()
+        iaDark.SetColorMatrix(cmDark)
+
+        'フロア全体(80x80)と表示用バッファ
+        imgFloorBase = New Bitmap(80 * FLOORTIP_WIDTH, 80 * FLOORTIP_WIDTH)
+        gFloorBase = Graphics.FromImage(imgFloorBase)
+        imgFloorBuf = New Bitmap(frmMain.PBFLOOR_WIDTH, frmMain.PBFLOOR_HEIGHT)
+        gFloorBuf = Graphics.FromImage(imgFloorBuf)
+        frmMain.pbFloor.Image = New Bitmap(frmMain.PBFLOOR_WIDTH, frmMain.PBFLOOR_HEIGHT)
+        gFloor = Graphics.FromImage(frmMain.pbFloor.Image)
+
+        'マップ（ハーフ表示は iaMap で半透明）
+        imgMapBase = New Bitmap(PBMAP_WIDTH, PBMAP_HEIGHT)
+        gMapBase = Graphics.FromImage(imgMapBase)
+        imgMapBuf = New Bitmap(PBMAP_WIDTH, PBMAP_HEIGHT)
+        gMapBuf = Graphics.FromImage(imgMapBuf)
+        cmMap = New ColorMatrix()
+        cmMap.Matrix33 = 0.6F
+        iaMap = New ImageAttributes()
+        iaMap.SetColorMatrix(cmMap)
+        penCharaPlayer = New Pen(Color.Yellow)
+        penCharaSup = New Pen(Color.LimeGreen)
+        penCharaEnemy = New Pen(Color.Red)
     End Sub
 
     Public Sub Finit()

@@ -1102,7 +1102,7 @@ Module mdlGame
                         If mdlMenu.SetThrowItemMenuItem(cPlayer.arItem) > 0 Then
                             Call mdlMenu.DisplayMenu(MENU_NO.ITEM_THROW)
                         Else
-                            Call RegisterMsg(MSG_(26))
+                            Call RegisterMsg(MSG_(16))
                         End If
                         ActionPlayer = False
                         act.Command = ACTION_TYPE.WAIT

@@ -1,59 +1,102 @@
+Imports WMPLib
+
 Partial Public Module mdlStatic
+    ''' <summary>
+    ''' 効果音の種類。strSE を同じ順で引く。
+    ''' </summary>
     Public Enum SE_TYPE
-        ATK_ENEMY
-        ATK_SUP
+        NONE = 0
+        ' メニュー
+        MENU_SELECT
+        MENU_DECIDE
+        MENU_CANCEL
+        ' 攻撃・ダメージ
         ATK_WEAPON
+        ATK_SUP
+        ATK_ENEMY
+        HARD_HIT
+        DAMAGE
+        METAL
+        FIRE
+        THUNDER
         BOMB
         CHAINSAW
-        CRACK
-        CRASH_GLASS
-        DAMAGE
-        DOG
-        DRINK
-        DROP
-        EAT
-        EQUIP_OFF
-        EQUIP_ON
-        EXTINCTION
-        FALL
-        FIRE
-        FOOTSTEP
-        GRILL
-        HARD_HIT
-        HEAL
-        IGNITE
-        ITEM_P_DOWN
-        ITEM_P_UP
-        JET
-        LEVEL_UP
-        LUCKEY
-        MENU_CANCEL
-        MENU_DECIDE
-        MENU_SELECT
-        METAL
-        MONHOU
-        NAME
-        NOISE
-        NONE
-        PICKUP
-        POWER_DOWN
-        POWER_UP
-        PUT
         SHOOT
-        SUPPLY
+        ' 移動・フロア
+        FOOTSTEP
+        FALL
+        WARP
+        VACUUM
+        JET
+        MONHOU
         TARGET
+        DOG
+        ' アイテム
+        PICKUP
+        PUT
+        DROP
         THROW_ITEM
         THROW_ONLY
-        THUNDER
-        UNLUCKEY
-        USE_TO
-        VACUUM
-        WARP
-        WATER
+        EQUIP_ON
+        EQUIP_OFF
         WEAR
+        EAT
+        DRINK
+        GRILL
+        IGNITE
+        EXTINCTION
+        USE_TO
+        SUPPLY
+        WATER
+        NAME
+        CRACK
+        CRASH_GLASS
+        NOISE
+        ' 能力の変化
+        HEAL
+        LEVEL_UP
+        POWER_UP
+        POWER_DOWN
+        ITEM_P_UP
+        ITEM_P_DOWN
+        LUCKEY
+        UNLUCKEY
     End Enum
-    Public strBGM() As String
 
+    ''' <summary>
+    ''' 効果音ファイル名（実行ファイルの横の se フォルダ）。SE_TYPE の順。
+    ''' </summary>
+    Private ReadOnly strSE() As String = { _
+        "", _
+        "menu_select.wav", "menu_decide.wav", "menu_cancel.wav", _
+        "atk_weapon.wav", "atk_sup.wav", "atk_enemy.wav", "hard_hit.wav", "damage.wav", "metal.wav", _
+        "fire.wav", "thunder.wav", "bomb.wav", "chainsaw.wav", "shoot.wav", _
+        "footstep.wav", "fall.wav", "warp.wav", "vacuum.wav", "jet.wav", "monhou.wav", "target.wav", "dog.wav", _
+        "pickup.wav", "put.wav", "drop.wav", "throw_item.wav", "throw_only.wav", "equip_on.wav", _
+        "equip_off.wav", "wear.wav", "eat.wav", "drink.wav", "grill.wav", "ignite.wav", "extinction.wav", _
+        "use_to.wav", "supply.wav", "water.wav", "name.wav", "crack.wav", "crash_glass.wav", "noise.wav", _
+        "heal.wav", "level_up.wav", "power_up.wav", "power_down.wav", "item_p_up.wav", "item_p_down.wav", _
+        "luckey.wav", "unluckey.wav"}
+
+    ''' <summary>
+    ''' BGMファイル名（実行ファイルの横の bgm フォルダ）。cGD.BGMNo = ShakeDice(10) で 1～10 を引く。
+    ''' </summary>
+    Public strBGM() As String = {"", _
+        "bgm01.mp3", "bgm02.mp3", "bgm03.mp3", "bgm04.mp3", "bgm05.mp3", _
+        "bgm06.mp3", "bgm07.mp3", "bgm08.mp3", "bgm09.mp3", "bgm10.mp3"}
+
+    ''' <summary>
+    ''' 効果音用のプレイヤー（BGM の frmMain.mpMain とは別に鳴らす）。
+    ''' </summary>
+    Friend mpSE As New WindowsMediaPlayer
+
+    ''' <summary>
+    ''' 効果音を鳴らす。NONE と、オプションで効果音がオフのときは何もしない。
+    ''' ファイルが無くてもプレイヤーが鳴らさないだけで、ゲームは止まらない。
+    ''' </summary>
     Public Sub PlaySE(ByVal se As SE_TYPE)
+        If se = SE_TYPE.NONE OrElse Not My.Settings.Sound Then Exit Sub
+        mpSE.URL = Application.StartupPath & "\se\" & strSE(se)
+        mpSE.controls.play()
     End Sub
 End Module
