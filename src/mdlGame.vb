@@ -400,7 +400,7 @@ Module mdlGame
         ContinueGame = False
         Call mdlStatic.InitStatic()
         Try
-            Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+            Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter With {.SurrogateSelector = clsRandomSurrogate.Selector()}
             Dim strPath As String = Application.StartupPath & "\sav.dat"
             Dim fs As New System.IO.FileStream(strPath, System.IO.FileMode.Open)
 
@@ -561,7 +561,7 @@ Module mdlGame
     End Sub
 
     Public Sub BreakGame()
-        Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+        Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter With {.SurrogateSelector = clsRandomSurrogate.Selector()}
         Dim strPath As String = Application.StartupPath & "\sav.dat"
         Dim fs As New System.IO.FileStream(strPath, System.IO.FileMode.Create)
         Try

@@ -20,9 +20,8 @@ Public Module PostServiceMain
         Dim svc As New PostServer(If(args.Length > 0, CInt(args(0)), 8080), If(args.Length > 1, args(1), "player"),
                                   If(args.Length > 2, args(2), "dungeon"), If(args.Length > 3, args(3), "posts.txt"))
         svc.Start()
-        Console.WriteLine("PostService on " & svc.BaseAddress & " (Enter to stop)")
-        Console.ReadLine()
-        svc.Stop()
+        Console.WriteLine("PostService on " & svc.BaseAddress & " (Ctrl+C to stop)")
+        Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 End Module
 
