@@ -627,7 +627,7 @@ Public Class clsFloor
                 Return False
             ElseIf x < 0 Or x >= 80 Then
                 Return False
-            ElseIf flrMap(y, x) = clsMakeMaze.MAP_TIP.None Then
+            ElseIf flrMap(y, x) = clsMakeMaze.MAP_TIP.None Or flrMap(y, x) = clsMakeMaze.MAP_TIP.Wall Then
                 Return False
             End If
 

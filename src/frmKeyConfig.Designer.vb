@@ -150,7 +150,6 @@ Partial Class frmKeyConfig
         'btnOk
         '
         Me.btnOk.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnOk.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOk.Location = New System.Drawing.Point(460, 415)
         Me.btnOk.Name = "btnOk"
         Me.btnOk.Size = New System.Drawing.Size(93, 25)

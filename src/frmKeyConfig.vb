@@ -30,6 +30,8 @@ Public Class frmKeyConfig
             ' in use before the dialog opened.
             SetBefore()
         End If
+        ' The default instance is shown again later, so the next opening starts from Cancel too.
+        res = Windows.Forms.DialogResult.Cancel
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click

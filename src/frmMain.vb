@@ -519,7 +519,8 @@ Public Class frmMain
                         DisplayDash(True)
                         KeyWait = True : Exit Sub
                     Case keyCode_Dir(1), keyCode_Dir(2), keyCode_Dir(3), keyCode_Dir(4), _
-                         keyCode_Dir(5), keyCode_Dir(6), keyCode_Dir(7), keyCode_Dir(8)
+                         keyCode_Dir(5), keyCode_Dir(6), keyCode_Dir(7), keyCode_Dir(8), _
+                         Keys.Up, Keys.Right, Keys.Down, Keys.Left
                         ' False is expected for the first key of a diagonal under the diagonal
                         ' fix and for repeats. Nothing is sent to Flow then.
                         If JudgDirection(ikey, dir) = False Then KeyWait = True : Exit Sub

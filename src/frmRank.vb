@@ -72,8 +72,7 @@ Public Class frmRank
                     ' The picture starts at 3 + 60 + 3 = 66, so the text then starts at 66 + 48 +
                     ' 3 = 117.
                     .Left = (lNo(i).Left + lNo(i).Width + CTRL_MGN)
-                    ' Each row keeps this one bitmap for its whole life; every update passes this
-                    ' same image for the player drawing.
+                    ' Each update draws the player on the row's current image and then shows a copy.
                     .Image = New Bitmap(.Width, .Height, PixelFormat.Format24bppRgb)
                     .Visible = True
                 End With
@@ -159,10 +158,12 @@ Public Class frmRank
 
                     ' プレイヤー表示
                     DrawSettingPlayer(pbPlayer(i).Image, grsdata.PlayerSex, grsdata.PlayerHair, grsdata.PlayerCos, 0, 0, 0, 0)
+                    ' 描画済みの画像へ後から描いても Mono では表示が変わらないため、複製を表示する
+                    pbPlayer(i).Image = New Bitmap(pbPlayer(i).Image)
                     pbPlayer(i).Visible = True
 
                     ' テキスト
-                    lText(i).Text = Format(grsdata.CommitDate, "yyyy/MM/dd hh:mm:ss") & " " & grsdata.PlayerName & ":" & grsdata.Comment & " " & RES_(6) & grsdata.Score
+                    lText(i).Text = Format(grsdata.CommitDate, "yyyy/MM/dd HH:mm:ss") & " " & grsdata.PlayerName & ":" & grsdata.Comment & " " & RES_(6) & grsdata.Score
                     lText(i).Visible = True
 
                 Else

@@ -59,7 +59,8 @@ Public Class frmResult
             With pbPlayer
                 Dim b As Bitmap = .Image
                 DrawSettingPlayer(b, cResult.PlayerSex, cResult.PlayerHair, cResult.PlayerCos, 0, 0, 0, 0)
-                .Image = b
+                ' 表示中の画像へ描いても Mono では表示が変わらないため、複製を表示する
+                .Image = New Bitmap(b)
             End With
             lDate.Text = Format(cResult.CommitDate, "yyyy/MM/dd HH:mm:ss")
             lName.Text = STS_(0) & ":" & cResult.PlayerName

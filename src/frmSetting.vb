@@ -96,6 +96,7 @@ Public Class frmSetting
 
     '言語
     Private Sub cbLanguage_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbLanguage.SelectionChangeCommitted
+        My.Settings.LanguageName = cbLanguage.Text
         MsgBox("Please restart to set the language effectively")
     End Sub
 

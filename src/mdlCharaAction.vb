@@ -3283,6 +3283,7 @@ HandleFootOut:
                 cGD.cFloor.OnFire(y, x, 0)
                 '' 攻撃アニメーション　一応
                 AnimationAttack(c_index, .Dir)
+                result = True
             End With
 
         Catch ex As Exception

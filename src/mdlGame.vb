@@ -133,6 +133,7 @@ Module mdlGame
             Dim wi As Byte
             With cGD
                 .iFunds = 0
+                .htConceptItem.Clear() '前のゲームの識別・命名を持ち越さない
                 '●初期アイテム設定
                 Call TakeItem(146) '剣
                 If Not frmSetting.cbWithoutPet.Checked Then

@@ -15,6 +15,10 @@ Namespace My
     <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
     Private Shared Sub AutoSaveSettings(ByVal sender As Global.System.Object, ByVal e As Global.System.EventArgs)
         If My.Application.SaveMySettingsOnExit Then
+            ' Mono writes an empty value for a setting not assigned in this run, so each is assigned once.
+            For Each p As Global.System.Configuration.SettingsProperty In My.Settings.Properties
+                My.Settings(p.Name) = My.Settings(p.Name)
+            Next
             My.Settings.Save()
         End If
     End Sub
