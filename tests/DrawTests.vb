@@ -2,7 +2,7 @@
 Public Class DrawTests
     <Fact>
     Public Sub InitMakesFloorPictureAndFinitReleasesIt()
-        Dim f As frmMain = Global.prjDungeon.My.MyProject.Forms.frmMain
+        Dim f As frmMain = MainWindow
         mdlDraw.Init()
         Assert.Equal(New Size(f.PBFLOOR_WIDTH, f.PBFLOOR_HEIGHT), f.pbFloor.Image.Size)
         mdlDraw.Finit()

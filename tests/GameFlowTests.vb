@@ -6,39 +6,7 @@ Imports System.Reflection
 ''' </summary>
 <Collection("Forms")>
 Public Class GameFlowTests
-    Private ReadOnly f As frmMain = Global.prjDungeon.My.MyProject.Forms.frmMain
-
-    Public Sub New()
-        f.Show()
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>Title row 1; clear leaves only the player on the floor.</summary>
-    Private Sub NewGame(Optional ByVal clear As Boolean = True)
-        If cGD.htChara.ContainsKey(player_index) Then QuitGame() ' left by a failed test
-        mdlMenu.DisplayMenu(mdlMenu.MENU_NO.TITLE)
-        mdlMenu.Index = 1
-        f.InputKey(Keys.Enter)
-        If clear Then
-            For i As Byte = 2 To 60
-                If cGD.htChara.ContainsKey(i) Then mdlGame.DeleteNPC(i)
-            Next
-        End If
-    End Sub
-
-    ''' <summary>Main menu "save and quit", back to the title, without a save file.</summary>
-    Private Sub QuitGame()
-        mdlMenu.DisplayMenu(mdlMenu.MENU_NO.MAIN)
-        mdlMenu.Index = 7
-        f.InputKey(Keys.Enter)
-        File.Delete(Path.Combine(Application.StartupPath, "sav.dat"))
-    End Sub
-
-    ''' <summary>A key pressed and let go.</summary>
-    Private Sub Press(ByVal k As Keys)
-        f.InputKey(k)
-        f.ReleaseKey(k)
-    End Sub
+    Private ReadOnly f As frmMain = ShowMainWindow()
 
     ''' <summary>Ok with Dash held: rest one turn.</summary>
     Private Sub Rest()
@@ -48,12 +16,14 @@ Public Class GameFlowTests
     End Sub
 
     ''' <summary>
-    ''' Puts the player at (r, c) where rows r-1 to r+1, columns c-1 to c+4 are empty room tiles
-    ''' (no character, item or plant), starting new floors until one has such a place.
+    ''' Starts a new game with only the player and puts the player at (r, c) where rows r-1 to r+1,
+    ''' columns c-1 to c+4 are empty room tiles (no character, item or plant), starting new games
+    ''' until one has such a place.
     ''' </summary>
-    Private Sub PlaceInOpenRoom(ByRef r As Integer, ByRef c As Integer)
+    Private Sub NewGameInOpenRoom(ByRef r As Integer, ByRef c As Integer)
         Dim b As Byte
         For tries As Integer = 1 To 10
+            NewGame(True)
             For r = 2 To 77
                 For c = 2 To 74
                     Dim open As Boolean = True
@@ -69,7 +39,6 @@ Public Class GameFlowTests
                     End If
                 Next
             Next
-            NewGame()
         Next
         Assert.Fail("no open room")
     End Sub
@@ -91,7 +60,7 @@ Public Class GameFlowTests
     ' ---- job 2: new game ----
     <Fact>
     Public Sub NewGamePlacesPlayerAndPetDrawsPanelAndPlaysMusic()
-        NewGame(False)
+        NewGame()
         Dim y, x As Integer, idx As Byte
         Assert.Equal(GAME_STATUS.FLOW, GameStatus)
         Assert.Equal(-1, cGD.cFloor.FloorNo)
@@ -114,7 +83,7 @@ Public Class GameFlowTests
     Public Sub WithoutPetStartsAlone()
         Global.prjDungeon.My.MyProject.Forms.frmSetting.cbWithoutPet.Checked = True
         Try
-            NewGame(False)
+            NewGame()
             Assert.DoesNotContain(cGD.htChara.Keys.Cast(Of Byte)(), Function(k) k >= 2 AndAlso k <= 10)
             QuitGame()
         Finally
@@ -126,8 +95,7 @@ Public Class GameFlowTests
     <Fact>
     Public Sub WalkKeyMovesPlayerOneTile()
         Dim r, c As Integer
-        NewGame()
-        PlaceInOpenRoom(r, c)
+        NewGameInOpenRoom(r, c)
         Dim fuel As Integer = cPlayer.Stamina
         Press(f.GetKeyCode(KEY_PART.DIR_E))
         AssertAt(r, c + 1)
@@ -139,8 +107,7 @@ Public Class GameFlowTests
     <Fact>
     Public Sub ArrowKeyWalks()
         Dim r, c As Integer
-        NewGame()
-        PlaceInOpenRoom(r, c)
+        NewGameInOpenRoom(r, c)
         Press(Keys.Right)
         AssertAt(r, c + 1)
         QuitGame()
@@ -149,8 +116,7 @@ Public Class GameFlowTests
     <Fact>
     Public Sub TurnKeyTurnsInPlaceWithoutSpendingTheTurn()
         Dim r, c As Integer
-        NewGame()
-        PlaceInOpenRoom(r, c)
+        NewGameInOpenRoom(r, c)
         Dim fuel As Integer = cPlayer.Stamina
         f.InputKey(f.GetKeyCode(KEY_PART.TURN))
         Press(f.GetKeyCode(KEY_PART.DIR_S))
@@ -164,8 +130,7 @@ Public Class GameFlowTests
     <Fact>
     Public Sub DiagonalFixWaitsForTheSecondKey()
         Dim r, c As Integer
-        NewGame()
-        PlaceInOpenRoom(r, c)
+        NewGameInOpenRoom(r, c)
         f.InputKey(f.GetKeyCode(KEY_PART.DIA))
         f.InputKey(f.GetKeyCode(KEY_PART.DIR_E))
         AssertAt(r, c)
@@ -179,8 +144,7 @@ Public Class GameFlowTests
     <Fact>
     Public Sub DashRunsUntilAnEnemyIsAlongside()
         Dim r, c As Integer
-        NewGame()
-        PlaceInOpenRoom(r, c)
+        NewGameInOpenRoom(r, c)
         PutEnemy(r + 1, c + 4).DoType = DO_TYPE.NO_ACTION
         f.InputKey(f.GetKeyCode(KEY_PART.DASH))
         Press(f.GetKeyCode(KEY_PART.DIR_E))
@@ -192,8 +156,7 @@ Public Class GameFlowTests
     <Fact>
     Public Sub LongRestRestsUntilHpIsFull()
         Dim r, c As Integer
-        NewGame()
-        PlaceInOpenRoom(r, c)
+        NewGameInOpenRoom(r, c)
         cPlayer.Hp = cPlayer.HpMax - 5
         Press(f.GetKeyCode(KEY_PART.LONGREST))
         Assert.Equal(cPlayer.HpMax, cPlayer.Hp)
@@ -204,8 +167,7 @@ Public Class GameFlowTests
     <Fact>
     Public Sub ClickOnFloorWalksAndClickOnPadTurns()
         Dim r, c As Integer
-        NewGame()
-        PlaceInOpenRoom(r, c)
+        NewGameInOpenRoom(r, c)
         Dim raise = Sub(ctl As Control, name As String, e As EventArgs) GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {e})
         ' (400, 330) lies in the floor picture's east third, middle band.
         raise(f.pbFloor, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 400, 330, 0))
@@ -220,8 +182,7 @@ Public Class GameFlowTests
     <Fact>
     Public Sub WalkingIntoEnemyKillsItAndGivesExp()
         Dim r, c As Integer
-        NewGame()
-        PlaceInOpenRoom(r, c)
+        NewGameInOpenRoom(r, c)
         Dim e As clsChara = PutEnemy(r, c + 1)
         e.Hp = 1
         e.DoStatus = DO_STATUS_TYPE.SLEEP_NATURE ' a sleeper is always hit
@@ -236,8 +197,7 @@ Public Class GameFlowTests
     <Fact>
     Public Sub AwakeEnemyAttacksWithItsEffect()
         Dim r, c As Integer
-        NewGame()
-        PlaceInOpenRoom(r, c)
+        NewGameInOpenRoom(r, c)
         Dim e As clsChara = PutEnemy(r, c + 1)
         e.sEquipEffect.iHit = 10000
         e.AttEffect = ATT_EFFECT_TYPE.LOSE_STR
@@ -254,7 +214,7 @@ Public Class GameFlowTests
 
     <Fact>
     Public Sub LevelFollowsTheExpTable()
-        NewGame()
+        NewGame(True)
         Dim hpMax As Integer = cPlayer.HpMax
         mdlCharaAction.AddExp(cPlayer, LevelExp(3) - 1)
         Assert.Equal(2, cPlayer.Level)
@@ -270,8 +230,7 @@ Public Class GameFlowTests
         Dim ver As String = cRD.DataVersion
         cRD = New clsRankData With {.DataVersion = ver}
         Dim r, c As Integer
-        NewGame()
-        PlaceInOpenRoom(r, c)
+        NewGameInOpenRoom(r, c)
         PutEnemy(r, c + 1).sEquipEffect.iHit = 10000
         For n As Integer = 1 To 10
             cPlayer.Hp = 1
@@ -280,18 +239,12 @@ Public Class GameFlowTests
         Next
         Assert.Equal(ResumeType.LOSE, cGD.cGameResult.ResultResume)
         ' The next key shows the result window (modal); close it when it is up.
-        Dim t As New Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
-                               For Each fm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                   If fm.Modal Then t.Stop() : fm.Close()
-                               Next
-                           End Sub
-        t.Start()
+        CloseDialogSoon()
         f.InputKey(Keys.Enter)
         Assert.Equal(mdlMenu.MENU_NO.TITLE, mdlMenu.MenuNo)
         Assert.Equal(ResumeType.LOSE, cRD.GetResultData(1).ResultResume)
         cRD = New clsRankData With {.DataVersion = ver}
-        File.Delete(Path.Combine(Application.StartupPath, "rec.dat"))
+        File.Delete(recPath)
     End Sub
 
     ' ---- job 16: exit ----
@@ -312,8 +265,7 @@ Public Class GameFlowTests
             For i As Integer = 0 To fields.Length - 1
                 fields(i).SetValue(Nothing, kept(i))
             Next
-            Global.prjDungeon.My.MyProject.Forms.frmMain.Show()
-            Application.DoEvents()
+            ShowMainWindow()
         End Try
     End Sub
 End Class

@@ -7,14 +7,12 @@
 Public Class ItemJobTests
     Implements IDisposable
 
-    Private ReadOnly f As frmMain = Global.prjDungeon.My.MyProject.Forms.frmMain
+    Private ReadOnly f As frmMain = ShowMainWindow()
     Private ReadOnly cfg As Global.prjDungeon.My.MySettings = Global.prjDungeon.My.MySettings.Default
     Private y, x As Integer          'プレイヤーの位置
     Private ay, ax As Integer        '正面のマス
 
     Public Sub New()
-        f.Show()
-        Application.DoEvents()
         Assert.True(mdlGame.StartGame())
         For Each i As Byte In cGD.htChara.Keys.Cast(Of Byte)().ToList()
             If i <> player_index Then mdlGame.DeleteNPC(i)
@@ -47,6 +45,7 @@ Public Class ItemJobTests
         Return wi
     End Function
 
+    ''' <summary>Keys pressed one after another and not let go (unlike GameDriver.Press).</summary>
     Private Sub Press(ByVal ParamArray keys() As Object)
         For Each k As Object In keys
             f.InputKey(CType(CInt(k), Keys))
@@ -161,17 +160,11 @@ Public Class ItemJobTests
     <Fact>
     Public Sub NameKeyNamesAnUnknownItemThroughFrmNamed()
         Dim drug As clsItem = Give(111, False)
-        Dim dlg As frmNamed = Global.prjDungeon.My.MyProject.Forms.frmNamed
-        Dim answer As EventHandler = Sub(s, e)
-                                         dlg.Controls("txbName").Text = "speedy"
-                                         CType(dlg.Controls("btnOk"), Button).PerformClick()
-                                     End Sub
-        AddHandler dlg.Shown, answer
-        Try
-            Press(cfg.KeyNamed, Keys.Enter)
-        Finally
-            RemoveHandler dlg.Shown, answer
-        End Try
+        OnModalSoon(Sub(dlg)
+                        dlg.Controls("txbName").Text = "speedy"
+                        CType(dlg.Controls("btnOk"), Button).PerformClick()
+                    End Sub)
+        Press(cfg.KeyNamed, Keys.Enter)
         Assert.Equal("speedy(" & ITEM_TYPE_(ITEM_TYPE.DRUG) & ")", drug.NamedName)
         Assert.Equal(drug.NamedName, cGD.htConceptItem(111).NamedName)
         Assert.True(drug.Unknown)

@@ -6,47 +6,13 @@ Imports System.IO
 ''' </summary>
 <Collection("Forms")>
 Public Class SaveRankTests
-    Private ReadOnly f As frmMain = Global.prjDungeon.My.MyProject.Forms.frmMain
-    Private ReadOnly savPath As String = Path.Combine(Application.StartupPath, "sav.dat")
-    Private ReadOnly recPath As String = Path.Combine(Application.StartupPath, "rec.dat")
+    Private ReadOnly f As frmMain
 
     Public Sub New()
-        ' The game keeps sav.dat and rec.dat beside the running program, and the settings window
-        ' (read by StartGame) lists its language folder there; under the test host that is the
-        ' host's folder, which has none.
+        ' The settings window (read by StartGame) lists its language folder beside the running
+        ' program; under the test host that is the host's folder, which has none.
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "language"))
-        ' Loading the main window runs mdlGame.Init (game data, ranking data, title menu).
-        f.Show()
-        Application.DoEvents()
-    End Sub
-
-    Private Sub NewGame()
-        mdlMenu.DisplayMenu(mdlMenu.MENU_NO.TITLE)
-        f.InputKey(Keys.Enter)
-        Assert.NotNull(cPlayer)
-    End Sub
-
-    ''' <summary>Main menu row 7, "save and quit": writes sav.dat and returns to the title.</summary>
-    Private Sub SaveAndQuit()
-        mdlMenu.DisplayMenu(mdlMenu.MENU_NO.MAIN)
-        mdlMenu.Index = 7
-        f.InputKey(Keys.Enter)
-    End Sub
-
-    Private Sub QuitGame()
-        SaveAndQuit()
-        File.Delete(savPath)
-    End Sub
-
-    ''' <summary>Closes the modal window (message box, result window) that the next call opens.</summary>
-    Private Sub CloseDialogSoon()
-        Dim t As New Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
-                               For Each fm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                   If fm.Modal Then t.Stop() : fm.Close()
-                               Next
-                           End Sub
-        t.Start()
+        f = ShowMainWindow()
     End Sub
 
     Private Sub StepOnStairAndGo()

@@ -10,7 +10,7 @@ Imports System.Reflection
 Public Class SettingsTests
     Implements IDisposable
 
-    Private ReadOnly f As frmMain = Global.prjDungeon.My.MyProject.Forms.frmMain
+    Private ReadOnly f As frmMain
     Private ReadOnly cfg As Global.prjDungeon.My.MySettings = Global.prjDungeon.My.MySettings.Default
     Private ReadOnly savedCfg As New Dictionary(Of String, Object)
     Private ReadOnly savedKeys As New Dictionary(Of KEY_PART, Keys)
@@ -18,8 +18,7 @@ Public Class SettingsTests
     Public Sub New()
         ' frmSetting lists the language folder beside the program; the test host has none.
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "language"))
-        f.Show()
-        Application.DoEvents()
+        f = ShowMainWindow()
         For Each p As Configuration.SettingsProperty In cfg.Properties
             savedCfg(p.Name) = cfg(p.Name)
         Next
@@ -64,28 +63,10 @@ Public Class SettingsTests
         st.ShowDialog()
     End Sub
 
-    ''' <summary>Runs act on the modal window (dialog, message box) that the next call opens.</summary>
-    Private Shared Sub OnModalSoon(ByVal act As Action(Of Form))
-        Dim t As New Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
-                               For Each fm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                   If fm.Modal Then t.Stop() : t.Dispose() : act(fm) : Exit For
-                               Next
-                           End Sub
-        t.Start()
-    End Sub
-
     ''' <summary>A key pressed in the Map field of the key configuration.</summary>
     Private Shared Sub PressInMapField(ByVal kc As frmKeyConfig, ByVal key As Keys)
         GetType(frmKeyConfig).GetMethod("tbKeyMap_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).
             Invoke(kc, {kc.tbKeyMap, New KeyEventArgs(key)})
-    End Sub
-
-    ''' <summary>Starts a game as the title menu does, with the settings window's choices.</summary>
-    Private Sub NewGame()
-        EndGame()
-        f.InputKey(Keys.Enter)
-        Assert.Equal(GAME_STATUS.FLOW, GameStatus)
     End Sub
 
     <Fact>
@@ -159,7 +140,7 @@ Public Class SettingsTests
         IO.File.WriteAllText(file, "")
         Dim s As New frmSetting
         ' The choice shows a restart notice (MsgBox); close it as a player would.
-        OnModalSoon(Sub(fm) fm.Close())
+        CloseDialogSoon()
         Try
             s.cbLanguage.SelectedIndex = s.cbLanguage.Items.IndexOf("zzSettingsTest")
             GetType(frmSetting).GetMethod("cbLanguage_SelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).

@@ -10,9 +10,7 @@ End Class
 Public Class StartTests
     <Fact>
     Public Sub StartOpensTitleMenu()
-        Dim f As frmMain = Global.prjDungeon.My.MyProject.Forms.frmMain
-        f.Show()
-        Application.DoEvents()
+        ShowMainWindow()
         Assert.Equal(mdlMenu.MENU_NO.TITLE, mdlMenu.MenuNo)
     End Sub
 End Class
