@@ -2,7 +2,7 @@ Imports WMPLib
 
 Partial Public Module mdlStatic
     ''' <summary>
-    ''' 効果音の種類。strSE を同じ順で引く。
+    ''' 効果音の種類。ファイル名はメンバー名の小文字 + .wav（se フォルダ）。
     ''' </summary>
     Public Enum SE_TYPE
         NONE = 0
@@ -64,21 +64,6 @@ Partial Public Module mdlStatic
     End Enum
 
     ''' <summary>
-    ''' 効果音ファイル名（実行ファイルの横の se フォルダ）。SE_TYPE の順。
-    ''' </summary>
-    Private ReadOnly strSE() As String = { _
-        "", _
-        "menu_select.wav", "menu_decide.wav", "menu_cancel.wav", _
-        "atk_weapon.wav", "atk_sup.wav", "atk_enemy.wav", "hard_hit.wav", "damage.wav", "metal.wav", _
-        "fire.wav", "thunder.wav", "bomb.wav", "chainsaw.wav", "shoot.wav", _
-        "footstep.wav", "fall.wav", "warp.wav", "vacuum.wav", "jet.wav", "monhou.wav", "target.wav", "dog.wav", _
-        "pickup.wav", "put.wav", "drop.wav", "throw_item.wav", "throw_only.wav", "equip_on.wav", _
-        "equip_off.wav", "wear.wav", "eat.wav", "drink.wav", "grill.wav", "ignite.wav", "extinction.wav", _
-        "use_to.wav", "supply.wav", "water.wav", "name.wav", "crack.wav", "crash_glass.wav", "noise.wav", _
-        "heal.wav", "level_up.wav", "power_up.wav", "power_down.wav", "item_p_up.wav", "item_p_down.wav", _
-        "luckey.wav", "unluckey.wav"}
-
-    ''' <summary>
     ''' BGMファイル名（実行ファイルの横の bgm フォルダ）。cGD.BGMNo = ShakeDice(10) で 1～10 を引く。
     ''' </summary>
     Public strBGM() As String = {"", _
@@ -96,7 +81,7 @@ Partial Public Module mdlStatic
     ''' </summary>
     Public Sub PlaySE(ByVal se As SE_TYPE)
         If se = SE_TYPE.NONE OrElse Not My.Settings.Sound Then Exit Sub
-        mpSE.URL = Application.StartupPath & "\se\" & strSE(se)
+        mpSE.URL = Application.StartupPath & "\se\" & se.ToString().ToLowerInvariant() & ".wav"
         mpSE.controls.play()
     End Sub
 End Module
