@@ -16,6 +16,8 @@ Public Class frmSetting
             Select Case MessageBox.Show(MSG_(131), "HidingHole", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation)
                 Case Windows.Forms.DialogResult.OK
                     DeleteSavefile()
+                    ' The choice is stored here, whether it was picked with the mouse or the keyboard.
+                    My.Settings.LanguageName = cbLanguage.Text
                 Case Else
                     ' Cancel leaves the window open and writes none of the choices below.
                     Exit Sub
@@ -96,7 +98,6 @@ Public Class frmSetting
 
     '言語
     Private Sub cbLanguage_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbLanguage.SelectionChangeCommitted
-        My.Settings.LanguageName = cbLanguage.Text
         MsgBox("Please restart to set the language effectively")
     End Sub
 

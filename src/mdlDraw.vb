@@ -219,28 +219,30 @@ Module mdlDraw
         End Try
     End Sub
 
+    'シートから n 枚のチップを切り出す
+    Private Function CutTips(ByVal strDir As String, ByVal name As String, ByVal n As Integer) As Bitmap()
+        Dim tips(n - 1) As Bitmap, i As Integer, cols As Integer
+        Using sheet As New Bitmap(IO.Path.Combine(strDir, "img", name))
+            cols = sheet.Width \ FLOORTIP_WIDTH
+            For i = 0 To n - 1
+                tips(i) = New Bitmap(FLOORTIP_WIDTH, FLOORTIP_WIDTH)
+                Using g As Graphics = Graphics.FromImage(tips(i))
+                    g.DrawImage(sheet, recTip, New Rectangle((i Mod cols) * FLOORTIP_WIDTH, _
+                                (i \ cols) * FLOORTIP_WIDTH, FLOORTIP_WIDTH, FLOORTIP_WIDTH), GraphicsUnit.Pixel)
+                End Using
+            Next i
+        End Using
+        Return tips
+    End Function
+
     Public Sub Init()
         ' チップ画像は実行ファイル(prjDungeon.exe)横の img\maptip.png と img\charatip.png から切り出す。
         ' どちらも FLOORTIP_WIDTH 角のチップを左上から横へ順に並べたシート（列数はシートの幅で決まる）。
         ' StartupPath でなく BaseDirectory を使う（テストでは起動したプログラムが別の場所にあるため）。
         Dim strDir As String = AppDomain.CurrentDomain.BaseDirectory
         recTip = New Rectangle(0, 0, FLOORTIP_WIDTH, FLOORTIP_WIDTH)
-        Dim cutTips = Function(ByVal name As String, ByVal n As Integer) As Bitmap()
-                          Dim tips(n - 1) As Bitmap, i As Integer, cols As Integer
-                          Using sheet As New Bitmap(IO.Path.Combine(strDir, "img", name))
-                              cols = sheet.Width \ FLOORTIP_WIDTH
-                              For i = 0 To n - 1
-                                  tips(i) = New Bitmap(FLOORTIP_WIDTH, FLOORTIP_WIDTH)
-                                  Using g As Graphics = Graphics.FromImage(tips(i))
-                                      g.DrawImage(sheet, recTip, New Rectangle((i Mod cols) * FLOORTIP_WIDTH, _
-                                                  (i \ cols) * FLOORTIP_WIDTH, FLOORTIP_WIDTH, FLOORTIP_WIDTH), GraphicsUnit.Pixel)
-                                  End Using
-                              Next i
-                          End Using
-                          Return tips
-                      End Function
-        imgMapTip = cutTips("maptip.png", iMapTips)
-        imgCharaTip = cutTips("charatip.png", iCharaTips)
+        imgMapTip = CutTips(strDir, "maptip.png", iMapTips)
+        imgCharaTip = CutTips(strDir, "charatip.png", iCharaTips)
         Call Make8DirImage(imgCharaTip(ctArrow(0)), imgCharaTip(ctArrow(1)), imgArrow)
         Call Make8DirImage(imgCharaTip(ctFireArrow(0)), imgCharaTip(ctFireArrow(1)), imgFireArrow)
         Call Make8DirImage(imgCharaTip(ctDart(0)), imgCharaTip(ctDart(1)), imgDart)

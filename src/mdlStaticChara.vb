@@ -137,22 +137,34 @@ Partial Public Module mdlStatic
             If row(0) = chara.Model Then r = row : Exit For
         Next
         If r Is Nothing Then Return False
-        ' 省略された列は0（なし）
-        Dim c As Func(Of Integer, Integer) = Function(i) If(i < r.Length, CInt(r(i)), 0)
         With chara
             ' プレイヤーとペットは味方側、他は敵側（CreateNPCが呼び出し側の指定で上書きする）
-            .AttachType = If(.Model <= CHARA_MODEL.DOG, AT.PLAYER, AT.ENEMY)
+            If .Model <= CHARA_MODEL.DOG Then
+                .AttachType = AT.PLAYER
+            Else
+                .AttachType = AT.ENEMY
+            End If
             .Name = r(1) : .TipNo = .Model - 1 : .MimicTipNo = .TipNo : .TrendType = CType(r(2), EnemyFloor).bTrend
             .RaceType = r(3) : .Flight = r(4) : .Light = r(5) : .Exp = r(6) : .TurnSpeed = r(7)
             .HpMax = r(8) : .Hp = .HpMax : .StaminaMax = r(9) * 100 : .Stamina = .StaminaMax
             .StrengthMax = r(10) : .Strength = .StrengthMax : .Att = r(11) : .Side = r(12) : .Escape = r(13) : .Def = r(14)
             .FireResist = r(15) : .ThunderResist = r(16) : .DoType = r(17)
-            .AttEffect = c(18) : .AttEffectRate = c(19) : .AttEffectValue = c(20)
-            .Ability = c(21) : .AbilityRate = c(22) : .Param1 = c(23) : .ThrowItem = c(24) : .ThrowRate = c(25)
-            .DropItem1 = c(26) : .DropRate1 = c(27) : .DropItem2 = c(28) : .DropRate2 = c(29)
+            .AttEffect = GetColumn(r, 18) : .AttEffectRate = GetColumn(r, 19) : .AttEffectValue = GetColumn(r, 20)
+            .Ability = GetColumn(r, 21) : .AbilityRate = GetColumn(r, 22) : .Param1 = GetColumn(r, 23)
+            .ThrowItem = GetColumn(r, 24) : .ThrowRate = GetColumn(r, 25)
+            .DropItem1 = GetColumn(r, 26) : .DropRate1 = GetColumn(r, 27) : .DropItem2 = GetColumn(r, 28) : .DropRate2 = GetColumn(r, 29)
             If htCharaLanguage.ContainsKey(.Model) Then .Name = htCharaLanguage(.Model)
         End With
         Return True
+    End Function
+
+    '省略された列は0（なし）
+    Private Function GetColumn(ByVal r() As Object, ByVal i As Integer) As Integer
+        If i < r.Length Then
+            Return CInt(r(i))
+        Else
+            Return 0
+        End If
     End Function
 
     ''' <summary>
@@ -193,13 +205,25 @@ Partial Public Module mdlStatic
 
     ''' <summary>罠のモデル。レア度が低いほど出やすい（重み PLANT_RARE_MAX + 1 - レア度）</summary>
     Public Function GetPlantModelNo() As Integer
-        Dim w As Func(Of Object(), Integer) = Function(r) If(r(2) = PT.TRAP, PLANT_RARE_MAX + 1 - CInt(r(4)), 0)
-        Dim n As Integer = cCommon.ShakeDice(tblPlant.Sum(w))
+        Dim total As Integer = 0
         For Each r As Object() In tblPlant
-            n -= w(r)
-            If w(r) > 0 AndAlso n <= 0 Then Return r(0)
+            total += GetPlantWeight(r)
+        Next
+        Dim n As Integer = cCommon.ShakeDice(total)
+        For Each r As Object() In tblPlant
+            n -= GetPlantWeight(r)
+            If GetPlantWeight(r) > 0 AndAlso n <= 0 Then Return r(0)
         Next
         Return 0
+    End Function
+
+    '罠以外は0
+    Private Function GetPlantWeight(ByVal r() As Object) As Integer
+        If r(2) = PT.TRAP Then
+            Return PLANT_RARE_MAX + 1 - CInt(r(4))
+        Else
+            Return 0
+        End If
     End Function
 
     Public Function GetLevel(ByVal totalExp As Integer) As Integer

@@ -135,19 +135,19 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub ChosenLanguageIsKeptInTheSettings()
+    Public Sub LanguagePickedWithTheKeyboardIsKeptOnClose()
         Dim file As String = Path.Combine(Application.StartupPath, "language", "zzSettingsTest.dat")
         IO.File.WriteAllText(file, "")
-        Dim s As New frmSetting
-        ' The choice shows a restart notice (MsgBox); close it as a player would.
-        CloseDialogSoon()
+        Global.prjDungeon.My.MyProject.Forms.frmSetting.Dispose() ' the list is read when the window is made
         Try
-            s.cbLanguage.SelectedIndex = s.cbLanguage.Items.IndexOf("zzSettingsTest")
-            GetType(frmSetting).GetMethod("cbLanguage_SelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).
-                Invoke(s, {s.cbLanguage, EventArgs.Empty})
+            ' A keyboard pick raises no SelectionChangeCommitted; the close button's prompt is answered OK.
+            UseSettings(Sub(s)
+                            s.cbLanguage.SelectedIndex = s.cbLanguage.Items.IndexOf("zzSettingsTest")
+                            ' the prompt is the last window opened
+                            OnModalSoon(Sub(fm) Application.OpenForms(Application.OpenForms.Count - 1).DialogResult = DialogResult.OK)
+                        End Sub)
             Assert.Equal("zzSettingsTest", cfg.LanguageName)
         Finally
-            s.Dispose()
             IO.File.Delete(file)
         End Try
     End Sub

@@ -10,7 +10,8 @@ End Class
 Public Class StartTests
     <Fact>
     Public Sub StartOpensTitleMenu()
-        ShowMainWindow()
+        Dim f As frmMain = ShowMainWindow()
         Assert.Equal(mdlMenu.MENU_NO.TITLE, mdlMenu.MenuNo)
+        Assert.StartsWith("prjDungeon Version 1.0.0  ", f.lCR.Text)
     End Sub
 End Class

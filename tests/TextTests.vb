@@ -36,6 +36,23 @@ Public Class TextTests
     End Sub
 
     <Fact>
+    Public Sub EveryHintIsInTheRangeTheResultWindowDraws()
+        ' frmResult shows HINT_(ShakeDice(UBound(HINT_))), and ShakeDice gives 1 to n.
+        Dim saved As String = UseLanguage(DEFAULT_LANGAGE)
+        Try
+            For Each name As String In New String() {DEFAULT_LANGAGE, "English"}
+                UseLanguage(name)
+                Assert.Equal("", HINT_(0))
+                For i As Integer = 1 To UBound(HINT_)
+                    Assert.StartsWith(HINT_(1).Substring(0, 3), HINT_(i))
+                Next
+            Next
+        Finally
+            UseLanguage(saved)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UnreadableLanguageFileLeavesDefaultTexts()
         UseLanguage(DEFAULT_LANGAGE)
         Dim jaNewGame As String = MENU_(11)
