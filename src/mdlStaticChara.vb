@@ -211,8 +211,9 @@ Partial Public Module mdlStatic
         Next
         Dim n As Integer = cCommon.ShakeDice(total)
         For Each r As Object() In tblPlant
-            n -= GetPlantWeight(r)
-            If GetPlantWeight(r) > 0 AndAlso n <= 0 Then Return r(0)
+            Dim w As Integer = GetPlantWeight(r)
+            n -= w
+            If w > 0 AndAlso n <= 0 Then Return r(0)
         Next
         Return 0
     End Function
