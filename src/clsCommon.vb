@@ -113,7 +113,7 @@ Public Class clsCommon
         Try
 
             iSize = strCode.Length \ 2
-            ReDim bData(iSize - 2)
+            ReDim bData(iSize - 3)
 
             byteCheckSumU = CByte("&H" & Left(strCode, 2))
             byteCheckSum = CByte("&H" & Right(strCode, 2))

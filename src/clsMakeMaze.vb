@@ -176,7 +176,7 @@ Public Class clsMakeMaze
     End Sub
 
     ''' <summary>
-    ''' Returns the room count of the accepted layout.
+    ''' Returns the room count of the accepted layout, or -1 when TRY_MAX attempts give none.
     ''' </summary>
     Public Function MakeMap(ByVal bR As Byte, ByVal bT As Byte) As Integer
         Dim i As Integer
@@ -193,15 +193,15 @@ Public Class clsMakeMaze
         If bT > 0 Then bThick = bT
 
         ' Retries with fresh random layouts until one yields at least one room with all rooms
-        ' reachable; there is no attempt limit.
-        Do
+        ' reachable, up to TRY_MAX attempts.
+        For iTry As Integer = 1 To TRY_MAX
             i = MakeMap1()
             If i > 0 Then
                 MakeMap = i
 
                 Exit Function
             End If
-        Loop
+        Next
     End Function
 #End Region
 

@@ -532,8 +532,8 @@ Public Class frmMain
                             bTurned = True
                         ElseIf bKD_Dash = True Then
                             ' Dash fires once per direction key press until ReleaseKey clears
-                            ' Dashed. While Dashed is set the Command stays WAIT, and Flow is
-                            ' still called with it.
+                            ' Dashed on the release of a direction key or of Dash. While Dashed
+                            ' is set the Command stays WAIT, and Flow is still called with it.
                             If Dashed = False Then
                                 sPlayerAction.Command = ACTION_TYPE.DASH
                                 Dashed = True
@@ -620,11 +620,12 @@ Public Class frmMain
             DisplayTurn(False)
         ElseIf keyNoDir = keyCode_Dash Then
             bKD_Dash = False
+            Dashed = False
             DisplayDash(False)
         ElseIf keyNoDir = keyCode_Dir(1) Or keyNoDir = Keys.Up Then
             ' Clears eLastDir only if it was this key, so releasing the second key of a
-            ' diagonal keeps the first one pending. Only the four orthogonal keys and the
-            ' arrows reset Dashed. The diagonal keys do not.
+            ' diagonal keeps the first one pending. The four orthogonal keys, the arrows and
+            ' Dash reset Dashed. The diagonal keys do not.
             If eLastDir = DIRECTION.N Then eLastDir = DIRECTION.C
             Dashed = False
         ElseIf keyNoDir = keyCode_Dir(3) Or keyNoDir = Keys.Right Then

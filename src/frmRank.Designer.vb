@@ -6,6 +6,7 @@ Partial Class frmRank
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
+            If disposing Then Call FormFini()
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If

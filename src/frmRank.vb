@@ -158,8 +158,10 @@ Public Class frmRank
 
                     ' プレイヤー表示
                     DrawSettingPlayer(pbPlayer(i).Image, grsdata.PlayerSex, grsdata.PlayerHair, grsdata.PlayerCos, 0, 0, 0, 0)
-                    ' 描画済みの画像へ後から描いても Mono では表示が変わらないため、複製を表示する
-                    pbPlayer(i).Image = New Bitmap(pbPlayer(i).Image)
+                    ' 描画済みの画像へ後から描いても Mono では表示が変わらないため、複製を表示し、元の画像は解放する
+                    Dim imgDrawn As Image = pbPlayer(i).Image
+                    pbPlayer(i).Image = New Bitmap(imgDrawn)
+                    imgDrawn.Dispose()
                     pbPlayer(i).Visible = True
 
                     ' テキスト

@@ -59,8 +59,9 @@ Public Class frmResult
             With pbPlayer
                 Dim b As Bitmap = .Image
                 DrawSettingPlayer(b, cResult.PlayerSex, cResult.PlayerHair, cResult.PlayerCos, 0, 0, 0, 0)
-                ' 表示中の画像へ描いても Mono では表示が変わらないため、複製を表示する
+                ' 表示中の画像へ描いても Mono では表示が変わらないため、複製を表示し、元の画像は解放する
                 .Image = New Bitmap(b)
+                b.Dispose()
             End With
             lDate.Text = Format(cResult.CommitDate, "yyyy/MM/dd HH:mm:ss")
             lName.Text = STS_(0) & ":" & cResult.PlayerName

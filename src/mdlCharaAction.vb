@@ -3179,9 +3179,9 @@ HandleFootOut:
     Public Function HandleNego(ByVal cIndexMain As Byte) As Boolean
 
         ' Resolves a bump into the character ahead. Berserk attacks anyone. Charm attacks only its
-        ' own faction, and still returns False. Otherwise a different faction is attacked, unless
-        ' the player has DirKeyAttack off. The player swaps places with a same-faction character
-        ' when ChengeChara allows it.
+        ' own faction, and still returns False. Otherwise a different faction that is not neutral
+        ' (ETC) is attacked, unless the player has DirKeyAttack off. The player swaps places with a
+        ' same-faction or neutral character when ChengeChara allows it.
         Dim eNTyp_Sub As ATTACH_TYPE
         Dim cChara_Main, cChara_Sub As clsChara
         Dim iLIch As Byte
@@ -3222,7 +3222,7 @@ HandleFootOut:
                     End If
                 Case Else
                     '' 相手が同グループでなければ
-                    If eNTyp_Main <> eNTyp_Sub And eNTyp_Main <> ATTACH_TYPE.ETC Then
+                    If eNTyp_Main <> eNTyp_Sub And eNTyp_Sub <> ATTACH_TYPE.ETC Then
                         '' 方向キー攻撃が無効なら攻撃しない
                         If cIndexMain = 1 And Not My.Settings.DirKeyAttack Then Exit Select
                         If HandleAttack(cChara_Main, cChara_Sub) Then

@@ -380,10 +380,11 @@ Module mdlGame
     End Sub
 
     Public Sub LoadRanking()
+        Dim fs As System.IO.FileStream = Nothing
         Try
             Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
             Dim strPath As String = Application.StartupPath & "\rec.dat"
-            Dim fs As New System.IO.FileStream(strPath, System.IO.FileMode.Open)
+            fs = New System.IO.FileStream(strPath, System.IO.FileMode.Open)
             cRD = bf.Deserialize(fs)
             fs.Close()
             If cRD.DataVersion <> DATA_VERSION Then
@@ -392,6 +393,7 @@ Module mdlGame
                 cRD.DataVersion = DATA_VERSION
             End If
         Catch e As Exception
+            If fs IsNot Nothing Then fs.Close()
         End Try
 
     End Sub
@@ -400,10 +402,11 @@ Module mdlGame
     Public Function ContinueGame() As Boolean
         ContinueGame = False
         Call mdlStatic.InitStatic()
+        Dim fs As System.IO.FileStream = Nothing
         Try
             Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter With {.SurrogateSelector = clsRandomSurrogate.Selector()}
             Dim strPath As String = Application.StartupPath & "\sav.dat"
-            Dim fs As New System.IO.FileStream(strPath, System.IO.FileMode.Open)
+            fs = New System.IO.FileStream(strPath, System.IO.FileMode.Open)
 
             cGD = bf.Deserialize(fs)
 
@@ -417,6 +420,7 @@ Module mdlGame
             Call DeleteSavefile()
         Catch e As Exception
             ContinueGame = False
+            If fs IsNot Nothing Then fs.Close()
         End Try
 
         If ContinueGame Then
@@ -738,7 +742,7 @@ Module mdlGame
                 If mdlStatic.GetItemProp(wi) Then wc.arItem.Add(wi) Else wi = Nothing
 
             End If
-            If wc.DropRate2 > 0 AndAlso cCommon.DiceEqual(wc.DropRate2, 2, 2) Then
+            If wc.DropItem2 > 0 AndAlso cCommon.DiceEqual(wc.DropRate2, 2, 2) Then
                 Dim wi As New clsItem(wc.DropItem2)
                 If mdlStatic.GetItemProp(wi) Then wc.arItem.Add(wi) Else wi = Nothing
             End If

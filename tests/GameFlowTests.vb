@@ -154,6 +154,24 @@ Public Class GameFlowTests
     End Sub
 
     <Fact>
+    Public Sub DashBumpedIntoAnEnemyDashesAgainOnceDashIsLetGo()
+        Dim r, c As Integer
+        NewGameInOpenRoom(r, c)
+        PutEnemy(r - 1, c + 1).DoType = DO_TYPE.NO_ACTION
+        f.InputKey(f.GetKeyCode(KEY_PART.DASH))
+        Press(f.GetKeyCode(KEY_PART.DIR_NE))
+        f.ReleaseKey(f.GetKeyCode(KEY_PART.DASH))
+        AssertAt(r, c)
+        f.InputKey(f.GetKeyCode(KEY_PART.DASH))
+        Press(f.GetKeyCode(KEY_PART.DIR_SE))
+        f.ReleaseKey(f.GetKeyCode(KEY_PART.DASH))
+        Dim y, x As Integer
+        cPlayer.GetLocation(y, x)
+        Assert.True(y > r AndAlso x > c)
+        QuitGame()
+    End Sub
+
+    <Fact>
     Public Sub LongRestRestsUntilHpIsFull()
         Dim r, c As Integer
         NewGameInOpenRoom(r, c)
@@ -191,6 +209,20 @@ Public Class GameFlowTests
         Assert.False(cGD.htChara.ContainsKey(CByte(e.Index)))
         Assert.Equal(exp + e.Exp, cPlayer.TotalExp)
         AssertAt(r, c)
+        QuitGame()
+    End Sub
+
+    <Fact>
+    Public Sub WalkingIntoANeutralSwapsPlacesWithoutAHit()
+        Dim r, c As Integer
+        NewGameInOpenRoom(r, c)
+        Dim n As clsChara = mdlGame.GetChara(mdlGame.CreateNPC(ATTACH_TYPE.ETC, 3))
+        n.DoStatus = DO_STATUS_TYPE.SLEEP_NATURE ' a sleeper would always be hit
+        Assert.Equal(SETCHARA_RESULT.OK, cGD.cFloor.SetChara(CByte(n.Index), r, c + 1, n))
+        Dim hp As Integer = n.Hp
+        Press(f.GetKeyCode(KEY_PART.DIR_E))
+        Assert.Equal(hp, n.Hp)
+        AssertAt(r, c + 1)
         QuitGame()
     End Sub
 

@@ -107,6 +107,16 @@ Public Class SaveRankTests
     End Sub
 
     <Fact>
+    Public Sub CorruptSaveFailsAndTheNextSaveIsWritten()
+        File.WriteAllText(savPath, "not a save")
+        CloseDialogSoon()
+        Assert.False(mdlGame.ContinueGame())
+        mdlGame.BreakGame() ' the save that "save and quit" writes
+        Assert.True(New FileInfo(savPath).Length > 100)
+        File.Delete(savPath)
+    End Sub
+
+    <Fact>
     Public Sub BringingTargetUpEndsGameAndRecordsRank()
         Dim ver As String = cRD.DataVersion
         cRD = New clsRankData With {.DataVersion = ver}
@@ -171,5 +181,19 @@ Public Class SaveRankTests
         Assert.Equal(0, cRD.Ranks)
         Assert.Equal(ver, cRD.DataVersion)
         Assert.False(File.Exists(recPath))
+    End Sub
+
+    <Fact>
+    Public Sub CorruptRankingFileIsWrittenAnewByTheNextRank()
+        Dim ver As String = cRD.DataVersion
+        File.WriteAllText(recPath, "not a ranking")
+        cRD = New clsRankData With {.DataVersion = ver}
+        mdlGame.LoadRanking()
+        cRD.Add(New clsResult With {.PlayerName = "p", .Score = 1, .ResultResume = ResumeType.LOSE})
+        mdlGame.SaveRanking()
+        mdlGame.LoadRanking()
+        Assert.Equal(1, cRD.Ranks)
+        cRD = New clsRankData With {.DataVersion = ver}
+        File.Delete(recPath)
     End Sub
 End Class
