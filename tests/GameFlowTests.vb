@@ -206,7 +206,7 @@ Public Class GameFlowTests
         e.DoStatus = DO_STATUS_TYPE.SLEEP_NATURE ' a sleeper is always hit
         Dim exp As Integer = cPlayer.TotalExp
         Press(f.GetKeyCode(KEY_PART.DIR_E))
-        Assert.False(cGD.htChara.ContainsKey(CByte(e.Index)))
+        Assert.False(cGD.htChara.ContainsValue(e))
         Assert.Equal(exp + e.Exp, cPlayer.TotalExp)
         AssertAt(r, c)
         QuitGame()
