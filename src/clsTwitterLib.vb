@@ -16,7 +16,7 @@ Public Class clsTwitterLib
 	Private Const MSG_SEND_ERROR As String = "送信が異常終了しました"
 	Private Const MSG_ETC_ERROR As String = "その他のエラー"
 
-	Private Const ACCESS_TOKEN As String = "https://api.twitter.com/oauth/access_token"
+	Private Const TWAPI_ACCESS_TOKEN As String = "https://api.twitter.com/oauth/access_token"
 	Private Const TWAPI_WRITE As String = "http://api.twitter.com/1/statuses/update.xml"
 
 	Private Const CONS_KEY As String = "YOUR_CONSUMER_KEY"
@@ -55,7 +55,7 @@ Public Class clsTwitterLib
 
 		Try
 			'ユーザ認証
-			bRes = httpCon.Authenticate(ACCESS_TOKEN, id, pass)
+			bRes = httpCon.Authenticate(TWAPI_ACCESS_TOKEN, id, pass)
 			
 			If bRes = False Then
 				res = MSG_CANT_AUTH

@@ -597,14 +597,14 @@ Public Class frmMain
     ''' release made with a modifier down still matches its binding.
     ''' </summary>
     Public Sub ReleaseKey(ByVal key As Keys)
-        Dim keyNoDir As Keys = key And Keys.KeyCode
-        If keyNoDir = keyCode_DiaFix Then
+        Dim keyNoMod As Keys = key And Keys.KeyCode
+        If keyNoMod = keyCode_DiaFix Then
             bKD_DiaFix = False
             ' Forgets any pending first key, so a diagonal started under the fix does not
             ' carry over.
             eLastDir = DIRECTION.C
             DisplayDiag(False)
-        ElseIf keyNoDir = keyCode_Turn Then
+        ElseIf keyNoMod = keyCode_Turn Then
             bKD_Turn = False
             ' Turn was released without any direction used. The player then faces whatever
             ' AutoDirection picks, set on cPlayer directly and not through Flow. If
@@ -618,23 +618,23 @@ Public Class frmMain
                 End If
             End If
             DisplayTurn(False)
-        ElseIf keyNoDir = keyCode_Dash Then
+        ElseIf keyNoMod = keyCode_Dash Then
             bKD_Dash = False
             Dashed = False
             DisplayDash(False)
-        ElseIf keyNoDir = keyCode_Dir(1) Or keyNoDir = Keys.Up Then
+        ElseIf keyNoMod = keyCode_Dir(1) Or keyNoMod = Keys.Up Then
             ' Clears eLastDir only if it was this key, so releasing the second key of a
             ' diagonal keeps the first one pending. The four orthogonal keys, the arrows and
             ' Dash reset Dashed. The diagonal keys do not.
             If eLastDir = DIRECTION.N Then eLastDir = DIRECTION.C
             Dashed = False
-        ElseIf keyNoDir = keyCode_Dir(3) Or keyNoDir = Keys.Right Then
+        ElseIf keyNoMod = keyCode_Dir(3) Or keyNoMod = Keys.Right Then
             If eLastDir = DIRECTION.E Then eLastDir = DIRECTION.C
             Dashed = False
-        ElseIf keyNoDir = keyCode_Dir(5) Or keyNoDir = Keys.Down Then
+        ElseIf keyNoMod = keyCode_Dir(5) Or keyNoMod = Keys.Down Then
             If eLastDir = DIRECTION.S Then eLastDir = DIRECTION.C
             Dashed = False
-        ElseIf keyNoDir = keyCode_Dir(7) Or keyNoDir = Keys.Left Then
+        ElseIf keyNoMod = keyCode_Dir(7) Or keyNoMod = Keys.Left Then
             If eLastDir = DIRECTION.W Then eLastDir = DIRECTION.C
             Dashed = False
         End If
@@ -701,18 +701,18 @@ Public Class frmMain
         End Select
     End Function
     ''' <summary>
-    ''' x indexes strBGM, and the file is looked up in a bgm folder beside the executable. The
+    ''' iBgmNo indexes strBGM, and the file is looked up in a bgm folder beside the executable. The
     ''' URL is set even at volume 0, but play is called only when the setting is above 0.
     ''' </summary>
-    Public Sub PlayBGM(ByVal x As Integer, ByVal loopflg As Boolean)
+    Public Sub PlayBGM(ByVal iBgmNo As Integer, ByVal bLoop As Boolean)
         Dim strPath As String
-        strPath = Application.StartupPath & "\bgm\" & strBGM(x)
+        strPath = Application.StartupPath & "\bgm\" & strBGM(iBgmNo)
         StopBGM()
         mpMain.URL = strPath
         If My.Settings.BGMVolume > 0 Then
             ' A setting of 5 gives 100, the top of the player's 0–100 range.
             mpMain.settings.volume = My.Settings.BGMVolume * BGM_VOLUME_UNIT
-            mpMain.settings.setMode("loop", loopflg)
+            mpMain.settings.setMode("loop", bLoop)
             mpMain.controls.play()
         End If
     End Sub

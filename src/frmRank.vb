@@ -140,24 +140,24 @@ Public Class frmRank
     '* 機能   : ランキング更新
     '*******************************************************************************
     Public Sub UpdateRankData()
-        Dim grsdata As clsResult                ' ランキングデータ
-        Dim num As Integer                      ' ランキング数
+        Dim cResult As clsResult                ' ランキングデータ
+        Dim iRanks As Integer                   ' ランキング数
 
         ' An exception ends the loop, and the rows after it keep what they showed before.
         Try
             ' Ranks above ten are never shown; with zero ranks every row is hidden.
-            num = cRD.Ranks                                         ' ランキング数
+            iRanks = cRD.Ranks                                      ' ランキング数
 
             For i As Integer = 1 To 10
-                If i <= num Then
-                    grsdata = cRD.GetResultData(i)                  ' データ取得
+                If i <= iRanks Then
+                    cResult = cRD.GetResultData(i)                  ' データ取得
 
                     ' ヘッダー
                     lNo(i).Text = "No." & CStr(i)
                     lNo(i).Visible = True
 
                     ' プレイヤー表示
-                    DrawSettingPlayer(pbPlayer(i).Image, grsdata.PlayerSex, grsdata.PlayerHair, grsdata.PlayerCos, 0, 0, 0, 0)
+                    DrawSettingPlayer(pbPlayer(i).Image, cResult.PlayerSex, cResult.PlayerHair, cResult.PlayerCos, 0, 0, 0, 0)
                     ' 描画済みの画像へ後から描いても Mono では表示が変わらないため、複製を表示し、元の画像は解放する
                     Dim imgDrawn As Image = pbPlayer(i).Image
                     pbPlayer(i).Image = New Bitmap(imgDrawn)
@@ -165,7 +165,7 @@ Public Class frmRank
                     pbPlayer(i).Visible = True
 
                     ' テキスト
-                    lText(i).Text = Format(grsdata.CommitDate, "yyyy/MM/dd HH:mm:ss") & " " & grsdata.PlayerName & ":" & grsdata.Comment & " " & RES_(6) & grsdata.Score
+                    lText(i).Text = Format(cResult.CommitDate, "yyyy/MM/dd HH:mm:ss") & " " & cResult.PlayerName & ":" & cResult.Comment & " " & RES_(6) & cResult.Score
                     lText(i).Visible = True
 
                 Else

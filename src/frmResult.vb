@@ -57,11 +57,11 @@ Public Class frmResult
         Try
             'Player画像描画
             With pbPlayer
-                Dim b As Bitmap = .Image
-                DrawSettingPlayer(b, cResult.PlayerSex, cResult.PlayerHair, cResult.PlayerCos, 0, 0, 0, 0)
+                Dim imgDrawn As Bitmap = .Image
+                DrawSettingPlayer(imgDrawn, cResult.PlayerSex, cResult.PlayerHair, cResult.PlayerCos, 0, 0, 0, 0)
                 ' 表示中の画像へ描いても Mono では表示が変わらないため、複製を表示し、元の画像は解放する
-                .Image = New Bitmap(b)
-                b.Dispose()
+                .Image = New Bitmap(imgDrawn)
+                imgDrawn.Dispose()
             End With
             lDate.Text = Format(cResult.CommitDate, "yyyy/MM/dd HH:mm:ss")
             lName.Text = STS_(0) & ":" & cResult.PlayerName
@@ -171,8 +171,8 @@ Public Class frmResult
                 Exit Sub
             End If
             Dim sRes As String = tbAddComment.Text
-            Dim sMsg As String = ""
-            If cTwitter.TwitterWrite(sRes, True, sMsg) Then
+            Dim sErrMsg As String = ""
+            If cTwitter.TwitterWrite(sRes, True, sErrMsg) Then
                 '書き込み書き込み済みにする
                 cResult.AddComment = tbAddComment.Text
                 ' IsSended disables sending and pasting, so a result is posted only once.

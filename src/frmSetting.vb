@@ -147,11 +147,11 @@ Public Class frmSetting
         pbPet.Image = New Bitmap(pbPet.Width, pbPet.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
 
         '言語設定
-        Dim Names() As String = Directory.GetFiles(Application.StartupPath & "\language", "*.dat") '読み込み
-        For Each T As String In Names
+        Dim strFiles() As String = Directory.GetFiles(Application.StartupPath & "\language", "*.dat") '読み込み
+        For Each strFile As String In strFiles
             ' The file names are added after the "Japanese(default)" item that the designer
             ' already placed in the list.
-            cbLanguage.Items.Add(System.IO.Path.GetFileNameWithoutExtension(T))
+            cbLanguage.Items.Add(System.IO.Path.GetFileNameWithoutExtension(strFile))
         Next
 
     End Sub

@@ -16,8 +16,8 @@ Partial Public Module mdlStatic
     ''' </summary>
     Public Sub InitStatic()
         ' 添字は clsConst の各 Enum（MSG_NO, STS_NO, RES_NO, ETC_MSG, ATT_NO ...）の番号
-        Dim t As New Dictionary(Of String, String())
-        Call t.Add("MSG_", New String() {
+        Dim tables As New Dictionary(Of String, String())
+        Call tables.Add("MSG_", New String() {
                 "何かキーを押してください。", "何も起こらなかった。", "%1には効かなかった。", "%1は%2だった。", "%1の%2が%3上がった。",
                 "%1の%2が%3下がった。", "%1の%2が%3低下した。", "最大", "%1は穴の中へ潜っていった…", "%1は冒険を再開した。",
                 "%1とは、はぐれてしまった…", "%1を拾った。", "%1を拾えなかった。", "%1はもうこれ以上持てない。", "%1と場所を入れ替わった。",
@@ -45,11 +45,11 @@ Partial Public Module mdlStatic
                 "先に認証をしてください。", "送信しますか？", "認証済み", "未認証", "認証しました。",
                 "認証に失敗しました。", "送信しました。", "送信に失敗しました。もう一度認証してください。", "アカウント認証", "アクセスキーを保存しない",
                 "共用のパソコンではチェックしてください", "言語を変えると中断中のセーブデータは削除されます。よろしいですか？（変更は再起動後に有効になります）", "%1は錆びにくくなった。"})
-        Call t.Add("STS_", New String() {"名前", "レベル", "経験値", "生命力", "体力", "筋力", "知力", "器用さ", "攻撃力", "防御力", "所持金", "状態", "装備", "友好度", "通常",
+        Call tables.Add("STS_", New String() {"名前", "レベル", "経験値", "生命力", "体力", "筋力", "知力", "器用さ", "攻撃力", "防御力", "所持金", "状態", "装備", "友好度", "通常",
                 "遅い", "早い", "衰時", "強時", "盲目", "麻痺", "混乱", "魅了", "暴走", "眠る", "攻撃封", "移動封", "能力封", "回復封", "毒", "装備なし"})
-        Call t.Add("RES_", New String() {"%1を持ち帰った", "%1にて%2に倒される", "%1にて焼死", "%1にて感電死", "%1にて%2により死亡", "%1にて力尽きる", "スコア:"})
-        Call t.Add("ETC_", New String() {"%1は燃え尽きた。", "未識別", "*", "物", "魔", "%1個の", "%1本の", "%1枚の", "毒の", "麻痺の", "眠りの"})
-        Call t.Add("ATT_", New String() {"鈍足攻撃", "脱力攻撃", "催眠攻撃", "目潰し", "混乱攻撃", "麻痺攻撃", "狂乱攻撃", "魅了攻撃", "回復封じ", "足止め", "毒攻撃", "生命力吸収",
+        Call tables.Add("RES_", New String() {"%1を持ち帰った", "%1にて%2に倒される", "%1にて焼死", "%1にて感電死", "%1にて%2により死亡", "%1にて力尽きる", "スコア:"})
+        Call tables.Add("ETC_", New String() {"%1は燃え尽きた。", "未識別", "*", "物", "魔", "%1個の", "%1本の", "%1枚の", "毒の", "麻痺の", "眠りの"})
+        Call tables.Add("ATT_", New String() {"鈍足攻撃", "脱力攻撃", "催眠攻撃", "目潰し", "混乱攻撃", "麻痺攻撃", "狂乱攻撃", "魅了攻撃", "回復封じ", "足止め", "毒攻撃", "生命力吸収",
                 "体力吸収", "最大体力吸収", "筋力吸収", "最大筋力吸収", "器用さ吸収", "最大器用さ吸収", "知力吸収", "最大知力吸収", "武器破壊", "防具破壊", "属性消し", "ヒビ入れ"})
         ' ITEM_TYPE_ は ITEM_TYPE の値（0～99）で引くので飛び飛び
         Dim it(99) As String
@@ -59,31 +59,31 @@ Partial Public Module mdlStatic
         Call (New String() {"", "武器", "両手武器", "投擲武器", "弓", "矢", "盾", "防具", "装飾品"}).CopyTo(it, 0)
         Call (New String() {"食べ物", "薬", "書物", "ボール", "液体", "スプレー", "杖", "石", "生肉"}).CopyTo(it, 21)
         Call (New String() {"不定形", "その他"}).CopyTo(it, 98)
-        Call t.Add("ITEM_TYPE_", it)
-        Call t.Add("MI_USE", New String() {"投げる", "使う", "～に使う", "食べる", "装備する", "飲む", "読む", "割る", "噴射する", "振る", "焼く", "汲む", "投げる", "名前を付ける", "置く"})
-        Call t.Add("MENU_", New String() {"どうする？", "メニュー", "階段がある。どうする？", "持ち物", "何に使う？", "何を投げる？", "何に名前を付ける？", "何を置く？", "何を食べる？",
+        Call tables.Add("ITEM_TYPE_", it)
+        Call tables.Add("MI_USE", New String() {"投げる", "使う", "～に使う", "食べる", "装備する", "飲む", "読む", "割る", "噴射する", "振る", "焼く", "汲む", "投げる", "名前を付ける", "置く"})
+        Call tables.Add("MENU_", New String() {"どうする？", "メニュー", "階段がある。どうする？", "持ち物", "何に使う？", "何を投げる？", "何に名前を付ける？", "何を置く？", "何を食べる？",
                 "何を噴射する？", "何を装備する？", "はじめから", "つづきから", "設定", "ランキング", "終了", "次の階へ進む", "やめる", "持ち物", "足元",
                 "オプション", "中断して終了", "矢を射る", "焚き火をする", "長く休む"})
-        Call t.Add("HP_LEVEL_", New String() {"元気", "やや疲れ", "著しく疲れ", "瀕死"})
-        Call t.Add("FL_LEVEL_", New String() {"満腹", "まだ大丈夫", "空腹", "飢餓"})
-        Call t.Add("FRIEND_LEVEL_", New String() {"カタサ顔", "こなれ顔", "ベッタリ"})
-        Call t.Add("FLOOR_", New String() {"地上", "地下", "階"})
-        Call t.Add("FORM_", New String() {"名前を付ける"})
-        Call t.Add("ERR_", New String() {"セーブデータを読み込めませんでした。", "ファイルが無いか、古い版のデータです。"})
+        Call tables.Add("HP_LEVEL_", New String() {"元気", "やや疲れ", "著しく疲れ", "瀕死"})
+        Call tables.Add("FL_LEVEL_", New String() {"満腹", "まだ大丈夫", "空腹", "飢餓"})
+        Call tables.Add("FRIEND_LEVEL_", New String() {"カタサ顔", "こなれ顔", "ベッタリ"})
+        Call tables.Add("FLOOR_", New String() {"地上", "地下", "階"})
+        Call tables.Add("FORM_", New String() {"名前を付ける"})
+        Call tables.Add("ERR_", New String() {"セーブデータを読み込めませんでした。", "ファイルが無いか、古い版のデータです。"})
         ' HINT_ は結果画面が 1～n で引くので 0 は空
-        Call t.Add("HINT_", New String() {"", "ヒント：眠っている相手や痺れている相手には攻撃が必ず当たる。", "ヒント：機械には状態異常が効かない。",
+        Call tables.Add("HINT_", New String() {"", "ヒント：眠っている相手や痺れている相手には攻撃が必ず当たる。", "ヒント：機械には状態異常が効かない。",
                 "ヒント：宙に浮いている相手には地震も罠も効かない。", "ヒント：装備中の物は置くことも投げることもできない。",
                 "ヒント：正体の分からない物には名前を付けておくと見分けやすい。", "ヒント：生肉は火のそばで焼いておこう。",
                 "ヒント：空のタンクは水辺で水を汲める。", "ヒント：罠は向きを変えて調べると見つかることがある。",
                 "ヒント：なついていない仲間は、次の階へ一緒に来てくれない。"})
-        Call t.Add("TWITT_", New String() {"は穴の底から叫んだ", "がひっそりつぶやく", "の冒険の記録", "は地上に向けて報告した"})
+        Call tables.Add("TWITT_", New String() {"は穴の底から叫んだ", "がひっそりつぶやく", "の冒険の記録", "は地上に向けて報告した"})
 
-        Call LoadLanguage(t)
+        Call LoadLanguage(tables)
 
-        MSG_ = t("MSG_") : STS_ = t("STS_") : RES_ = t("RES_") : ETC_ = t("ETC_")
-        ATT_ = t("ATT_") : ITEM_TYPE_ = t("ITEM_TYPE_") : MI_USE = t("MI_USE") : MENU_ = t("MENU_")
-        HP_LEVEL_ = t("HP_LEVEL_") : FL_LEVEL_ = t("FL_LEVEL_") : FRIEND_LEVEL_ = t("FRIEND_LEVEL_") : FLOOR_ = t("FLOOR_")
-        FORM_ = t("FORM_") : ERR_ = t("ERR_") : HINT_ = t("HINT_") : TWITT_ = t("TWITT_")
+        MSG_ = tables("MSG_") : STS_ = tables("STS_") : RES_ = tables("RES_") : ETC_ = tables("ETC_")
+        ATT_ = tables("ATT_") : ITEM_TYPE_ = tables("ITEM_TYPE_") : MI_USE = tables("MI_USE") : MENU_ = tables("MENU_")
+        HP_LEVEL_ = tables("HP_LEVEL_") : FL_LEVEL_ = tables("FL_LEVEL_") : FRIEND_LEVEL_ = tables("FRIEND_LEVEL_") : FLOOR_ = tables("FLOOR_")
+        FORM_ = tables("FORM_") : ERR_ = tables("ERR_") : HINT_ = tables("HINT_") : TWITT_ = tables("TWITT_")
     End Sub
 
     ''' <summary>
