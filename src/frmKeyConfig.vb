@@ -191,8 +191,7 @@ Public Class frmKeyConfig
     ''' written in SetDefault.
     ''' </summary>
     Private Function GetKeyString(ByVal code As Integer) As String
-        Dim key As Keys = DirectCast(code, Keys)
-        Return key.ToString
+        Return DirectCast(code, Keys).ToString
     End Function
 
     '----------------------------------------------------------------------------

@@ -170,9 +170,8 @@ Public Class frmResult
                 MsgBox(MSG_(120))
                 Exit Sub
             End If
-            Dim sRes As String = tbAddComment.Text
             Dim sErrMsg As String = ""
-            If cTwitter.TwitterWrite(sRes, True, sErrMsg) Then
+            If cTwitter.TwitterWrite(tbAddComment.Text, True, sErrMsg) Then
                 '書き込み書き込み済みにする
                 cResult.AddComment = tbAddComment.Text
                 ' IsSended disables sending and pasting, so a result is posted only once.
