@@ -18,8 +18,7 @@ Public Class frmMain
     Private Const FORM_WIDTH As Integer = 640 * 3 / 2
     Private Const FORM_HEIGHT As Integer = 512 * 3 / 2
     ''' <summary>
-    ''' Volume per setting step. It is also the percentage at or below which the HP and fuel
-    ''' bars turn colDanger.
+    ''' Volume per setting step.
     ''' </summary>
     Public Const BGM_VOLUME_UNIT As Integer = 20
     Public PBFLOOR_WIDTH As Integer = 220 * 3
@@ -98,7 +97,7 @@ Public Class frmMain
     End Sub
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With Me
-            .Text = "HidingHole"
+            .Text = APP_TITLE
             .Width = FORM_WIDTH
             .Height = FORM_HEIGHT
             .BackColor = Color.Black
@@ -147,9 +146,9 @@ Public Class frmMain
         End With
         With pbDirNW
             .Left = 8
-            ' 20 * 33 = 660, the height of pbFloor, so the pad starts at the floor's bottom
+            ' PBFLOOR_HEIGHT is the height of pbFloor, so the pad starts at the floor's bottom
             ' edge.
-            .Top = 20 * 33
+            .Top = PBFLOOR_HEIGHT
         End With
         ' Each cell is placed from its neighbour's position and size, so resizing one in the
         ' designer shifts the rest. With the designer sizes (16 px edges, 32 px middles) the
@@ -201,15 +200,15 @@ Public Class frmMain
         End With
         ' The center slot is fixed to Delete and is not read from settings. keyCode_Quit is
         ' not read either and keeps Q.
-        keyCode_Dir(0) = Keys.Delete
-        keyCode_Dir(1) = Convert.ToInt32(My.Settings.KeyDirN)
-        keyCode_Dir(2) = Convert.ToInt32(My.Settings.KeyDirNE)
-        keyCode_Dir(3) = Convert.ToInt32(My.Settings.KeyDirE)
-        keyCode_Dir(4) = Convert.ToInt32(My.Settings.KeyDirSE)
-        keyCode_Dir(5) = Convert.ToInt32(My.Settings.KeyDirS)
-        keyCode_Dir(6) = Convert.ToInt32(My.Settings.KeyDirSW)
-        keyCode_Dir(7) = Convert.ToInt32(My.Settings.KeyDirW)
-        keyCode_Dir(8) = Convert.ToInt32(My.Settings.KeyDirNW)
+        keyCode_Dir(DIRECTION.C) = Keys.Delete
+        keyCode_Dir(DIRECTION.N) = Convert.ToInt32(My.Settings.KeyDirN)
+        keyCode_Dir(DIRECTION.NE) = Convert.ToInt32(My.Settings.KeyDirNE)
+        keyCode_Dir(DIRECTION.E) = Convert.ToInt32(My.Settings.KeyDirE)
+        keyCode_Dir(DIRECTION.SE) = Convert.ToInt32(My.Settings.KeyDirSE)
+        keyCode_Dir(DIRECTION.S) = Convert.ToInt32(My.Settings.KeyDirS)
+        keyCode_Dir(DIRECTION.SW) = Convert.ToInt32(My.Settings.KeyDirSW)
+        keyCode_Dir(DIRECTION.W) = Convert.ToInt32(My.Settings.KeyDirW)
+        keyCode_Dir(DIRECTION.NW) = Convert.ToInt32(My.Settings.KeyDirNW)
         keyCode_Ok = Convert.ToInt32(My.Settings.KeyEnter)
         keyCode_Menu = Convert.ToInt32(My.Settings.KeyMenu)
         keyCode_DiaFix = Convert.ToInt32(My.Settings.KeyDia)
@@ -362,20 +361,19 @@ Public Class frmMain
         If level < UBound(LevelExp) Then
             iNext = LevelExp(level + 1) - exp
         End If
-        lLevel.Text = STS_(1) & ":" & level & "(" & STS_(2) & ":" & exp & "/" & iNext & ")"
+        lLevel.Text = STS_(STS_NO.LEVEL) & ":" & level & "(" & STS_(STS_NO.EXP) & ":" & exp & "/" & iNext & ")"
     End Sub
     Public Sub DisplayHp(ByVal hp As Integer, ByVal hpMax As Integer)
         Dim iHp As Integer = hp
         ' Only the text is clamped. The bar below uses the raw hp.
         If iHp < 0 Then iHp = 0
-        lHp.Text = STS_(3) & ":" & iHp & "/" & hpMax
+        lHp.Text = STS_(STS_NO.HP) & ":" & iHp & "/" & hpMax
         ' hpMax must be above 0, or \ throws DivideByZeroException. For example, hp 50 of 200
         ' on a 221 px track gives (221 * 50) \ 200 = 55 px.
         lHpm.Width = (lHpmMax.Width * hp) \ hpMax
-        ' BGM_VOLUME_UNIT is reused as a 20 % threshold. 42/200 gives 21 and stays colHpm,
-        ' while 41/200 gives 20 and turns colDanger. Changing the volume step moves this
-        ' threshold too.
-        If (hp * 100) \ hpMax > BGM_VOLUME_UNIT Then
+        ' DL_DANGER is the 20 % threshold. 42/200 gives 21 and stays colHpm,
+        ' while 41/200 gives 20 and turns colDanger.
+        If (hp * 100) \ hpMax > DL_DANGER Then
             lHpm.BackColor = colHpm
         Else
             lHpm.BackColor = colDanger
@@ -385,37 +383,37 @@ Public Class frmMain
         ' Fuel is kept in hundredths of the shown value, so 12345 shows as 123.
         Dim iFuel As Integer = fuel \ 100
         Dim iFuelMax As Integer = fuelMax \ 100
-        lFuel.Text = STS_(4) & ":" & iFuel & "/" & iFuelMax
+        lFuel.Text = STS_(STS_NO.FUEL) & ":" & iFuel & "/" & iFuelMax
         ' Bar and threshold use the raw fuel. fuelMax must be above 0.
         lFuelm.Width = (lFuelmMax.Width * fuel) \ fuelMax
-        If (fuel * 100) \ fuelMax > BGM_VOLUME_UNIT Then
+        If (fuel * 100) \ fuelMax > DL_DANGER Then
             lFuelm.BackColor = colFuelm
         Else
             lFuelm.BackColor = colDanger
         End If
     End Sub
     Public Sub DisplayStr(ByVal str As Integer, ByVal strMax As Integer)
-        lStr.Text = STS_(5) & ":" & str & "/" & strMax
+        lStr.Text = STS_(STS_NO.STRENGTH) & ":" & str & "/" & strMax
     End Sub
     Public Sub DisplayInt(ByVal int As Integer, ByVal intMax As Integer)
-        lInt.Text = STS_(6) & ":" & int & "/" & intMax
+        lInt.Text = STS_(STS_NO.INTEL) & ":" & int & "/" & intMax
     End Sub
     Public Sub DisplayDex(ByVal dex As Integer, ByVal dexMax As Integer)
-        lDex.Text = STS_(7) & ":" & dex & "/" & dexMax
+        lDex.Text = STS_(STS_NO.DEX) & ":" & dex & "/" & dexMax
     End Sub
     Public WriteOnly Property Funds() As Integer
         Set(ByVal value As Integer)
-            lFunds.Text = STS_(10) & ":" & value
+            lFunds.Text = STS_(STS_NO.FUNDS) & ":" & value
         End Set
     End Property
     Public WriteOnly Property Att() As Integer
         Set(ByVal value As Integer)
-            lAtt.Text = STS_(8) & ":" & value
+            lAtt.Text = STS_(STS_NO.ATTACK) & ":" & value
         End Set
     End Property
     Public WriteOnly Property Def() As Integer
         Set(ByVal value As Integer)
-            lDef.Text = STS_(9) & ":" & value
+            lDef.Text = STS_(STS_NO.DEFENCE) & ":" & value
         End Set
     End Property
     Public WriteOnly Property Status() As String
@@ -459,16 +457,16 @@ Public Class frmMain
                         ' When HandleCancel returns True, execution falls through to Flow.
                         If HandleCancel() = False Then KeyWait = True : Exit Sub
                     ' Arrow keys always move the menu cursor, whatever the bindings are.
-                    Case keyCode_Dir(1), Keys.Up
+                    Case keyCode_Dir(DIRECTION.N), Keys.Up
                         HandleUp()
                         KeyWait = True : Exit Sub
-                    Case keyCode_Dir(5), Keys.Down
+                    Case keyCode_Dir(DIRECTION.S), Keys.Down
                         HandleDown()
                         KeyWait = True : Exit Sub
-                    Case keyCode_Dir(3), Keys.Right
+                    Case keyCode_Dir(DIRECTION.E), Keys.Right
                         HandlePageNext()
                         KeyWait = True : Exit Sub
-                    Case keyCode_Dir(7), Keys.Left
+                    Case keyCode_Dir(DIRECTION.W), Keys.Left
                         HandlePagePrev()
                         KeyWait = True : Exit Sub
                     Case keyCode_Turn
@@ -518,8 +516,8 @@ Public Class frmMain
                         bKD_Dash = True
                         DisplayDash(True)
                         KeyWait = True : Exit Sub
-                    Case keyCode_Dir(1), keyCode_Dir(2), keyCode_Dir(3), keyCode_Dir(4), _
-                         keyCode_Dir(5), keyCode_Dir(6), keyCode_Dir(7), keyCode_Dir(8), _
+                    Case keyCode_Dir(DIRECTION.N), keyCode_Dir(DIRECTION.NE), keyCode_Dir(DIRECTION.E), keyCode_Dir(DIRECTION.SE), _
+                         keyCode_Dir(DIRECTION.S), keyCode_Dir(DIRECTION.SW), keyCode_Dir(DIRECTION.W), keyCode_Dir(DIRECTION.NW), _
                          Keys.Up, Keys.Right, Keys.Down, Keys.Left
                         ' False is expected for the first key of a diagonal under the diagonal
                         ' fix and for repeats. Nothing is sent to Flow then.
@@ -622,19 +620,19 @@ Public Class frmMain
             bKD_Dash = False
             Dashed = False
             DisplayDash(False)
-        ElseIf keyNoMod = keyCode_Dir(1) Or keyNoMod = Keys.Up Then
+        ElseIf keyNoMod = keyCode_Dir(DIRECTION.N) Or keyNoMod = Keys.Up Then
             ' Clears eLastDir only if it was this key, so releasing the second key of a
             ' diagonal keeps the first one pending. The four orthogonal keys, the arrows and
             ' Dash reset Dashed. The diagonal keys do not.
             If eLastDir = DIRECTION.N Then eLastDir = DIRECTION.C
             Dashed = False
-        ElseIf keyNoMod = keyCode_Dir(3) Or keyNoMod = Keys.Right Then
+        ElseIf keyNoMod = keyCode_Dir(DIRECTION.E) Or keyNoMod = Keys.Right Then
             If eLastDir = DIRECTION.E Then eLastDir = DIRECTION.C
             Dashed = False
-        ElseIf keyNoMod = keyCode_Dir(5) Or keyNoMod = Keys.Down Then
+        ElseIf keyNoMod = keyCode_Dir(DIRECTION.S) Or keyNoMod = Keys.Down Then
             If eLastDir = DIRECTION.S Then eLastDir = DIRECTION.C
             Dashed = False
-        ElseIf keyNoMod = keyCode_Dir(7) Or keyNoMod = Keys.Left Then
+        ElseIf keyNoMod = keyCode_Dir(DIRECTION.W) Or keyNoMod = Keys.Left Then
             If eLastDir = DIRECTION.W Then eLastDir = DIRECTION.C
             Dashed = False
         End If
@@ -650,7 +648,7 @@ Public Class frmMain
         ' orthogonal key moves only once per press.
         JudgDirection = False
         Select Case key
-            Case keyCode_Dir(1), Keys.Up          'N
+            Case keyCode_Dir(DIRECTION.N), Keys.Up          'N
                 Select Case eLastDir
                     Case DIRECTION.C : If bKD_DiaFix = False Then dir = DIRECTION.N : JudgDirection = True
                         ' This runs even while the diagonal-fix key is held, because the
@@ -663,7 +661,7 @@ Public Class frmMain
                     Case DIRECTION.E : dir = DIRECTION.NE : JudgDirection = True
                     Case Else
                 End Select
-            Case keyCode_Dir(3), Keys.Right       'E
+            Case keyCode_Dir(DIRECTION.E), Keys.Right       'E
                 Select Case eLastDir
                     Case DIRECTION.C : If bKD_DiaFix = False Then dir = DIRECTION.E : JudgDirection = True
                         eLastDir = DIRECTION.E
@@ -671,7 +669,7 @@ Public Class frmMain
                     Case DIRECTION.S : dir = DIRECTION.SE : JudgDirection = True
                     Case Else
                 End Select
-            Case keyCode_Dir(5), Keys.Down        'S
+            Case keyCode_Dir(DIRECTION.S), Keys.Down        'S
                 Select Case eLastDir
                     Case DIRECTION.C : If bKD_DiaFix = False Then dir = DIRECTION.S : JudgDirection = True
                         eLastDir = DIRECTION.S
@@ -679,7 +677,7 @@ Public Class frmMain
                     Case DIRECTION.E : dir = DIRECTION.SE : JudgDirection = True
                     Case Else
                 End Select
-            Case keyCode_Dir(7), Keys.Left        'W
+            Case keyCode_Dir(DIRECTION.W), Keys.Left        'W
                 Select Case eLastDir
                     Case DIRECTION.C : If bKD_DiaFix = False Then dir = DIRECTION.W : JudgDirection = True
                         eLastDir = DIRECTION.W
@@ -689,13 +687,13 @@ Public Class frmMain
                 End Select
             ' Dedicated diagonal keys ignore eLastDir and the diagonal-fix key, and always
             ' succeed.
-            Case keyCode_Dir(2)  'NE
+            Case keyCode_Dir(DIRECTION.NE)  'NE
                 dir = DIRECTION.NE : JudgDirection = True
-            Case keyCode_Dir(4)  'SE
+            Case keyCode_Dir(DIRECTION.SE)  'SE
                 dir = DIRECTION.SE : JudgDirection = True
-            Case keyCode_Dir(6)  'SW
+            Case keyCode_Dir(DIRECTION.SW)  'SW
                 dir = DIRECTION.SW : JudgDirection = True
-            Case keyCode_Dir(8)  'NW
+            Case keyCode_Dir(DIRECTION.NW)  'NW
                 dir = DIRECTION.NW : JudgDirection = True
             Case Else
         End Select
@@ -726,15 +724,15 @@ Public Class frmMain
     Public Function SetKeyCode(ByVal part As KEY_PART, ByVal code As Keys) As Boolean
         SetKeyCode = True
         Select Case part
-            Case KEY_PART.DIR_C : keyCode_Dir(0) = code
-            Case KEY_PART.DIR_SE : keyCode_Dir(4) = code
-            Case KEY_PART.DIR_S : keyCode_Dir(5) = code
-            Case KEY_PART.DIR_SW : keyCode_Dir(6) = code
-            Case KEY_PART.DIR_E : keyCode_Dir(3) = code
-            Case KEY_PART.DIR_W : keyCode_Dir(7) = code
-            Case KEY_PART.DIR_NW : keyCode_Dir(8) = code
-            Case KEY_PART.DIR_N : keyCode_Dir(1) = code
-            Case KEY_PART.DIR_NE : keyCode_Dir(2) = code
+            Case KEY_PART.DIR_C : keyCode_Dir(DIRECTION.C) = code
+            Case KEY_PART.DIR_SE : keyCode_Dir(DIRECTION.SE) = code
+            Case KEY_PART.DIR_S : keyCode_Dir(DIRECTION.S) = code
+            Case KEY_PART.DIR_SW : keyCode_Dir(DIRECTION.SW) = code
+            Case KEY_PART.DIR_E : keyCode_Dir(DIRECTION.E) = code
+            Case KEY_PART.DIR_W : keyCode_Dir(DIRECTION.W) = code
+            Case KEY_PART.DIR_NW : keyCode_Dir(DIRECTION.NW) = code
+            Case KEY_PART.DIR_N : keyCode_Dir(DIRECTION.N) = code
+            Case KEY_PART.DIR_NE : keyCode_Dir(DIRECTION.NE) = code
             Case KEY_PART.ENTER : keyCode_Ok = code
             Case KEY_PART.MENU : keyCode_Menu = code
             Case KEY_PART.DIA : keyCode_DiaFix = code
@@ -763,14 +761,14 @@ Public Class frmMain
     Public Function GetKeyCode(ByVal part As KEY_PART) As Keys
         GetKeyCode = Keys.None
         Select Case part
-            Case KEY_PART.DIR_N : GetKeyCode = keyCode_Dir(1)
-            Case KEY_PART.DIR_NE : GetKeyCode = keyCode_Dir(2)
-            Case KEY_PART.DIR_E : GetKeyCode = keyCode_Dir(3)
-            Case KEY_PART.DIR_SE : GetKeyCode = keyCode_Dir(4)
-            Case KEY_PART.DIR_S : GetKeyCode = keyCode_Dir(5)
-            Case KEY_PART.DIR_SW : GetKeyCode = keyCode_Dir(6)
-            Case KEY_PART.DIR_W : GetKeyCode = keyCode_Dir(7)
-            Case KEY_PART.DIR_NW : GetKeyCode = keyCode_Dir(8)
+            Case KEY_PART.DIR_N : GetKeyCode = keyCode_Dir(DIRECTION.N)
+            Case KEY_PART.DIR_NE : GetKeyCode = keyCode_Dir(DIRECTION.NE)
+            Case KEY_PART.DIR_E : GetKeyCode = keyCode_Dir(DIRECTION.E)
+            Case KEY_PART.DIR_SE : GetKeyCode = keyCode_Dir(DIRECTION.SE)
+            Case KEY_PART.DIR_S : GetKeyCode = keyCode_Dir(DIRECTION.S)
+            Case KEY_PART.DIR_SW : GetKeyCode = keyCode_Dir(DIRECTION.SW)
+            Case KEY_PART.DIR_W : GetKeyCode = keyCode_Dir(DIRECTION.W)
+            Case KEY_PART.DIR_NW : GetKeyCode = keyCode_Dir(DIRECTION.NW)
             Case KEY_PART.ENTER : GetKeyCode = keyCode_Ok
             Case KEY_PART.MENU : GetKeyCode = keyCode_Menu
             Case KEY_PART.DIA : GetKeyCode = keyCode_DiaFix

@@ -33,7 +33,7 @@ Public Class frmOption
         ' 5段階で100/80/60/40/20%と出力
         If nudBGMVol.Value > 0 Then
             ' Steps 1 to 5 give 20 to 100 percent, e.g. 3 gives 60; zero stops the music instead.
-            frmMain.mpMain.settings.volume = CInt(My.Settings.BGMVolume * 20)
+            frmMain.mpMain.settings.volume = CInt(My.Settings.BGMVolume * frmMain.BGM_VOLUME_UNIT)
             ' 再生中でないときは再生
             frmMain.mpMain.controls.play()
         Else

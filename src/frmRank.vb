@@ -15,9 +15,9 @@ Public Class frmRank
     ''' <summary>
     ''' These arrays hold indices 0 to 10; only 1 to 10 are used, matching the rank numbers.
     ''' </summary>
-    Private lNo(10) As Label                                ' No.XX表示用ラベル
-    Private pbPlayer(10) As PictureBox                      ' プレイヤー表示用PictureBox
-    Private lText(10) As Label                              ' 本文用ラベル
+    Private lNo(clsConst.RANK_MAX) As Label                 ' No.XX表示用ラベル
+    Private pbPlayer(clsConst.RANK_MAX) As PictureBox       ' プレイヤー表示用PictureBox
+    Private lText(clsConst.RANK_MAX) As Label               ' 本文用ラベル
 
     '*******************************************************************************
     '* 機能   : コンストラクタ
@@ -40,7 +40,7 @@ Public Class frmRank
     Private Sub FormInit()
 
         Try
-            For i As Integer = 1 To 10
+            For i As Integer = 1 To clsConst.RANK_MAX
                 ' ----------------------------------------
                 ' NO.表示用
                 ' ----------------------------------------
@@ -109,7 +109,7 @@ Public Class frmRank
     Private Sub FormFini()
 
         Try
-            For i As Integer = 1 To 10
+            For i As Integer = 1 To clsConst.RANK_MAX
                 ' ----------------------------------------
                 ' NO.表示用
                 ' ----------------------------------------
@@ -148,7 +148,7 @@ Public Class frmRank
             ' Ranks above ten are never shown; with zero ranks every row is hidden.
             iRanks = cRD.Ranks                                      ' ランキング数
 
-            For i As Integer = 1 To 10
+            For i As Integer = 1 To clsConst.RANK_MAX
                 If i <= iRanks Then
                     cResult = cRD.GetResultData(i)                  ' データ取得
 
@@ -165,7 +165,7 @@ Public Class frmRank
                     pbPlayer(i).Visible = True
 
                     ' テキスト
-                    lText(i).Text = Format(cResult.CommitDate, "yyyy/MM/dd HH:mm:ss") & " " & cResult.PlayerName & ":" & cResult.Comment & " " & RES_(6) & cResult.Score
+                    lText(i).Text = Format(cResult.CommitDate, "yyyy/MM/dd HH:mm:ss") & " " & cResult.PlayerName & ":" & cResult.Comment & " " & RES_(clsConst.RES_NO.SCORE) & cResult.Score
                     lText(i).Visible = True
 
                 Else

@@ -40,17 +40,17 @@ Public Class frmResult
     ''' Runs on Shown, not in New, so that GameResult and Hint are already set by the caller.
     ''' </summary>
     Private Sub frmResult_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        lAuthState.Text = MSG_(117)
+        lAuthState.Text = MSG_(clsConst.MSG_NO.TW_AUTH_STATE)
         If cTwitter.AccessToken.Length > 0 Then
-            lAuthed.Text = MSG_(122)
+            lAuthed.Text = MSG_(clsConst.MSG_NO.TW_AUTHED)
         Else
-            lAuthed.Text = MSG_(123)
+            lAuthed.Text = MSG_(clsConst.MSG_NO.TW_NOT_AUTH)
         End If
-        btnAuth.Text = MSG_(118)
-        lAddComment.Text = MSG_(119)
+        btnAuth.Text = MSG_(clsConst.MSG_NO.TW_AUTH_BUTTON)
+        lAddComment.Text = MSG_(clsConst.MSG_NO.TW_ADD_COMMENT)
         ' MaxLength must be set before DisplayResult, because the length display and the paste
         ' check both read it.
-        tbAddComment.MaxLength = 140
+        tbAddComment.MaxLength = clsTwitterLib.TWITTER_MSG_MAX
         DisplayResult()
     End Sub
     Private Sub DisplayResult()
@@ -64,11 +64,11 @@ Public Class frmResult
                 imgDrawn.Dispose()
             End With
             lDate.Text = Format(cResult.CommitDate, "yyyy/MM/dd HH:mm:ss")
-            lName.Text = STS_(0) & ":" & cResult.PlayerName
-            lLevel.Text = STS_(1) & ":" & CStr(cResult.Level)
-            lHp.Text = STS_(3) & ":" & CStr(cResult.HpMax)
-            lStr.Text = STS_(5) & ":" & CStr(cResult.StrMax)
-            lScore.Text = RES_(6) & CStr(cResult.Score)
+            lName.Text = STS_(clsConst.STS_NO.NAME) & ":" & cResult.PlayerName
+            lLevel.Text = STS_(clsConst.STS_NO.LEVEL) & ":" & CStr(cResult.Level)
+            lHp.Text = STS_(clsConst.STS_NO.HP) & ":" & CStr(cResult.HpMax)
+            lStr.Text = STS_(clsConst.STS_NO.STRENGTH) & ":" & CStr(cResult.StrMax)
+            lScore.Text = RES_(clsConst.RES_NO.SCORE) & CStr(cResult.Score)
             lComment.Text = cResult.Comment
             If bHint Then
                 lHint.Text = HINT_(cCommon.ShakeDice(UBound(HINT_)))
@@ -99,7 +99,7 @@ Public Class frmResult
     End Sub
     Private Sub btnPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPaste.Click
         Dim sAdd As String
-        sAdd = cResult.Comment & "(Sc" & cResult.Score & " Lv" & cResult.Level & ") #HidingHole "
+        sAdd = cResult.Comment & "(Sc" & cResult.Score & " Lv" & cResult.Level & ") " & clsConst.HASHTAGS
         ' The result is pasted whole or not at all. With 120 characters typed and a 25-character
         ' result, 145 > 140, so nothing is added.
         If tbAddComment.Text.Length + sAdd.Length <= tbAddComment.MaxLength Then
@@ -139,7 +139,7 @@ Public Class frmResult
                 tbAt.Text = ""
                 tbAts.Text = ""
                 cTwitter.Init("", "")
-                lAuthed.Text = MSG_(123)
+                lAuthed.Text = MSG_(clsConst.MSG_NO.TW_NOT_AUTH)
                 Dim sName, sPass As String
                 sName = frmTwId.tbTwId.Text
                 sPass = frmTwId.tbTwPass.Text
@@ -148,15 +148,15 @@ Public Class frmResult
                 End If
                 '認証する
                 If cTwitter.TwitterAuth(sName, sPass, msg) Then
-                    lAuthed.Text = MSG_(122)
+                    lAuthed.Text = MSG_(clsConst.MSG_NO.TW_AUTHED)
                     'AccessKeyは保存するのか？
                     If Not frmTwId.cbNotSaveAt.Checked Then
                         tbAt.Text = cTwitter.AccessToken
                         tbAts.Text = cTwitter.AccessTokenSecret
                     End If
-                    MsgBox(MSG_(124))
+                    MsgBox(MSG_(clsConst.MSG_NO.TW_AUTH_COMP))
                 Else
-                    MsgBox(MSG_(125))
+                    MsgBox(MSG_(clsConst.MSG_NO.TW_AUTH_FAIL))
                 End If
             End If
 
@@ -167,7 +167,7 @@ Public Class frmResult
     Private Sub btnSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSend.Click
         Try
             If cTwitter.AccessToken.Length <= 0 Then
-                MsgBox(MSG_(120))
+                MsgBox(MSG_(clsConst.MSG_NO.TW_LET_AUTH))
                 Exit Sub
             End If
             Dim sErrMsg As String = ""
@@ -178,14 +178,14 @@ Public Class frmResult
                 cResult.IsSended = True
                 bChange = True
                 SetControlEnable()
-                MsgBox(MSG_(126))
+                MsgBox(MSG_(clsConst.MSG_NO.TW_SEND_COMP))
             Else
-                MsgBox(MSG_(127))
+                MsgBox(MSG_(clsConst.MSG_NO.TW_SEND_FAIL))
                 '切れている場合は消してもらう
                 tbAt.Text = ""
                 tbAts.Text = ""
                 cTwitter.Init("", "")
-                lAuthed.Text = MSG_(123)
+                lAuthed.Text = MSG_(clsConst.MSG_NO.TW_NOT_AUTH)
             End If
         Catch ex As Exception
         End Try

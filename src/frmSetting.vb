@@ -13,7 +13,7 @@ Public Class frmSetting
         ' strLastLangage is taken in Shown, after the binding has loaded LanguageName, so only a
         ' change made in this window prompts here.
         If cbLanguage.Text <> strLastLangage Then
-            Select Case MessageBox.Show(MSG_(131), "HidingHole", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation)
+            Select Case MessageBox.Show(MSG_(clsConst.MSG_NO.LANGAGE_CHANGE), clsConst.APP_TITLE, MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation)
                 Case Windows.Forms.DialogResult.OK
                     DeleteSavefile()
                     ' The choice is stored here, whether it was picked with the mouse or the keyboard.
@@ -98,7 +98,7 @@ Public Class frmSetting
 
     '言語
     Private Sub cbLanguage_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbLanguage.SelectionChangeCommitted
-        MsgBox("Please restart to set the language effectively")
+        MsgBox(clsConst.RESTART_MESSAGE)
     End Sub
 
     'コンストラクタ
