@@ -318,13 +318,12 @@ Public Class clsFloor
         Dim bAreaMake(,) As Byte
         Dim dif_area As Integer
         Dim y, x As Integer
-        Dim x0, y0, x1, y1 As Integer
+        Dim y0, x0, y1, x1 As Integer
         Dim j, i As Integer
         Dim i_index As Byte
         Dim area As clsArea
         Dim i_max, i_cnt As Integer
-        Dim _x, _y As Integer
-        Dim _i As Byte
+        Dim pos_x, pos_y As Integer
 
         '外側地図作成 
         cMaze = New clsMakeMaze(80, 80)
@@ -420,16 +419,16 @@ Public Class clsFloor
                 ' GetSafePosition calls out of that area.
                 If cCommon.DiceEqual(60, 2, 2) Then
                     If MakeMonhou(area) Then
-                        area.GetAreaScope(x0, y0, x1, y1)
+                        area.GetAreaScope(y0, x0, y1, x1)
 
                         'Place
-                        i_max = (x1 - x0) * (y1 - y0) \ 10
+                        i_max = (y1 - y0) * (x1 - x0) \ 10
                         ' Trap count is a tenth of the scope's area: a 12 by 8 scope gives 96 \ 10
                         ' = 9 traps. Items use the same count capped at 12, so a 20 by 10 scope
                         ' gets 20 traps and 12 items.
                         For i_cnt = 1 To i_max
-                            If GetPlantPosition(_y, _x, x0, y0, x1, y1) Then
-                                CreatePlant(clsConst.PLANT_TYPE.TRAP, 0, _y, _x)
+                            If GetPlantPosition(pos_y, pos_x, y0, x0, y1, x1) Then
+                                CreatePlant(clsConst.PLANT_TYPE.TRAP, 0, pos_y, pos_x)
                             Else
                                 Exit For
                             End If
@@ -437,12 +436,12 @@ Public Class clsFloor
 
                         If i_max > 12 Then i_max = 12
                         For i_cnt = 1 To i_max
-                            If GetItemPosition(_y, _x, x0, y0, x1, y1) Then
-                                _i = CreateItem(0)
-                                If _i <= 0 Then
+                            If GetItemPosition(pos_y, pos_x, y0, x0, y1, x1) Then
+                                i_index = CreateItem(0)
+                                If i_index <= 0 Then
                                     Exit For
                                 Else
-                                    flrItem(_y, _x) = _i
+                                    flrItem(pos_y, pos_x) = i_index
                                 End If
                             Else
                                 Exit For
@@ -471,8 +470,8 @@ Public Class clsFloor
         Dim i, j As Integer
         '該当サーチ
         alist = New ArrayList
-        Dim _return As Integer
-        _return = 0
+        Dim trend_no As Integer
+        trend_no = 0
 
         Try
             For i = 0 To UBound(sFloorTrend)
@@ -487,10 +486,10 @@ Public Class clsFloor
                 ' Each matching entry was added iPower times, so this is a weighted pick: two
                 ' matches with iPower 3 and 7 are chosen 30% and 70% of the time. With no match
                 ' the result is entry 0.
-                _return = CInt(alist(cRandom.Next(alist.Count)))
+                trend_no = CInt(alist(cRandom.Next(alist.Count)))
             End If
 
-            Return _return
+            Return trend_no
         Catch e As Exception
 
             Throw e
@@ -593,7 +592,7 @@ Public Class clsFloor
 
     '歩行可能か
     Public Function CanBeing(ByVal y As Integer, ByVal x As Integer) As Boolean
-        Dim b As clsPlant
+        Dim cPlant As clsPlant
         Try
             If y < 0 Or y >= 80 Then
                 Return False
@@ -606,8 +605,8 @@ Public Class clsFloor
             '!! flrPlantがあるか？
 
             If flrPlant(y, x) > 0 Then
-                b = GetPlant(flrPlant(y, x))
-                If b.Type = clsConst.PLANT_TYPE.NOT_ENTRY Then
+                cPlant = GetPlant(flrPlant(y, x))
+                If cPlant.Type = clsConst.PLANT_TYPE.NOT_ENTRY Then
                     Return False
                 End If
             End If
@@ -621,7 +620,7 @@ Public Class clsFloor
 
     '飛び道具が通過できるか？
     Public Function CanThrow(ByVal y As Integer, ByVal x As Integer) As Boolean
-        Dim b As clsPlant
+        Dim cPlant As clsPlant
         Try
             If y < 0 Or y >= 80 Then
                 Return False
@@ -632,8 +631,8 @@ Public Class clsFloor
             End If
 
             If flrPlant(y, x) > 0 Then
-                b = GetPlant(flrPlant(y, x))
-                If b.Type = clsConst.PLANT_TYPE.NOT_ENTRY Then
+                cPlant = GetPlant(flrPlant(y, x))
+                If cPlant.Type = clsConst.PLANT_TYPE.NOT_ENTRY Then
                     Return False
                 End If
             End If
@@ -791,15 +790,15 @@ Public Class clsFloor
 
     '置ける場所探し
     Public Function DropSearch(ByRef y As Integer, ByRef x As Integer) As Boolean
-        Dim dy, dx As Integer
+        Dim ny, nx As Integer
         Dim l_cnt As Integer
-        Dim flg As Boolean
+        Dim found_flg As Boolean
         Dim i As Integer
         Dim l_y, l_x As Integer
 
         Try
 
-            flg = False
+            found_flg = False
 
             ' (0, 0) means "anywhere": up to TRY_MAX random Room cells in 1 to 78 are drawn. If
             ' none is found, the search below runs around (0, 0) itself.
@@ -807,11 +806,11 @@ Public Class clsFloor
                 l_cnt = TRY_MAX
                 Do While l_cnt > 0
                     l_cnt -= 1
-                    dy = cRandom.Next(78) + 1
-                    dx = cRandom.Next(78) + 1
-                    If flrMap(dy, dx) = clsMakeMaze.MAP_TIP.Room Then
-                        y = dy
-                        x = dx
+                    ny = cRandom.Next(78) + 1
+                    nx = cRandom.Next(78) + 1
+                    If flrMap(ny, nx) = clsMakeMaze.MAP_TIP.Room Then
+                        y = ny
+                        x = nx
                         Exit Do
                     End If
                 Loop
@@ -826,12 +825,12 @@ Public Class clsFloor
                 If CanPutItem(l_y, l_x) Then
                     y = l_y
                     x = l_x
-                    flg = True
+                    found_flg = True
                     Exit For
                 End If
             Next
 
-            Return flg
+            Return found_flg
         Catch e As Exception
 
             Throw e
@@ -1175,7 +1174,7 @@ Public Class clsFloor
         Dim yy, xx As Integer
         Check8Way = False
 
-        Dim p As clsPlant
+        Dim cPlant As clsPlant
 
         Try
             If y < 0 Or y >= 80 Then
@@ -1203,8 +1202,8 @@ Public Class clsFloor
                     End If
 
                     If flrPlant(yy, xx) > 0 Then
-                        p = GetPlant(flrPlant(yy, xx))
-                        If p.Visible Then
+                        cPlant = GetPlant(flrPlant(yy, xx))
+                        If cPlant.Visible Then
                             Check8Way = True
                             Exit For
                         End If
@@ -1594,7 +1593,7 @@ Public Class clsFloor
     'この関数終了時点でdirに進行方向がセットされている
     'オブジェクトタイプに応じて制限をかける
     Public Function SeekDirection(ByVal chara As clsChara, ByVal iGy As Integer, ByVal iGx As Integer, _
-                                    ByRef iDir As DIRECTION, ByVal obj As OBJECT_TYPE) As Boolean
+                                    ByRef iDir As DIRECTION, ByVal target_type As OBJECT_TYPE) As Boolean
         Dim idx As Integer
         Dim iY, iX As Integer
         Dim type As OBJECT_TYPE
@@ -1686,7 +1685,7 @@ Public Class clsFloor
                 'プレイヤーが隣接しており、対象が自分ならばOKでないかな
                 If Math.Abs(iY - iGy) <= 1 And _
                                     Math.Abs(iX - iGx) <= 1 And _
-                                            obj = OBJECT_TYPE.CHARA Then
+                                            target_type = OBJECT_TYPE.CHARA Then
                     ' A character in the way is accepted when it stands next to the goal and the
                     ' caller is seeking a character. The mover then keeps facing it instead of
                     ' turning away. When the mover already stands on the goal, iDir is C, its own
@@ -1742,7 +1741,7 @@ Public Class clsFloor
         Dim cArea As clsArea
         Dim iY, iX, iGy, iGx As Integer
         Dim minY, minX, maxY, maxX As Integer
-        Dim obj As LOC_INFO
+        Dim goal As LOC_INFO
         Try
 
             cChara.GetLocation(iY, iX)
@@ -1762,8 +1761,8 @@ Public Class clsFloor
                     Exit Sub
                 End If
             End If
-            obj = cArea.GetGoal(iY, iX)
-            cChara.SetGoal(obj.iY, obj.iX)
+            goal = cArea.GetGoal(iY, iX)
+            cChara.SetGoal(goal.iY, goal.iX)
         Catch e As Exception
 
             Throw e
@@ -1817,22 +1816,22 @@ Public Class clsFloor
 
     'キャラの位置を交換
     Public Function ChengeChara(ByRef cA As clsChara, ByRef cB As clsChara) As Boolean
-        Dim x_a, x_b As Integer
+        Dim index_a, index_b As Integer
         Dim ay_a, ax_a As Integer
         Dim ay_b, ax_b As Integer
         Try
-            x_a = cA.Index
+            index_a = cA.Index
             cA.GetLocation(ay_a, ax_a)
 
-            x_b = cB.Index
+            index_b = cB.Index
             cB.GetLocation(ay_b, ax_b)
 
             ' Both grid cells are written before SetLook runs, so each view is computed from the
             ' swapped positions.
-            flrChara(ay_b, ax_b) = x_a
+            flrChara(ay_b, ax_b) = index_a
             cA.SetLocation(ay_b, ax_b)
 
-            flrChara(ay_a, ax_a) = x_b
+            flrChara(ay_a, ax_a) = index_b
             cB.SetLocation(ay_a, ax_a)
 
             If SetLook(cA) Then
@@ -1860,7 +1859,7 @@ Public Class clsFloor
         Dim area_id As Byte
         Dim cArea As clsArea
         Dim i, j As Integer
-        Dim minY, minX, maxY, maxX As Integer
+        Dim minX, minY, maxX, maxY As Integer
         Try
             cChara.GetLocation(iY, iX)
 
@@ -1874,10 +1873,10 @@ Public Class clsFloor
 
                     ' Only cells in the scope that carry this area id are marked seen, so parts of
                     ' the scope outside the room are left out.
-                    cArea.GetAreaScope(minX, minY, maxX, maxY)
+                    cArea.GetAreaScope(minY, minX, maxY, maxX)
 
-                    For i = minX To maxX
-                        For j = minY To maxY
+                    For i = minY To maxY
+                        For j = minX To maxX
                             If flrArea(i, j) = area_id Then
                                 cChara.SetLook(i, j)
                             End If
@@ -1911,7 +1910,7 @@ Public Class clsFloor
         Dim i, j As Integer
         Dim area_id As Byte
         Dim cArea As clsArea
-        Dim minY, minX, maxY, maxX As Integer
+        Dim minX, minY, maxX, maxY As Integer
 
         cnt = 0
         Try
@@ -1923,10 +1922,10 @@ Public Class clsFloor
                     area_id = flrArea(iY, iX)
                     cArea = htArea(area_id)
 
-                    cArea.GetAreaScope(minX, minY, maxX, maxY)
+                    cArea.GetAreaScope(minY, minX, maxY, maxX)
 
-                    For i = minX To maxX
-                        For j = minY To maxY
+                    For i = minY To maxY
+                        For j = minX To maxX
                             ' Only cells not yet in flrFind are counted and redrawn, so the return
                             ' value is the number newly found.
                             If cChara.GetLook(i, j) > 0 And _
@@ -2039,8 +2038,8 @@ Public Class clsFloor
                             Continue Do
                         End If
                         If flrArea(iY1, iX1) > 0 Then
-                            Dim _area As clsArea = htArea(flrArea(iY1, iX1))
-                            If _area.Monhou Then
+                            Dim cArea As clsArea = htArea(flrArea(iY1, iX1))
+                            If cArea.Monhou Then
                                 Continue Do
                             End If
                         End If
@@ -2156,7 +2155,7 @@ Public Class clsFloor
     'インデックスを持つアイテムを置けない場所
     Public Function GetNearlyPosition(ByRef y As Integer, ByRef x As Integer) As Boolean
         Dim c_index As Byte
-        Dim dx, dy As Integer
+        Dim nx, ny As Integer
 
         Dim i As Integer
 
@@ -2165,16 +2164,16 @@ Public Class clsFloor
             ' taken, and items there are not checked. Neighbours are read without bounds checks,
             ' so the centre must be at least 2 cells from the map edge.
             For i = 1 To UBound(Me.sDropSearch)
-                dy = y + Me.sDropSearch(i).iY
-                dx = x + Me.sDropSearch(i).iX
-                If Me.flrMap(dy, dx) <> clsMakeMaze.MAP_TIP.Room And _
-                    Me.flrMap(dy, dx) <> clsMakeMaze.MAP_TIP.Way Then
+                ny = y + Me.sDropSearch(i).iY
+                nx = x + Me.sDropSearch(i).iX
+                If Me.flrMap(ny, nx) <> clsMakeMaze.MAP_TIP.Room And _
+                    Me.flrMap(ny, nx) <> clsMakeMaze.MAP_TIP.Way Then
                     Continue For
                 End If
 
-                If GetCharaIndex(dy, dx, c_index) = True Then Continue For
-                y = dy
-                x = dx
+                If GetCharaIndex(ny, nx, c_index) = True Then Continue For
+                y = ny
+                x = nx
                 Return True
             Next
 
@@ -2189,12 +2188,12 @@ Public Class clsFloor
     Public Function GetAnotherPosition(ByRef y As Integer, ByRef x As Integer) As Boolean
         Dim c_index As Byte
         Dim ax, ay As Integer
-        Dim area As Byte
+        Dim area_id As Byte
         Dim l_cnt As Integer
-        Dim flg As Boolean
-        flg = False
+        Dim found_flg As Boolean
+        found_flg = False
         Try
-            area = flrArea(y, x)
+            area_id = flrArea(y, x)
             l_cnt = 1
             Do ', 1000個の物品を配る処理はまずい。
                 ' A Room cell without a character in a different area is required, unless the
@@ -2211,9 +2210,9 @@ Public Class clsFloor
                     ''別の場所へ行くなら場所を変える
                     '''変えられる場所に変換
                     If htArea.Count <= 1 OrElse _
-                       flrArea(ay, ax) <> area Then
+                       flrArea(ay, ax) <> area_id Then
                         ''変えることができる部屋がないなら変えなくていい
-                        flg = True
+                        found_flg = True
                         Exit Do
                     End If
                 End If
@@ -2223,12 +2222,12 @@ NEXT_LOOP:
                 l_cnt += 1
             Loop While l_cnt <= TRY_MAX
 
-            If flg Then
+            If found_flg Then
                 y = ay
                 x = ax
             End If
 
-            Return flg
+            Return found_flg
         Catch e As Exception
 
             Throw e
@@ -2241,7 +2240,7 @@ NEXT_LOOP:
         Dim area_id As Byte
         Dim cArea As clsArea
         Dim i, j As Integer
-        Dim minY, minX, maxY, maxX As Integer
+        Dim minX, minY, maxX, maxY As Integer
         Dim cChara As clsChara
 
         Try
@@ -2257,10 +2256,10 @@ NEXT_LOOP:
             ' When this character stands on its area's goal, every character inside the area
             ' scope, itself included, gets this position as its goal.
             If cArea.CheckGoal(y, x) Then
-                cArea.GetAreaScope(minX, minY, maxX, maxY)
+                cArea.GetAreaScope(minY, minX, maxY, maxX)
 
-                For i = minX To maxX
-                    For j = minY To maxY
+                For i = minY To maxY
+                    For j = minX To maxX
                         If flrChara(i, j) > 0 Then
                             cChara = cGD.htChara(flrChara(i, j))
                             cChara.SetGoal(y, x)
@@ -2405,16 +2404,16 @@ NEXT_LOOP:
 
     '脱出派かどうか
     Public Function SeekExitDir(ByVal y As Integer, ByVal x As Integer, ByRef dir As DIRECTION) As Boolean
-        Dim p As clsPlant
+        Dim cPlant As clsPlant
         Dim e_x, e_y As Integer
         SeekExitDir = False
 
         Try
             e_y = 0
             e_x = 0
-            For Each p In htPlant.Values
-                If p.Type = clsConst.PLANT_TYPE.STAIR Then
-                    p.GetLocation(e_y, e_x)
+            For Each cPlant In htPlant.Values
+                If cPlant.Type = clsConst.PLANT_TYPE.STAIR Then
+                    cPlant.GetLocation(e_y, e_x)
                     Exit For
                 End If
             Next
@@ -2483,21 +2482,21 @@ NEXT_LOOP:
                                 ByVal ent As Integer) As Boolean
         Dim item_index As Byte
         Dim plant_index As Byte
-        Dim flg, wall_flg As Boolean
-        Dim item_ent As Integer
+        Dim lit_flg, redraw_flg As Boolean
+        Dim fire_ent As Integer
         Dim i As Integer
         Dim cItem As clsItem
         Dim cPlant As clsPlant
         Try
-            flg = False
-            wall_flg = False
+            lit_flg = False
+            redraw_flg = False
             If y < 0 Or y >= 80 Then
                 Return False
             ElseIf x < 0 Or x >= 80 Then
                 Return False
             End If
 
-            item_ent = ent
+            fire_ent = ent
 
 
             ''！！ここにエントロピーによるアイテム
@@ -2508,7 +2507,7 @@ NEXT_LOOP:
                     ' Item fuel is Entropy times Number: 3 items with Entropy 5 add 15. A burning
                     ' item or plant is removed from the floor.
                     For i = 1 To cItem.Number
-                        item_ent += cItem.Entropy
+                        fire_ent += cItem.Entropy
                     Next
 
                     RegisterMsg(cCommon.FormatString(ETC_(0), cItem.DisplayName))
@@ -2519,10 +2518,10 @@ NEXT_LOOP:
             If GetPlantIndex(y, x, plant_index) Then
                 cPlant = GetPlant(plant_index)
                 If cPlant.Entropy > 0 Then
-                    item_ent += cPlant.Entropy
+                    fire_ent += cPlant.Entropy
                     RegisterMsg(cCommon.FormatString(ETC_(0), cPlant.Name))
                     Call RemovePlant(plant_index)
-                    wall_flg = True
+                    redraw_flg = True
                 End If
             End If
 
@@ -2531,16 +2530,16 @@ NEXT_LOOP:
                 ' Moss adds a fixed 8 and tar adds 0 to 119. Either way the special ground is used
                 ' up.
                 Case GEOL_TYPE.MOSS
-                    item_ent += 8
+                    fire_ent += 8
                     SetGeol(y, x, GEOL_TYPE.NONE)
-                    wall_flg = True
+                    redraw_flg = True
                 Case GEOL_TYPE.TAR
-                    item_ent += cRandom.Next(120)
+                    fire_ent += cRandom.Next(120)
                     SetGeol(y, x, GEOL_TYPE.NONE)
-                    wall_flg = True
+                    redraw_flg = True
             End Select
 
-            If wall_flg Then
+            If redraw_flg Then
                 UpdateFloorBase(y, x)
                 UpdateMapBase(y, x)
             End If
@@ -2548,14 +2547,14 @@ NEXT_LOOP:
             ' With no fuel the cell is left alone and False is returned, so OnFire(y, x, 0) only
             ' lights cells holding something that burns. Fuel adds to any fire already on the
             ' cell.
-            If item_ent > 0 Then
-                flrFire(y, x) += item_ent
+            If fire_ent > 0 Then
+                flrFire(y, x) += fire_ent
 
                 PlaySE(SE_TYPE.IGNITE)
-                flg = True
+                lit_flg = True
 
             End If
-            Return flg
+            Return lit_flg
         Catch e As Exception
 
             Throw e
