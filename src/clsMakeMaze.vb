@@ -128,7 +128,7 @@ Public Class clsMakeMaze
     ''' </summary>
     Public Sub GetArea(ByRef b(,) As Byte, ByRef ht As Hashtable)
         Dim iL, iT, iR, iB As Integer
-        Dim bR As Byte
+        Dim bRoomNo As Byte
         Dim area As clsArea
         Dim bFirst As Boolean
 
@@ -140,13 +140,13 @@ Public Class clsMakeMaze
         Next
 
         ht.Clear()
-        For Each bR In alRoom
+        For Each bRoomNo In alRoom
             bFirst = True
             area = New clsArea
             ' Bounds come from bArea, so room cells that CorrectWay turned to Wall still count.
             For y As Integer = 0 To iHeight - 1
                 For x As Integer = 0 To iWidth - 1
-                    If bArea(y, x) = bR Then
+                    If bArea(y, x) = bRoomNo Then
                         If bFirst Then
                             iL = x : iR = x
                             iT = y : iB = y
@@ -170,7 +170,7 @@ Public Class clsMakeMaze
             If iT - 1 >= 0 Then iT = iT - 1
             If iB + 1 < iHeight Then iB = iB + 1
             area.SetAreaScope(iT, iL, iB, iR)
-            ht.Add(bR, area)
+            ht.Add(bRoomNo, area)
             area = Nothing
         Next
     End Sub
@@ -179,7 +179,7 @@ Public Class clsMakeMaze
     ''' Returns the room count of the accepted layout, or -1 when TRY_MAX attempts give none.
     ''' </summary>
     Public Function MakeMap(ByVal bR As Byte, ByVal bT As Byte) As Integer
-        Dim i As Integer
+        Dim iRoomCount As Integer
 
         MakeMap = -1
 
@@ -195,9 +195,9 @@ Public Class clsMakeMaze
         ' Retries with fresh random layouts until one yields at least one room with all rooms
         ' reachable, up to TRY_MAX attempts.
         For iTry As Integer = 1 To TRY_MAX
-            i = MakeMap1()
-            If i > 0 Then
-                MakeMap = i
+            iRoomCount = TryMakeMap()
+            If iRoomCount > 0 Then
+                MakeMap = iRoomCount
 
                 Exit Function
             End If
@@ -220,19 +220,19 @@ Public Class clsMakeMaze
     ' ④通路両端に直交する方向に(ランダムで)伸ばす
     ' ⑤伸ばした先が領域の場合は通路を確定する
     ' ⑥部屋に隣接している通路を部屋に取り除く
-    Private Function MakeMap1() As Integer
+    Private Function TryMakeMap() As Integer
         ' Returns the number of rooms. It returns -1 when setup fails or not every room is
         ' reachable. The steps depend on each other in order: areas, adjacency, corridor/room
         ' split, pruning, carving, reachability, then the tile map.
         Dim alWayWork As ArrayList
         Dim abJoin(), abNextRoom() As Object
-        Dim bNo, bNo_, bNo__, bNo___ As Byte
+        Dim bNo As Byte
         Dim bNext As Byte
-        Dim bSingleCount, bCount, bMaxCount As Integer
+        Dim iRowCount, iColCount, iMaxCount As Integer
         Dim bFirst, bBreak As Boolean
         Dim iDoor As Integer
 
-        MakeMap1 = -1
+        TryMakeMap = -1
 
         If Init() <> 0 Then Exit Function
 
@@ -276,18 +276,18 @@ Public Class clsMakeMaze
                 If alWay.Contains(bNo) = False Then alWay.Add(bNo)
             End If
             If bArea(iHeight - bThick - 1, x) > 0 Then
-                bNo_ = bArea(iHeight - bThick - 1, x)
-                If alWay.Contains(bNo_) = False Then alWay.Add(bNo_)
+                bNo = bArea(iHeight - bThick - 1, x)
+                If alWay.Contains(bNo) = False Then alWay.Add(bNo)
             End If
         Next
         For y As Integer = 0 To iHeight - 1
             If bArea(y, bThick) > 0 Then
-                bNo__ = bArea(y, bThick)
-                If alWay.Contains(bNo__) = False Then alWay.Add(bNo__)
+                bNo = bArea(y, bThick)
+                If alWay.Contains(bNo) = False Then alWay.Add(bNo)
             End If
             If bArea(y, iWidth - bThick - 1) > 0 Then
-                bNo___ = bArea(y, iWidth - bThick - 1)
-                If alWay.Contains(bNo___) = False Then alWay.Add(bNo___)
+                bNo = bArea(y, iWidth - bThick - 1)
+                If alWay.Contains(bNo) = False Then alWay.Add(bNo)
             End If
         Next
         ' An area stays a room candidate only if some row and some column hold at least
@@ -296,14 +296,14 @@ Public Class clsMakeMaze
         For i As Byte = 1 To bRamify
             If alWay.Contains(i) Then Continue For
             bBreak = False
-            bMaxCount = 0
+            iMaxCount = 0
             For y As Integer = 0 To iHeight - 1
-                bSingleCount = 0
+                iRowCount = 0
                 For x As Integer = 0 To iWidth - 1
-                    If bArea(y, x) = i Then bSingleCount += 1
+                    If bArea(y, x) = i Then iRowCount += 1
                 Next
-                If bSingleCount > bMaxCount Then bMaxCount = bSingleCount
-                If bSingleCount = 1 Then
+                If iRowCount > iMaxCount Then iMaxCount = iRowCount
+                If iRowCount = 1 Then
                     If bFirst Then
                         bBreak = True
                         Exit For
@@ -314,17 +314,17 @@ Public Class clsMakeMaze
                     bFirst = False
                 End If
             Next
-            If bMaxCount < FLOOR_WIDTH_MIN Or bBreak Then
+            If iMaxCount < FLOOR_WIDTH_MIN Or bBreak Then
                 If alWay.Contains(i) = False Then alWay.Add(i)
             Else
-                bMaxCount = 0
+                iMaxCount = 0
                 For x As Integer = 0 To iWidth - 1
-                    bCount = 0
+                    iColCount = 0
                     For y As Integer = 0 To iHeight - 1
-                        If bArea(y, x) = i Then bCount += 1
+                        If bArea(y, x) = i Then iColCount += 1
                     Next
-                    If bCount > bMaxCount Then bMaxCount = bCount
-                    If bCount = 1 Then
+                    If iColCount > iMaxCount Then iMaxCount = iColCount
+                    If iColCount = 1 Then
                         If bFirst Then
                             bBreak = True
                             Exit For
@@ -335,7 +335,7 @@ Public Class clsMakeMaze
                         bFirst = False
                     End If
                 Next
-                If bMaxCount < FLOOR_WIDTH_MIN Or bBreak Then
+                If iMaxCount < FLOOR_WIDTH_MIN Or bBreak Then
                     If alWay.Contains(i) = False Then alWay.Add(i)
                 End If
             End If
@@ -506,7 +506,7 @@ Public Class clsMakeMaze
 
         alWayWork = Nothing
 
-        MakeMap1 = alRoom.Count
+        TryMakeMap = alRoom.Count
     End Function
 
     Public Function MakeArea(ByRef a(,) As Byte, ByVal ramify As Byte) As Boolean
@@ -597,24 +597,24 @@ Public Class clsMakeMaze
         Next
     End Sub
     Private Sub FenceArea(ByRef a(,) As Byte, ByVal value As Byte)
-        Dim bL, bT, bR, bB As Integer
+        Dim iL, iT, iR, iB As Integer
 
         If bThick <= 0 Then Exit Sub
 
         ' Ring i covers row and column i-1 from each edge; bThick 2 on width 10 fences columns 0,
         ' 1, 8 and 9.
         For i As Byte = 1 To bThick
-            bL = i - 1
-            bR = iWidth - i
+            iL = i - 1
+            iR = iWidth - i
             For y As Integer = 0 To iHeight - 1
-                a(y, bL) = value
-                a(y, bR) = value
+                a(y, iL) = value
+                a(y, iR) = value
             Next
-            bT = i - 1
-            bB = iHeight - i
+            iT = i - 1
+            iB = iHeight - i
             For x As Integer = 0 To iWidth - 1
-                a(bT, x) = value
-                a(bB, x) = value
+                a(iT, x) = value
+                a(iB, x) = value
             Next
         Next
     End Sub
@@ -812,7 +812,7 @@ Public Class clsMakeMaze
                         ConnectRoom = True
                         Exit Do
                     End If
-                    Dim bWK As Boolean = False
+                    Dim bMoved As Boolean = False
 
                     Shuffle(alDir)
                     For Each bDir In alDir
@@ -827,13 +827,13 @@ Public Class clsMakeMaze
                                         bDir, bWayArea, bEndRoom) Then
                             bWork(lNewWK.iH, lNewWK.iW) = 1
                             lWK = lNewWK
-                            bWK = True
+                            bMoved = True
 
                             Exit For
                         End If
                     Next
 
-                    If bWK = False Then Exit Do
+                    If bMoved = False Then Exit Do
                 Loop
                 ' iTry is tested before it is incremented, so up to TRY_MAX + 2 walks are tried.
                 If ConnectRoom Or iTry > TRY_MAX Then Exit Do
