@@ -367,58 +367,58 @@ Public Class clsItem
     End Property
 
     Public Function WasteBatt(ByVal eco_flg As Boolean) As Boolean
-        Dim f As Boolean = False
+        Dim bRedraw As Boolean = False
         Try
             ' Only accessories drain; other types return False untouched.
             If Me.Type = ITEM_TYPE.ACCESSORY Then
-                Dim w As Integer
+                Dim iDrain As Integer
                 ' A Count of 0 falls back to a drain of 10.
                 If Me.Count > 0 Then
-                    w = CInt(Me.Count)
+                    iDrain = CInt(Me.Count)
                 Else
-                    w = 10
+                    iDrain = 10
                 End If
                 'エコモード時は半分、それ以外は全量消費
-                If eco_flg Then w = w \ 2
+                If eco_flg Then iDrain = iDrain \ 2
                 ' Strong is not floored at 0 here and may go negative; UpdateBattBar treats
                 ' any value of 0 or below as empty.
-                Me.Strong = Me.Strong - w
+                Me.Strong = Me.Strong - iDrain
                 ' Returns True only when the drain moved the bar to another segment, so
                 ' callers redraw only then.
-                If Me.UpdateBattBar Then f = True
+                If Me.UpdateBattBar Then bRedraw = True
             End If
         Catch ex As Exception
             Throw ex
         End Try
-        Return f
+        Return bRedraw
     End Function
     Public Function UpdateBattBar() As Boolean
-        Dim f As Boolean = False
+        Dim bChanged As Boolean = False
         Try
             Dim newuse As Byte
             ' StrongMax must be nonzero, since this divides before the empty check. Integer
             ' percent: Strong 45 of StrongMax 200 gives 22, which is segment 2.
-            Dim w As Integer = Me.Strong * 100 \ Me.StrongMax
+            Dim iPercent As Integer = Me.Strong * 100 \ Me.StrongMax
             ' Segments: 0 when empty, 1 up to 20 %, 2 up to 50 %, 3 up to 80 %, 4 above.
             If Me.Strong <= 0 Then
                 newuse = 0
-            ElseIf w <= 20 Then
+            ElseIf iPercent <= 20 Then
                 newuse = 1
-            ElseIf w <= 50 Then
+            ElseIf iPercent <= 50 Then
                 newuse = 2
-            ElseIf w <= 80 Then
+            ElseIf iPercent <= 80 Then
                 newuse = 3
             Else
                 newuse = 4
             End If
             If Me.UseCount <> newuse Then
                 Me.UseCount = newuse
-                f = True
+                bChanged = True
             End If
         Catch ex As Exception
             Throw ex
         End Try
-        Return f
+        Return bChanged
     End Function
     Public ReadOnly Property DisplayName() As String
         Get
@@ -494,18 +494,18 @@ Public Class clsItem
             End If
 
             '活力 武器の時[]で表記
-            Dim ptn As Integer
+            Dim iGauge As Integer
             Select Case Type
                 Case ITEM_TYPE.WEAPON, ITEM_TYPE.TH_WEAPON
                     ' Shown only when Entropy is 0. Strong rounds up to tens: 25 shows [3], 30
                     ' shows [3], 0 shows [0].
                     If Entropy = 0 Then
                         If Strong Mod 10 = 0 Then
-                            ptn = CInt(Strong \ 10)
+                            iGauge = CInt(Strong \ 10)
                         Else
-                            ptn = CInt(Strong \ 10 + 1)
+                            iGauge = CInt(Strong \ 10 + 1)
                         End If
-                        dispName += "[" + CStr(ptn) + "]"
+                        dispName += "[" + CStr(iGauge) + "]"
                     End If
                 Case ITEM_TYPE.ACCESSORY
                     ' The gauge mirrors the segments from UpdateBattBar; a UseCount outside
