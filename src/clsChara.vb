@@ -1099,7 +1099,7 @@ nLoop1:
   '生命力・体力・状態表示
   Public Function GetConditionMsg(ByRef msg As String, ByVal detail_flg As Boolean) As Boolean
     Try
-      Dim hpLevel As Integer = LevelHp, fu As Integer = LevelFuel
+      Dim hpLevel As Integer = LevelHp, fuelLevel As Integer = LevelFuel
 
       msg = Name & " "
       msg &= STS_(3) & ":" '生命力
@@ -1119,11 +1119,11 @@ nLoop1:
       End If
 
       msg &= " " & STS_(4) & ":" '体力
-      If fu > 80 Then           '80%
+      If fuelLevel > 80 Then           '80%
         msg &= FL_LEVEL_(0) '満腹
-      ElseIf fu > 50 Then      '50%
+      ElseIf fuelLevel > 50 Then      '50%
         msg &= FL_LEVEL_(1) 'まだ大丈夫
-      ElseIf fu > 20 Then      '20%
+      ElseIf fuelLevel > 20 Then      '20%
         msg &= FL_LEVEL_(2) '空腹
       Else
         msg &= FL_LEVEL_(3) '飢餓
@@ -1156,20 +1156,20 @@ nLoop1:
 
   Public ReadOnly Property PleyLevel() As PLEY_LEVEL
     Get
-      Dim hpLevel As Integer, f As Integer
+      Dim hpLevel As Integer, fuelLevel As Integer
       ' Only beasts return anything other than NONE.
       If RaceType <> RACE_TYPE.BEAST Then Return PLEY_LEVEL.NONE
-      f = LevelFuel : hpLevel = LevelHp
+      fuelLevel = LevelFuel : hpLevel = LevelHp
       ' A tame beast (friendship above 1) is UNLIMITED only at 20% fuel or less, and FEED when HP
       ' is low or fuel is 50% or less. The fuel check comes first, so a starving beast is
       ' UNLIMITED whatever its HP.
       If FriendLevel > 1 Then
-        If f <= 20 Then Return PLEY_LEVEL.UNLIMITED
+        If fuelLevel <= 20 Then Return PLEY_LEVEL.UNLIMITED
         If hpLevel <= 20 Then Return PLEY_LEVEL.FEED
-        If f <= 50 Then Return PLEY_LEVEL.FEED
+        If fuelLevel <= 50 Then Return PLEY_LEVEL.FEED
       Else
         ' An untamed beast goes straight to UNLIMITED at 50% fuel or less, or 20% HP or less.
-        If f <= 50 Then Return PLEY_LEVEL.UNLIMITED
+        If fuelLevel <= 50 Then Return PLEY_LEVEL.UNLIMITED
         If hpLevel <= 20 Then Return PLEY_LEVEL.UNLIMITED
       End If
       Return PLEY_LEVEL.NONE
