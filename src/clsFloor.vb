@@ -311,8 +311,6 @@ Public Class clsFloor
     'ランダムに構築して各種物品を配置 つまりプラント
     Private Sub ConstructFloor()
         Dim cMaze As clsMakeMaze
-        Dim bt_index As Integer
-        Dim floor_num As Integer
         Dim flr_trend As Integer
         Dim dif As Integer
         Dim bAreaMake(,) As Byte
@@ -327,9 +325,6 @@ Public Class clsFloor
 
         '外側地図作成 
         cMaze = New clsMakeMaze(80, 80)
-
-        bt_index = 0
-        floor_num = 0
 
         Try
             'At First
@@ -348,7 +343,7 @@ Public Class clsFloor
             'Original Map
             flr_trend = GetFloorTrendNo(iFloorNo) ''どの階層
 
-            floor_num = cMaze.MakeMap( _
+            Call cMaze.MakeMap( _
                            Me.sFloorTrend(flr_trend).iRamify, _
                            Me.sFloorTrend(flr_trend).iThick)
             '作成されたフロア
@@ -567,7 +562,6 @@ Public Class clsFloor
     '地域情報取得
     Public Function GetArea(ByVal y As Integer, ByVal x As Integer) As clsArea
         Dim area_id As Byte
-        Dim cArea As clsArea
         Try
             If y < 0 Or y >= 80 Then
                 Return Nothing
@@ -577,8 +571,7 @@ Public Class clsFloor
                 area_id = flrArea(y, x)
                 ' Area id 0 means the cell belongs to no room, and Nothing is returned.
                 If area_id > 0 Then
-                    cArea = htArea(area_id)
-                    Return cArea
+                    Return htArea(area_id)
                 Else
                     Return Nothing
                 End If
@@ -1232,12 +1225,10 @@ Public Class clsFloor
     '自然落下していいはずだ
     Public Function CheckGoline(ByVal iY As Integer, ByVal iX As Integer, ByVal iDir As DIRECTION, _
                             ByRef type As OBJECT_TYPE, ByRef index As Byte) As Boolean
-        Dim flg As Boolean
         Dim t1 As clsMakeMaze.MAP_TIP
         Dim t2 As clsMakeMaze.MAP_TIP
         ' Returns True when something is in the way (type MAP, CHARA or FIRE) and False only when
         ' type is NONE.
-        flg = True
         type = OBJECT_TYPE.ETC
 
         Try
@@ -1256,14 +1247,14 @@ Public Class clsFloor
                            CanThrow(iY, iX + 1) = False Then ''！！ True or False
                             type = OBJECT_TYPE.MAP
                             index = 1
-                            Return flg
+                            Return True
                         End If
                     Else
                         If CanThrow(iY - 1, iX) = False Or _
                            CanThrow(iY, iX + 1) = False Then ''！！ True or False
                             type = OBJECT_TYPE.MAP
                             index = 1
-                            Return flg
+                            Return True
                         End If
                     End If
                     iY -= 1
@@ -1277,14 +1268,14 @@ Public Class clsFloor
                            CanThrow(iY, iX + 1) = False Then ''！！ True or False
                             type = OBJECT_TYPE.MAP
                             index = 1
-                            Return flg
+                            Return True
                         End If
                     Else
                         If CanThrow(iY + 1, iX) = False Or _
                            CanThrow(iY, iX + 1) = False Then ''！！ True or False
                             type = OBJECT_TYPE.MAP
                             index = 1
-                            Return flg
+                            Return True
                         End If
                     End If
                     iY += 1
@@ -1298,14 +1289,14 @@ Public Class clsFloor
                            CanThrow(iY, iX - 1) = False Then ''！！ True or False
                             type = OBJECT_TYPE.MAP
                             index = 1
-                            Return flg
+                            Return True
                         End If
                     Else
                         If CanThrow(iY + 1, iX) = False Or _
                            CanThrow(iY, iX - 1) = False Then ''！！ True or False
                             type = OBJECT_TYPE.MAP
                             index = 1
-                            Return flg
+                            Return True
                         End If
                     End If
                     iY += 1
@@ -1319,14 +1310,14 @@ Public Class clsFloor
                            CanThrow(iY, iX - 1) = False Then ''！！ True or False
                             type = OBJECT_TYPE.MAP
                             index = 1
-                            Return flg
+                            Return True
                         End If
                     Else
                         If CanThrow(iY - 1, iX) = False Or _
                            CanThrow(iY, iX - 1) = False Then ''！！ True or False
                             type = OBJECT_TYPE.MAP
                             index = 1
-                            Return flg
+                            Return True
                         End If
                     End If
                     iY -= 1
@@ -1341,19 +1332,19 @@ Public Class clsFloor
             If CanBeing(iY, iX) = False Then
                 type = OBJECT_TYPE.MAP
                 index = flrMap(iY, iX)
-                Return flg
+                Return True
             End If
 
             If flrChara(iY, iX) Then
                 type = OBJECT_TYPE.CHARA
                 index = flrChara(iY, iX)
-                Return flg
+                Return True
             End If
 
             If flrFire(iY, iX) > 0 Then
                 type = OBJECT_TYPE.FIRE
                 index = flrMap(iY, iX)
-                Return flg
+                Return True
             Else
                 type = OBJECT_TYPE.NONE
                 index = flrMap(iY, iX)
@@ -1396,10 +1387,8 @@ Public Class clsFloor
     '行き先に何があればTrue:オブジェクトタイプを返す。なければNone.セットその場所に進むと行うダメージ
     Public Function CheckThrowline(ByVal iY As Integer, ByVal iX As Integer, ByVal iDir As DIRECTION, _
                                    ByRef type As OBJECT_TYPE, ByRef index As Byte) As Boolean
-        Dim flg As Boolean
         Dim t1 As clsMakeMaze.MAP_TIP
         Dim t2 As clsMakeMaze.MAP_TIP
-        flg = True
         type = OBJECT_TYPE.ETC
 
         Try
@@ -1461,19 +1450,19 @@ Public Class clsFloor
             If CanThrow(iY, iX) = False Then
                 type = OBJECT_TYPE.MAP
                 index = flrMap(iY, iX)
-                Return flg
+                Return True
             End If
 
             If flrChara(iY, iX) Then
                 type = OBJECT_TYPE.CHARA
                 index = flrChara(iY, iX)
-                Return flg
+                Return True
             End If
 
             If flrFire(iY, iX) > 0 Then
                 type = OBJECT_TYPE.FIRE
                 index = flrMap(iY, iX)
-                Return flg
+                Return True
             Else
                 type = OBJECT_TYPE.NONE
                 index = flrMap(iY, iX)
