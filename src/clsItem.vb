@@ -294,7 +294,7 @@ Public Class clsItem
     Public Property Ext() As Integer
         Get
             ' A Byte field defaults to 0, so before Ext is first set this returns -125.
-            Return CInt(bExt - EXT_BASE)
+            Return bExt - EXT_BASE
         End Get
         Set(ByVal value As Integer)
             Dim v As Integer
@@ -374,7 +374,7 @@ Public Class clsItem
                 Dim iDrain As Integer
                 ' A Count of 0 falls back to a drain of 10.
                 If Me.Count > 0 Then
-                    iDrain = CInt(Me.Count)
+                    iDrain = Me.Count
                 Else
                     iDrain = 10
                 End If
@@ -501,9 +501,9 @@ Public Class clsItem
                     ' shows [3], 0 shows [0].
                     If Entropy = 0 Then
                         If Strong Mod 10 = 0 Then
-                            iGauge = CInt(Strong \ 10)
+                            iGauge = Strong \ 10
                         Else
-                            iGauge = CInt(Strong \ 10 + 1)
+                            iGauge = Strong \ 10 + 1
                         End If
                         dispName += "[" + CStr(iGauge) + "]"
                     End If
