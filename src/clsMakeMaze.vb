@@ -188,7 +188,7 @@ Public Class clsMakeMaze
         If bR < RAMIFY_MIN Then
             bRamify = RAMIFY_MIN
         ElseIf bR < HEIGHT_MAX Then
-            bRamify = CByte(bR)
+            bRamify = bR
         End If
         If bT > 0 Then bThick = bT
 
