@@ -81,20 +81,20 @@ Public Class clsCommon
         Dim i As Integer
         Dim str As String
         Dim data As String
-        Dim longTemp As Long = 0
+        Dim lSum As Long = 0
 
         Try
             data = ""
             For i = 0 To UBound(bData)
-                longTemp = longTemp + bData(i)
+                lSum = lSum + bData(i)
                 data = data & Byte2HexStr(bData(i))
             Next
             ' The string is the high byte of the sum, then two hex digits per data byte, then the
             ' low byte. Sums past &HFFFF wrap. Example: {&HFF, &H02} sums to &H0101, giving
             ' "01FF0201".
-            byteCheckSumU = CByte((longTemp Mod &H10000) \ &H100)
+            byteCheckSumU = CByte((lSum Mod &H10000) \ &H100)
             str = Byte2HexStr(byteCheckSumU) & data
-            byteCheckSum = CByte(longTemp Mod &H100)
+            byteCheckSum = CByte(lSum Mod &H100)
             str = str & Byte2HexStr(byteCheckSum)
             Return str
         Catch e As Exception
@@ -107,7 +107,7 @@ Public Class clsCommon
         Dim byteCheckSumU As Byte
         Dim i As Integer
         Dim iSize As Integer
-        Dim longTemp As Long
+        Dim lSum As Long
         Dim strWork As String
 
         Try
@@ -119,20 +119,20 @@ Public Class clsCommon
             byteCheckSum = CByte("&H" & Right(strCode, 2))
 
             i = 0
-            longTemp = 0
+            lSum = 0
             ' Reads every two-digit pair between the leading and trailing checksum pairs, starting
             ' at character 3. A pair that is not hex throws and yields False.
             Do While i * 2 < strCode.Length - 4
                 strWork = Mid(strCode, i * 2 + 3, 2)
                 bData(i) = CByte("&H" & strWork)
-                longTemp = longTemp + bData(i)
+                lSum = lSum + bData(i)
                 i = i + 1
             Loop
             ' Both halves of the 16-bit sum must match the pairs written by AttachSum.
-            If (byteCheckSumU <> CByte((longTemp Mod &H10000) \ &H100)) Then
+            If (byteCheckSumU <> CByte((lSum Mod &H10000) \ &H100)) Then
                 Return False
             End If
-            If (byteCheckSum <> CByte(longTemp Mod &H100)) Then
+            If (byteCheckSum <> CByte(lSum Mod &H100)) Then
                 Return False
             End If
             Return True

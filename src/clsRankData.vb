@@ -46,7 +46,7 @@ Imports System.Collections.Generic
     ''' <param name="result">クリアデータオブジェクト</param>
     ''' <returns>順位</returns>
     Public Function Add(ByVal result As clsResult) As Integer
-		Dim UpdateRank As Integer = 0
+		Dim iNewRank As Integer = 0
 
 		Try
 			' For scores 500, 300, 100 with slot 4 empty, adding 300 passes the equal score,
@@ -55,13 +55,13 @@ Imports System.Collections.Generic
 			For i As Integer = 1 To UBound(cResult)
 				'空き枠であればそこに追加する
 				If cResult(i).ResultResume = ResumeType.NONE Then
-					UpdateRank = i
+					iNewRank = i
 					Exit For
 				End If
 
 				If cResult(i).Score < result.Score Then
 					'今回のスコアが大きいので現在のランク発見
-					UpdateRank = i
+					iNewRank = i
 
 					For j As Integer = UBound(cResult) - 1 To i Step -1
 						cResult(j).CopyTo(cResult(j + 1))
@@ -71,12 +71,12 @@ Imports System.Collections.Generic
 			Next i
 
 			' Zero means the score ranked below all ten entries, or an exception occurred.
-			If UpdateRank > 0 Then
+			If iNewRank > 0 Then
 				'順位設定を行う
-				result.CopyTo(cResult(UpdateRank))
+				result.CopyTo(cResult(iNewRank))
 			End If
 
-			Return UpdateRank
+			Return iNewRank
 		Catch ex As Exception
 			Return 0
 		End Try

@@ -485,7 +485,7 @@ Module mdlDraw
         Dim t As Byte, i As Integer, j As Integer
         Dim n As Byte, x As Integer, y As Integer
         Dim myY As Integer, myX As Integer
-        Dim py As Integer, px As Integer, pIndex As Integer
+        Dim py As Integer, px As Integer
         Dim atkY As Integer, atkX As Integer
         Dim dstArea As Rectangle
         Dim aCharaCT As Integer
@@ -627,7 +627,7 @@ Module mdlDraw
     Public Sub AnimationDamage(ByVal t_index As Byte, ByVal effect As Integer, ByVal sound As SE_TYPE)
         Dim t As Byte, i As Integer, j As Integer
         Dim dmgY As Integer, dmgX As Integer
-        Dim lY As Integer, lX As Integer, x As Integer, y As Integer, pIndex As Byte
+        Dim lY As Integer, lX As Integer, x As Integer, y As Integer, itemCT As Byte
         Dim dstArea As Rectangle
         Dim aCharaCT As Integer
 
@@ -676,8 +676,8 @@ Module mdlDraw
                         If cGD.cFloor.GetFind(y, x) > 0 Then
                             '訪問済
                             '明かりの有無は判定に含まれていない、マップ管理表示と同じなので
-                            If cGD.cFloor.GetItemCT(y, x, pIndex) = True Then
-                                gFloorBuf.DrawImage(imgCharaTip(ctItem(pIndex)), dstArea)
+                            If cGD.cFloor.GetItemCT(y, x, itemCT) = True Then
+                                gFloorBuf.DrawImage(imgCharaTip(ctItem(itemCT)), dstArea)
                             End If
                             If cGD.cFloor.FireValue(y, x) > 7 Then
                                 gFloorBuf.DrawImage(imgCharaTip(CT_INDEX.FLAME), dstArea)
@@ -788,7 +788,7 @@ Module mdlDraw
     ' データ番号、開始点、方向、レンジ
     Public Sub AnimationThrow(ByVal ct As Integer, ByVal y As Integer, ByVal x As Integer, _
                                     ByVal dir As clsConst.DIRECTION, ByVal len As Integer)
-        Dim i As Integer, j As Integer, n As Integer, pIndex As Byte
+        Dim i As Integer, j As Integer, n As Integer, itemCT As Byte
         Dim myY As Integer, myX As Integer, ay As Integer, ax As Integer, ch_index As Byte
         Dim dstArea As Rectangle
         Dim aImg As Bitmap
@@ -828,8 +828,8 @@ Module mdlDraw
                         If cGD.cFloor.GetFind(ay, ax) > 0 Then
                             '訪問済
                             '明かりの有無は判定に含まれていない、マップ管理表示と同じなので
-                            If cGD.cFloor.GetItemCT(ay, ax, pIndex) = True Then
-                                gFloorBuf.DrawImage(imgCharaTip(ctItem(pIndex)), dstArea)
+                            If cGD.cFloor.GetItemCT(ay, ax, itemCT) = True Then
+                                gFloorBuf.DrawImage(imgCharaTip(ctItem(itemCT)), dstArea)
                             End If
                             If cGD.cFloor.FireValue(ay, ax) > 7 Then
                                 gFloorBuf.DrawImage(imgCharaTip(CT_INDEX.FLAME), dstArea)
@@ -863,21 +863,20 @@ Module mdlDraw
             aImg = imgFireArrow(dir)
         End If
 
-        ' Despite the names, ax is the view row and ay is the view column. The 5 matches
-        ' FLOOR_OFFSET and the 11 matches the view size. For example, throwing from y = myY + 2
-        ' starts at row 7.
-        ax = y - (myY - 5)
-        ay = x - (myX - 5)
+        ' The 5 matches FLOOR_OFFSET and the 11 matches the view size. For example, throwing from
+        ' y = myY + 2 starts at row 7.
+        ay = y - (myY - 5)
+        ax = x - (myX - 5)
         ' Each step redraws the clean buffer first, which erases the previous position. Steps
         ' outside the 11 x 11 view draw nothing but still advance, so a throw that starts off
         ' screen appears once it enters the view. A len of 0 or less draws nothing.
         For i = 1 To len
-            If ax < 0 Or ax >= 11 Then
-            ElseIf ay < 0 Or ay >= 11 Then
+            If ay < 0 Or ay >= 11 Then
+            ElseIf ax < 0 Or ax >= 11 Then
             Else
                 gFloor.DrawImage(imgFloorBuf, 0, 0)
                 gFloor.DrawImage(aImg, _
-                New Rectangle(ay * FLOORTIP_V_WIDTH, ax * FLOORTIP_V_WIDTH, _
+                New Rectangle(ax * FLOORTIP_V_WIDTH, ay * FLOORTIP_V_WIDTH, _
                                 FLOORTIP_V_WIDTH, FLOORTIP_V_WIDTH))
 
                 For n = 0 To FLOOR_V_HEIGHT - 1
@@ -894,16 +893,16 @@ Module mdlDraw
                 frmMain.pScreen.Refresh()
             End If
 
-            ax += sDirection(dir).iY
-            ay += sDirection(dir).iX
+            ay += sDirection(dir).iY
+            ax += sDirection(dir).iX
         Next i
 
     End Sub
 
     Public Sub DisplayFloor()
-        Dim i As Integer, j As Integer, x As Integer, y As Integer, pIndex As Byte, ch_index As Byte
+        Dim i As Integer, j As Integer, x As Integer, y As Integer, itemCT As Byte, i_index As Byte
         Dim n As Integer
-        Dim myY As Integer, myX As Integer, ay As Integer, ax As Integer, ch_index2 As Byte
+        Dim myY As Integer, myX As Integer, ay As Integer, k As Integer, ch_index2 As Byte
         Dim cX As Integer, cY As Integer, ax2 As Integer, ch_x As Integer, ch_y As Integer
         Dim dstArea As Rectangle
         Dim cChara As clsChara
@@ -985,26 +984,26 @@ Module mdlDraw
                         x = myX - FLOOR_OFFSET_W + j
                         If cGD.cFloor.FireValue(y, x) > 0 Then
                             'プレイヤー(7x7)の隣(画面上)に火の海がある場合
-                            For ax = 0 To UBound(FIRE_SCOPE_Y)
-                                ch_y = i + FIRE_SCOPE_Y(ax)
-                                ch_x = j + FIRE_SCOPE_X(ax)
+                            For k = 0 To UBound(FIRE_SCOPE_Y)
+                                ch_y = i + FIRE_SCOPE_Y(k)
+                                ch_x = j + FIRE_SCOPE_X(k)
                                 If ch_y >= 0 And ch_y < 11 And ch_x >= 0 And ch_x < 11 Then
                                     iDarkFilter(ch_y, ch_x) = 0
                                 End If
-                            Next ax
+                            Next k
                         End If
                         If cGD.cFloor.GetCharaIndex(y, x, ch_index2) = False Then
                             'キャラがいない
                         Else
                             cChara = cGD.htChara(ch_index2)
                             If cChara.Light = True Then
-                                For ax = 0 To UBound(FIRE_SCOPE_Y)
-                                    ch_y = i + FIRE_SCOPE_Y(ax)
-                                    ch_x = j + FIRE_SCOPE_X(ax)
+                                For k = 0 To UBound(FIRE_SCOPE_Y)
+                                    ch_y = i + FIRE_SCOPE_Y(k)
+                                    ch_x = j + FIRE_SCOPE_X(k)
                                     If ch_y >= 0 And ch_y < 11 And ch_x >= 0 And ch_x < 11 Then
                                         iDarkFilter(ch_y, ch_x) = 0
                                     End If
-                                Next ax
+                                Next k
                             End If
                         End If
                     Next j
@@ -1032,8 +1031,8 @@ Module mdlDraw
                             If cGD.cFloor.GetFind(y, x) > 0 Then
                                 '訪問済
                                 '明かりの有無は判定に含まれていない、マップ管理表示と同じなので
-                                If cGD.cFloor.GetItemCT(y, x, pIndex) = True Then
-                                    gFloorBuf.DrawImage(imgCharaTip(ctItem(pIndex)), dstArea)
+                                If cGD.cFloor.GetItemCT(y, x, itemCT) = True Then
+                                    gFloorBuf.DrawImage(imgCharaTip(ctItem(itemCT)), dstArea)
                                 End If
                                 ' A fire value above 7 shows as flame, and 1 to 7 shows as small
                                 ' fire.
@@ -1092,7 +1091,7 @@ Module mdlDraw
                         'マップの描画
 
                         '設置物の描画
-                        If cGD.cFloor.GetItemIndex(j, i, ch_index) = True Then
+                        If cGD.cFloor.GetItemIndex(j, i, i_index) = True Then
                             ' Items fill a 4 px square inset by 2, which covers pixels 2 to 5 of
                             ' the 6 px cell.
                             gMapBuf.FillRectangle(Brushes.Blue, _
@@ -1159,10 +1158,10 @@ Module mdlDraw
     End Sub
 
     Private Sub DrawChara(ByRef g As Graphics, ByVal fy As Integer, ByVal fx As Integer, ByVal c_index As Byte)
-        Dim chara As Integer, sub_c_ct As Integer
-        chara = ctNPC(GetCharaCT(c_index, sub_c_ct))
+        Dim charaCT As Integer, sub_c_ct As Integer
+        charaCT = ctNPC(GetCharaCT(c_index, sub_c_ct))
         '　プレイヤの描画
-        g.DrawImage(imgCharaTip(chara), _
+        g.DrawImage(imgCharaTip(charaCT), _
             New Rectangle(fx * FLOORTIP_V_WIDTH, fy * FLOORTIP_V_WIDTH, FLOORTIP_V_WIDTH, FLOORTIP_V_WIDTH))
         ' When sub_c_ct is above zero, it is layered over the character tip.
         If sub_c_ct > 0 Then

@@ -130,16 +130,16 @@ Module mdlGame
             cGD.htChara.Add(player_index, wc)
             cPlayer = cGD.htChara.Item(player_index)
 
-            Dim wi As Byte
+            Dim wc_index As Byte
             With cGD
                 .iFunds = 0
                 .htConceptItem.Clear() '前のゲームの識別・命名を持ち越さない
                 '●初期アイテム設定
                 Call TakeItem(146) '剣
                 If Not frmSetting.cbWithoutPet.Checked Then
-                    wi = CreateNPC(ATTACH_TYPE.PLAYER, 2)
-                    If wi > 0 Then
-                        With CType(.htChara.Item(wi), clsChara)
+                    wc_index = CreateNPC(ATTACH_TYPE.PLAYER, 2)
+                    If wc_index > 0 Then
+                        With CType(.htChara.Item(wc_index), clsChara)
                             .Name = frmSetting.tbPetName.Text
                             .FriendLevel = 3
                         End With
@@ -195,12 +195,12 @@ Module mdlGame
         Dim wSet As Integer
         Try
             '●NPCの削除
-            Dim wc As Byte = 11
-            Do While wc <= 60
-                If cGD.htChara.Contains(wc) Then
-                    cGD.htChara.Remove(wc)
+            Dim wc_index As Byte = 11
+            Do While wc_index <= 60
+                If cGD.htChara.Contains(wc_index) Then
+                    cGD.htChara.Remove(wc_index)
                 End If
-                wc += 1
+                wc_index += 1
             Loop
             iTurn = 0
 
@@ -246,36 +246,36 @@ Module mdlGame
             End With
 
             'フレンズの再配置
-            wc = 2
-            Do While wc <= 10
-                If cGD.htChara.Contains(wc) Then
-                    Dim wf As clsChara = CType(cGD.htChara.Item(wc), clsChara)
+            wc_index = 2
+            Do While wc_index <= 10
+                If cGD.htChara.Contains(wc_index) Then
+                    Dim wf As clsChara = CType(cGD.htChara.Item(wc_index), clsChara)
                     With wf
                         If .FriendLevel > 0 Then
                             Call mdlCharaAction.EffectChara(wf, EFFECT_TYPE.RESET, 0)
                             If cGD.cFloor.GetNearlyPosition(wx, wy) Then
-                                wSet = cGD.cFloor.SetChara(wc, wx, wy, wf)
+                                wSet = cGD.cFloor.SetChara(wc_index, wx, wy, wf)
                             End If
                         Else
                             '親密度1未満のキャラがいた場合はデータを消去する
                             Call RegisterMsg(cCommon.FormatString(MSG_(10), .Name))
-                            cGD.htChara.Remove(wc)
+                            cGD.htChara.Remove(wc_index)
                         End If
                     End With
                 End If
 
-                wc += 1
+                wc_index += 1
             Loop
 
             'トリツキーの配置
             Dim ctCreate As Integer = 1
             For ctCreate = 1 To 8
-                wc = CreateNPC(ATTACH_TYPE.ENEMY, 0)
-                If wc > 0 Then
-                    Dim wm As clsChara = CType(cGD.htChara.Item(wc), clsChara)
+                wc_index = CreateNPC(ATTACH_TYPE.ENEMY, 0)
+                If wc_index > 0 Then
+                    Dim wm As clsChara = CType(cGD.htChara.Item(wc_index), clsChara)
                     With wm
                         cGD.cFloor.GetSafePosition(wx, wy)
-                        cGD.cFloor.SetChara(wc, wx, wy, wm)
+                        cGD.cFloor.SetChara(wc_index, wx, wy, wm)
                         If Not cCommon.DiceEqual(2, 2, 2) Then
                             .DoStatus = DO_STATUS_TYPE.SLEEP_NATURE
                         End If
@@ -311,7 +311,7 @@ Module mdlGame
 
             With frmMain.txbConsole
                 .Clear()
-                For wc = 0 To 80
+                For wc_index = 0 To 80
                     .Text &= vbCrLf
                 Next
             End With
@@ -873,23 +873,23 @@ Module mdlGame
                 'キャラをデータベースから削除
                 Call DeleteNPC(c_index)
             Else
-                Dim wText2 As String
+                Dim wComment As String
                 Select Case eDamageType
                     Case DAMAGE_TYPE.ENEMY
-                        wText2 = cCommon.FormatString(RES_(1), frmMain.lPhase.Text, strDamageName)
+                        wComment = cCommon.FormatString(RES_(1), frmMain.lPhase.Text, strDamageName)
                     Case DAMAGE_TYPE.ITEM
-                        wText2 = cCommon.FormatString(RES_(4), frmMain.lPhase.Text, strDamageName)
+                        wComment = cCommon.FormatString(RES_(4), frmMain.lPhase.Text, strDamageName)
                     Case DAMAGE_TYPE.TRAP
-                        wText2 = cCommon.FormatString(RES_(4), frmMain.lPhase.Text, strDamageName)
+                        wComment = cCommon.FormatString(RES_(4), frmMain.lPhase.Text, strDamageName)
                     Case DAMAGE_TYPE.FIRE
-                        wText2 = cCommon.FormatString(RES_(2), frmMain.lPhase.Text)
+                        wComment = cCommon.FormatString(RES_(2), frmMain.lPhase.Text)
                     Case DAMAGE_TYPE.THUNDER
-                        wText2 = cCommon.FormatString(RES_(3), frmMain.lPhase.Text)
+                        wComment = cCommon.FormatString(RES_(3), frmMain.lPhase.Text)
                     Case Else
-                        wText2 = cCommon.FormatString(RES_(5), frmMain.lPhase.Text)
+                        wComment = cCommon.FormatString(RES_(5), frmMain.lPhase.Text)
                 End Select
 
-                cGD.cGameResult.Comment = wText2
+                cGD.cGameResult.Comment = wComment
                 cGD.cGameResult.ResultResume = ResumeType.LOSE
                 cGD.cGameResult.CommitDate = Date.Now
 
@@ -1031,9 +1031,9 @@ Module mdlGame
                         ActionPlayer = True
 
                     Case ACTION_TYPE.SHOOT
-                        Dim wBool As Boolean = mdlItemEffect.Shoot(player_index)
-                        ActionPlayer = wBool
-                        If wBool Then wct = 12
+                        Dim wShot As Boolean = mdlItemEffect.Shoot(player_index)
+                        ActionPlayer = wShot
+                        If wShot Then wct = 12
                         act.Command = ACTION_TYPE.WAIT
 
                     Case ACTION_TYPE.FACE '前方を確認

@@ -782,19 +782,19 @@ Module mdlMenu
         End If
 
         '初期化
-        Dim objarray() As Object = ar.ToArray
+        Dim objItems() As Object = ar.ToArray
         Dim cWork As clsItem = New clsItem(0)
 
         'バブルソート実行
-        For i As Integer = UBound(objarray) - 1 To 0 Step -1
+        For i As Integer = UBound(objItems) - 1 To 0 Step -1
             For j As Integer = 0 To i
-                ' objarray is an Object array, so Type and CopyTo are bound at run time.
-                If objarray(j).Type > objarray(j + 1).Type Then
+                ' objItems is an Object array, so Type and CopyTo are bound at run time.
+                If objItems(j).Type > objItems(j + 1).Type Then
                     ' Swaps go through CopyTo with cWork as scratch, rather than by exchanging
                     ' array slots.
-                    objarray(j).CopyTo(cWork)
-                    objarray(j + 1).CopyTo(objarray(j))
-                    cWork.CopyTo(objarray(j + 1))
+                    objItems(j).CopyTo(cWork)
+                    objItems(j + 1).CopyTo(objItems(j))
+                    cWork.CopyTo(objItems(j + 1))
                 End If
             Next j
         Next i
@@ -804,8 +804,8 @@ Module mdlMenu
         ' ar is refilled in sorted order and the menu is rebuilt from it, so each entry's stored
         ' position matches the new order.
         ar.Clear()
-        For i As Integer = 0 To UBound(objarray)
-            ar.Add(objarray(i))
+        For i As Integer = 0 To UBound(objItems)
+            ar.Add(objItems(i))
         Next i
 
         'アイテムメニューへの反映
@@ -1015,13 +1015,13 @@ Module mdlMenu
         ' THROW_ONLY, then THROW_ITEM, NAME only for unknown items, DROP, and THROW_ONLY last.
         ' Example: an unknown item fills five slots, a known THROW_ONLY item three.
         Dim index As Integer = 1
-        Dim iAction As clsConst.USE_TYPE = cItem.UseType
+        Dim eUseType As clsConst.USE_TYPE = cItem.UseType
 
-        Select Case iAction
+        Select Case eUseType
             Case clsConst.USE_TYPE.THROW_ONLY
                 'no use pattern
             Case Else
-                eUseMenu(index) = iAction
+                eUseMenu(index) = eUseType
                 index += 1
         End Select
         eUseMenu(index) = clsConst.USE_TYPE.THROW_ITEM
