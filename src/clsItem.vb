@@ -223,7 +223,7 @@ Public Class clsItem
             ' Unidentified items hide their note behind a placeholder text; CopyTo reads
             ' strNote directly so a copy keeps the real note.
             If Me.Unknown Then
-                Return ETC_(1) '未識別
+                Return ETC_(ETC_MSG.UNKNOWN) '未識別
             Else
                 Return strNote
             End If
@@ -301,10 +301,10 @@ Public Class clsItem
             ' Example: value 3 stores 128 and reads back 3; value 150 clamps to 224 and reads
             ' back 99.
             v = EXT_BASE + value
-            If v > 224 Then
-                bExt = 224
-            ElseIf v < 26 Then
-                bExt = 26
+            If v > EXT_BASE + EXT_MAX Then
+                bExt = EXT_BASE + EXT_MAX
+            ElseIf v < EXT_BASE - EXT_MAX Then
+                bExt = EXT_BASE - EXT_MAX
             Else
                 bExt = CByte(v)
             End If
@@ -427,19 +427,19 @@ Public Class clsItem
             ' the bracketed gauge.
             If UseType = USE_TYPE.WEAR AndAlso Me.EquipPart <> EQUIP_PART.NONE Then
                 '装備中であれば頭に*をつける
-                dispName &= ETC_(2)
+                dispName &= ETC_(ETC_MSG.MARK_EQUIP)
             End If
 
             '所持数があれば頭につける
             If NumberMax > 1 And Number > 1 Then
                 ' Model 2 has its own count format, arrows another, all other stackables a
                 ' third.
-                If Model = 2 Then
-                    dispName &= cCommon.FormatString(ETC_(7), CStr(Number))
+                If Model = ITEM_MODEL.MONEY Then
+                    dispName &= cCommon.FormatString(ETC_(ETC_MSG.UNIT_SHEET), CStr(Number))
                 ElseIf Me.Type = ITEM_TYPE.ARROW Then
-                    dispName &= cCommon.FormatString(ETC_(6), CStr(Number))
+                    dispName &= cCommon.FormatString(ETC_(ETC_MSG.UNIT_STICK), CStr(Number))
                 Else
-                    dispName &= cCommon.FormatString(ETC_(5), CStr(Number))
+                    dispName &= cCommon.FormatString(ETC_(ETC_MSG.UNIT), CStr(Number))
                 End If
             End If
 
@@ -456,17 +456,17 @@ Public Class clsItem
                 ' An unidentified item shows NamedName instead of Name, and gets no property
                 ' prefix.
                 dispName += NamedName
-            ElseIf Model = 143 Or Model = 216 Then  '名称（パラメータ）
+            ElseIf Model = ITEM_MODEL.BALL_CAPTURED Or Model = ITEM_MODEL.RAW_MEAT Then  '名称（パラメータ）
                 ' For these two models Name is a format string filled with String1.
                 dispName &= cCommon.FormatString(Name, String1)
             ElseIf Type = ITEM_TYPE.WEAPON And UseCount > 0 Then   '前に属性をつける
                 Select Case Prop
-                    Case 5
-                        dispName += ETC_(8)
-                    Case 3
-                        dispName += ETC_(9)
-                    Case 4
-                        dispName += ETC_(10)
+                    Case ATTPROP_TYPE.POISON
+                        dispName += ETC_(ETC_MSG.ADD_POISON)
+                    Case ATTPROP_TYPE.PARALYZE
+                        dispName += ETC_(ETC_MSG.ADD_PALALYZE)
+                    Case ATTPROP_TYPE.SLEEP
+                        dispName += ETC_(ETC_MSG.ADD_SLEEP)
                 End Select
                 dispName += Name
             Else
@@ -480,8 +480,8 @@ Public Class clsItem
                     If Type = ITEM_TYPE.ARMOR Or Type = ITEM_TYPE.SHIELD Then
                         ' Armour and shields with Prop 1 put ETC_(4) between "+" and the
                         ' number.
-                        If Prop = 1 Then
-                            dispName += "+" + ETC_(4) + CStr(Ext)
+                        If Prop = DEFPROP_TYPE.MASIC Then
+                            dispName += "+" + ETC_(ETC_MSG.MARK_MASIC) + CStr(Ext)
                         Else
                             dispName += "+" + CStr(Ext)
                         End If
