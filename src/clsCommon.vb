@@ -11,11 +11,9 @@ Public Class clsCommon
     End Sub
 
     Public Function ShakeDice(ByVal side As Integer) As Integer
-        Dim iSide As Integer = side
-
         ' Returns 1 to side, or 0 when there are no sides.
-        If (iSide < 1) Then Return 0
-        Return cRandom.Next(iSide) + 1
+        If (side < 1) Then Return 0
+        Return cRandom.Next(side) + 1
     End Function
 
     Public Function DiceSum(ByVal side As Integer, ByVal dices As Integer) As Integer
@@ -33,33 +31,31 @@ Public Class clsCommon
 
     Public Function DiceEqual(ByVal side As Integer, ByVal dices As Integer, ByVal min As Integer) As Boolean
         Dim i As Integer
-        Dim iSides As Integer = side
-        Dim iDices As Integer = dices
         Dim iNumber As Integer
         Dim iTheMax As Integer = 0
         Dim iDice() As Integer
         Dim iMinimum As Integer = min
         '前半 ２個以上ないと意味がない
-        If (iSides < 1) Then Return False
-        If (iDices < 2) Then Return True
+        If (side < 1) Then Return False
+        If (dices < 2) Then Return True
         ' A min above the dice count is lowered to the dice count. A min below 2 succeeds without
         ' rolling.
-        If (min > iDices) Then
-            iMinimum = iDices
+        If (min > dices) Then
+            iMinimum = dices
         ElseIf min < 2 Then
             Return True
         End If
         ' Sized so faces 1 to side can index directly. Slot 0 is unused.
         ReDim iDice(side)
-        For i = 1 To iSides
+        For i = 1 To side
             iDice(i) = 0
         Next
-        For i = 1 To iDices
-            iNumber = ShakeDice(iSides)
+        For i = 1 To dices
+            iNumber = ShakeDice(side)
             iDice(iNumber) += 1
         Next
         iTheMax = 0
-        For i = 1 To iSides
+        For i = 1 To side
             If iDice(i) > iTheMax Then iTheMax = iDice(i)
         Next
         ' True when any single face came up at least iMinimum times.
@@ -152,10 +148,8 @@ Public Class clsCommon
     End Function
 
     Public Function Byte2Str(ByVal bCode() As Byte) As String
-        Dim strSrc As String
         Try
-            strSrc = System.Text.Encoding.GetEncoding(CInt(STR_CODE.SHIFT_JIS)).GetString(bCode)
-            Return strSrc
+            Return System.Text.Encoding.GetEncoding(CInt(STR_CODE.SHIFT_JIS)).GetString(bCode)
         Catch e As Exception
             Return ""
         End Try

@@ -1509,8 +1509,7 @@ Module mdlGame
 
                 Case Else
                     For wc As Integer = 1 To 3
-                        Dim wita As Integer = mdlStatic.GetItemModelNo(cGD.cFloor.FloorNo)
-                        Dim wi As New clsItem(wita)
+                        Dim wi As New clsItem(mdlStatic.GetItemModelNo(cGD.cFloor.FloorNo))
                         mdlStatic.GetItemProp(wi)
                         wplant.arObj.Add(wi)
                     Next
