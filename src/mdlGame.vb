@@ -258,7 +258,7 @@ Module mdlGame
                             End If
                         Else
                             '親密度1未満のキャラがいた場合はデータを消去する
-                            Call RegisterMsg(cCommon.FormatString(MSG_(10), .Name))
+                            Call RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.NOT_TOGETHER), .Name))
                             cGD.htChara.Remove(wc_index)
                         End If
                     End With
@@ -524,7 +524,7 @@ Module mdlGame
 
                 'PC死亡
                 If cGD.cGameResult.ResultResume <> ResumeType.NONE Then
-                    Call RegisterMsg(MSG_(0))
+                    Call RegisterMsg(MSG_(MSG_NO.KEY_WAIT))
                     Call DisplayMsg()
                     GameStatus = GAME_STATUS.WAIT
                     Exit Do
@@ -647,7 +647,7 @@ Module mdlGame
             End If
             If cGD.cFloor.FloorNo >= 0 Then
                 Dim wi As clsItem = cGD.htConceptItem.Item(1)
-                cGD.cGameResult.Comment = cCommon.FormatString(RES_(0), wi.Name)
+                cGD.cGameResult.Comment = cCommon.FormatString(RES_(RES_NO.COMPLETE), wi.Name)
                 cGD.cGameResult.CommitDate = Date.Now()
                 cGD.cGameResult.ResultResume = ResumeType.COMPLETE
                 wGameClear = True
@@ -848,7 +848,7 @@ Module mdlGame
             End If
 
             'ダ～イ
-            Call RegisterMsg(cCommon.FormatString(MSG_(42), .Name))
+            Call RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.KNOCKDOWN), .Name))
 
             '仲間かどうかで経験値数と死亡処理が異なるよ
             Dim wx As Integer, wy As Integer
@@ -876,17 +876,17 @@ Module mdlGame
                 Dim wComment As String
                 Select Case eDamageType
                     Case DAMAGE_TYPE.ENEMY
-                        wComment = cCommon.FormatString(RES_(1), frmMain.lPhase.Text, strDamageName)
+                        wComment = cCommon.FormatString(RES_(RES_NO.KO_ENEMY), frmMain.lPhase.Text, strDamageName)
                     Case DAMAGE_TYPE.ITEM
-                        wComment = cCommon.FormatString(RES_(4), frmMain.lPhase.Text, strDamageName)
+                        wComment = cCommon.FormatString(RES_(RES_NO.KO_ETC), frmMain.lPhase.Text, strDamageName)
                     Case DAMAGE_TYPE.TRAP
-                        wComment = cCommon.FormatString(RES_(4), frmMain.lPhase.Text, strDamageName)
+                        wComment = cCommon.FormatString(RES_(RES_NO.KO_ETC), frmMain.lPhase.Text, strDamageName)
                     Case DAMAGE_TYPE.FIRE
-                        wComment = cCommon.FormatString(RES_(2), frmMain.lPhase.Text)
+                        wComment = cCommon.FormatString(RES_(RES_NO.KO_FIRE), frmMain.lPhase.Text)
                     Case DAMAGE_TYPE.THUNDER
-                        wComment = cCommon.FormatString(RES_(3), frmMain.lPhase.Text)
+                        wComment = cCommon.FormatString(RES_(RES_NO.KO_THUNDER), frmMain.lPhase.Text)
                     Case Else
-                        wComment = cCommon.FormatString(RES_(5), frmMain.lPhase.Text)
+                        wComment = cCommon.FormatString(RES_(RES_NO.KO_UNKNOWN), frmMain.lPhase.Text)
                 End Select
 
                 cGD.cGameResult.Comment = wComment
@@ -1062,7 +1062,7 @@ Module mdlGame
                             Call DisplayScreen()
                         End If
                         If cGD.bPrize > 0 Then
-                            Call RegisterMsg(MSG_(100))
+                            Call RegisterMsg(MSG_(MSG_NO.PRIZE))
                             Call mdlStatic.PlaySE(SE_TYPE.LUCKEY)
                             cGD.bPrize = 0
                         End If
@@ -1080,7 +1080,7 @@ Module mdlGame
                             Call SetItemMenuItem(cPlayer.arItem)
                             Call mdlMenu.DisplayMenu(MENU_NO.ITEM_ALL)
                         Else
-                            Call RegisterMsg(MSG_(15))
+                            Call RegisterMsg(MSG_(MSG_NO.NO_ITEM))
                         End If
                         ActionPlayer = False
                         act.Command = ACTION_TYPE.WAIT
@@ -1098,7 +1098,7 @@ Module mdlGame
                             Call SetItemMenuItem(cPlayer.arItem)
                             Call mdlMenu.DisplayMenu(MENU_NO.ITEM_TO)
                         Else
-                            Call RegisterMsg(MSG_(15))
+                            Call RegisterMsg(MSG_(MSG_NO.NO_ITEM))
                         End If
                         ActionPlayer = False
                         act.Command = ACTION_TYPE.WAIT
@@ -1107,7 +1107,7 @@ Module mdlGame
                         If mdlMenu.SetThrowItemMenuItem(cPlayer.arItem) > 0 Then
                             Call mdlMenu.DisplayMenu(MENU_NO.ITEM_THROW)
                         Else
-                            Call RegisterMsg(MSG_(16))
+                            Call RegisterMsg(MSG_(MSG_NO.NO_THROW_ITEM))
                         End If
                         ActionPlayer = False
                         act.Command = ACTION_TYPE.WAIT
@@ -1116,7 +1116,7 @@ Module mdlGame
                         If mdlMenu.SetNameItemMenuItem(cPlayer.arItem) > 0 Then
                             Call mdlMenu.DisplayMenu(MENU_NO.ITEM_NAME)
                         Else
-                            Call RegisterMsg(MSG_(17))
+                            Call RegisterMsg(MSG_(MSG_NO.NO_UNKNOWN_ITEM))
                         End If
                         ActionPlayer = False
                         act.Command = ACTION_TYPE.WAIT
@@ -1125,7 +1125,7 @@ Module mdlGame
                         If mdlMenu.SetDropItemMenuItem(cPlayer.arItem) > 0 Then
                             Call mdlMenu.DisplayMenu(MENU_NO.ITEM_DROP)
                         Else
-                            Call RegisterMsg(MSG_(18))
+                            Call RegisterMsg(MSG_(MSG_NO.NO_DROP_ITEM))
                         End If
                         ActionPlayer = False
                         act.Command = ACTION_TYPE.WAIT
@@ -1136,7 +1136,7 @@ Module mdlGame
                         If mdlMenu.SetEatItemMenuItem(cPlayer.arItem) > 0 Then
                             Call mdlMenu.DisplayMenu(MENU_NO.ITEM_EAT)
                         Else
-                            Call RegisterMsg(MSG_(19))
+                            Call RegisterMsg(MSG_(MSG_NO.NO_EAT_ITEM))
                         End If
                         ActionPlayer = False
                         act.Command = ACTION_TYPE.WAIT
@@ -1146,7 +1146,7 @@ Module mdlGame
                         If mdlMenu.SetJetItemMenuItem(cPlayer.arItem) > 0 Then
                             Call mdlMenu.DisplayMenu(MENU_NO.ITEM_JET)
                         Else
-                            Call RegisterMsg(MSG_(20))
+                            Call RegisterMsg(MSG_(MSG_NO.NO_JET_ITEM))
                         End If
                         ActionPlayer = False
                         act.Command = ACTION_TYPE.WAIT
@@ -1156,7 +1156,7 @@ Module mdlGame
                         If mdlMenu.SetWearItemMenuItem(cPlayer.arItem) > 0 Then
                             Call mdlMenu.DisplayMenu(MENU_NO.ITEM_WEAR)
                         Else
-                            Call RegisterMsg(MSG_(21))
+                            Call RegisterMsg(MSG_(MSG_NO.NO_WEAR_ITEM))
                         End If
 
                         ActionPlayer = False
@@ -1194,7 +1194,7 @@ Module mdlGame
                     Case ACTION_TYPE.START_GAME
                         If StartGame() Then
                             frmMain.pScreen.Show()
-                            Call RegisterMsg(cCommon.FormatString(MSG_(8), cPlayer.Name))
+                            Call RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.START_GAME), cPlayer.Name))
 
                         Else
                             Call mdlMenu.DisplayMenu(MENU_NO.TITLE)
@@ -1205,7 +1205,7 @@ Module mdlGame
                     Case ACTION_TYPE.CONTINUE_GAME
                         If ContinueGame() Then
                             frmMain.pScreen.Show()
-                            Call RegisterMsg(cCommon.FormatString(MSG_(9), cPlayer.Name))
+                            Call RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.CONTINUE_GAME), cPlayer.Name))
                         Else
 
                             Call mdlMenu.DisplayMenu(MENU_NO.TITLE)
@@ -1445,7 +1445,7 @@ Module mdlGame
                 Next
             Next
             If wStr.Length <= 0 Then
-                wStr = STS_(30)
+                wStr = STS_(STS_NO.NO_EQUIP)
             End If
             Return wStr
         Catch e As Exception
@@ -1514,7 +1514,7 @@ Module mdlGame
                         wplant.arObj.Add(wi)
                     Next
             End Select
-            wplant.Name = MSG_(105)
+            wplant.Name = MSG_(MSG_NO.PRIZE_BOX)
             If Not cGD.cFloor.SetPlant(wplant, 0, 0) Then
                 Exit Sub
             End If
