@@ -452,10 +452,10 @@ nLoop1:
 
   Function GetLook(ByVal y As Integer, ByVal x As Integer) As Byte
     Try
-      ' These bounds are a fixed 80, not the floor size. Any index error, or an array not yet
-      ' allocated, is caught below and read as unseen.
-      If y < 0 Or y >= 80 Then Return 0
-      If x < 0 Or x >= 80 Then Return 0
+      ' These bounds are the fixed floor size, not iHeight and iWidth. Any index error, or an
+      ' array not yet allocated, is caught below and read as unseen.
+      If y < 0 Or y >= FLOOR_HEIGHT Then Return 0
+      If x < 0 Or x >= FLOOR_WIDTH Then Return 0
       ' While blind, every cell reads as unseen. The remembered map itself is kept.
       If DoStatus = DO_STATUS_TYPE.BLIND Then Return 0
       Return bLook(y, x)
@@ -887,7 +887,7 @@ nLoop1:
         If item.EquipPart = EQUIP_PART.ACCESSORY Then
           If item.Count <= 0 Then
             '電池切れ
-            If sEquipEffect.iArmorEff = 80 Then   'チェーンソー
+            If sEquipEffect.iArmorEff = ITEM_MODEL.ARMR_ECO Then   'エコスーツ
               If item.WasteBatt(True) Then fUpdate = True : Exit For
             Else
               If item.WasteBatt(False) Then fUpdate = True
@@ -917,7 +917,7 @@ nLoop1:
       ' Unlike UpdateStatus, this draws from the first accessory whatever its Count.
       For Each item As clsItem In arItem
         If item.EquipPart = EQUIP_PART.ACCESSORY Then
-          If sEquipEffect.iArmorEff = 80 Then   'チェーンソー
+          If sEquipEffect.iArmorEff = ITEM_MODEL.ARMR_ECO Then   'エコスーツ
             If item.WasteBatt(True) Then fUpdate = True : Exit For
           Else
             If item.WasteBatt(False) Then fUpdate = True
@@ -962,7 +962,7 @@ nLoop1:
       Case Else
         sEquipEffect.eAttProp = ATTPROP_TYPE.NONE : sEquipEffect.iAttPropValue = 0
     End Select
-    sEquipEffect.iArmor = Def : sEquipEffect.iHit = 8 : sEquipEffect.iEscape = Escape
+    sEquipEffect.iArmor = Def : sEquipEffect.iHit = DEFAULT_HITRATE : sEquipEffect.iEscape = Escape
     '200/HP回復時間(HpMaxが大きいほど回復が速い)
     sEquipEffect.iRecovery = 1 : If 200 > HpMax Then sEquipEffect.iRecovery = 200 \ HpMax
     sEquipEffect.iCritRate = 0 : sEquipEffect.iResistFire = FireResist
@@ -978,8 +978,8 @@ nLoop1:
             sEquipEffect.iWepon += item.Att + item.Ext : sEquipEffect.iWepSide = item.Side
             sEquipEffect.eAttProp = CType(item.Prop, ATTPROP_TYPE) : sEquipEffect.iAttPropValue = item.Param1
             Select Case item.FormType
-              Case FORM_TYPE.HAMMER : sEquipEffect.iHit = 6 '命中率-2
-              Case FORM_TYPE.LANCE : sEquipEffect.iCritRate = 8 '(100/8)%Crit
+              Case FORM_TYPE.HAMMER : sEquipEffect.iHit = HAMMER_HITRATE '命中率-2
+              Case FORM_TYPE.LANCE : sEquipEffect.iCritRate = LANCE_CRITRATE '(100/8)%Crit
             End Select
             ' This quarters the whole weapon total, base Att included. Att 4 plus item 8 gives 12,
             ' then 3.
@@ -988,19 +988,19 @@ nLoop1:
             sEquipEffect.iArmor += item.Def
             ' Ext goes to armor for Prop 0 and to magic defense for Prop 1. Other Prop values add
             ' nothing.
-            If item.Prop = 0 Then : sEquipEffect.iArmor += item.Ext
-            ElseIf item.Prop = 1 Then : sEquipEffect.iMgcDef += item.Ext
+            If item.Prop = DEFPROP_TYPE.PHYSIC Then : sEquipEffect.iArmor += item.Ext
+            ElseIf item.Prop = DEFPROP_TYPE.MASIC Then : sEquipEffect.iMgcDef += item.Ext
             End If
             sEquipEffect.iShildEff = item.Model
           Case EQUIP_PART.BODY
             sEquipEffect.iArmor += item.Def
-            If item.Prop = 0 Then : sEquipEffect.iArmor += item.Ext
-            ElseIf item.Prop = 1 Then : sEquipEffect.iMgcDef += item.Ext
+            If item.Prop = DEFPROP_TYPE.PHYSIC Then : sEquipEffect.iArmor += item.Ext
+            ElseIf item.Prop = DEFPROP_TYPE.MASIC Then : sEquipEffect.iMgcDef += item.Ext
             End If
             Select Case item.Model
-              Case 79 : sEquipEffect.iResistFire += item.Param1
-              Case 77 : sEquipEffect.iResistThunder += item.Param1
-              Case 80 : sEquipEffect.iArmorEff = item.Model
+              Case ITEM_MODEL.ARMR_FIRE_RESIST : sEquipEffect.iResistFire += item.Param1
+              Case ITEM_MODEL.ARMR_THUNDER_RESIST : sEquipEffect.iResistThunder += item.Param1
+              Case ITEM_MODEL.ARMR_ECO : sEquipEffect.iArmorEff = item.Model
               Case 78 'スーツパーツ
             End Select
           Case EQUIP_PART.ACCESSORY                  'ACCESSORY（効果常時発揮）
@@ -1049,34 +1049,34 @@ nLoop1:
       Dim msg As String = ""
 
       Select Case TurnStatus
-        Case TURN_STATUS_TYPE.QUICK : msg &= STS_(16) & " " '"早い"
-        Case TURN_STATUS_TYPE.SLOW : msg &= STS_(15) & " " '"遅い"
+        Case TURN_STATUS_TYPE.QUICK : msg &= STS_(STS_NO.TURN_QUICK) & " " '"早い"
+        Case TURN_STATUS_TYPE.SLOW : msg &= STS_(STS_NO.TURN_SLOW) & " " '"遅い"
       End Select
       Select Case StrStatus
-        Case STR_STATUS_TYPE.HULF : msg &= STS_(17) & " " '"衰時"
-        Case STR_STATUS_TYPE.DBL : msg &= STS_(18) & " " '"強時"
+        Case STR_STATUS_TYPE.HULF : msg &= STS_(STS_NO.STR_HULF) & " " '"衰時"
+        Case STR_STATUS_TYPE.DBL : msg &= STS_(STS_NO.STR_DBL) & " " '"強時"
       End Select
       Select Case DoStatus
-        Case DO_STATUS_TYPE.BLIND : msg &= STS_(19) & " " '"盲目"
-        Case DO_STATUS_TYPE.PARALYZE : msg &= STS_(20) & " " '"麻痺"
-        Case DO_STATUS_TYPE.CONFUSION : msg &= STS_(21) & " " '"混乱"
-        Case DO_STATUS_TYPE.CHARM : msg &= STS_(22) & " " '"魅了"
-        Case DO_STATUS_TYPE.SLEEP_NATURE : msg &= STS_(24) & " " '"眠る"
-        Case DO_STATUS_TYPE.SLEEP_SWITCH : msg &= STS_(24) & " " '"眠る"
-        Case DO_STATUS_TYPE.BERSERK : msg &= STS_(23) & " " '"暴走"
+        Case DO_STATUS_TYPE.BLIND : msg &= STS_(STS_NO.DO_BLIND) & " " '"盲目"
+        Case DO_STATUS_TYPE.PARALYZE : msg &= STS_(STS_NO.DO_PARALYZE) & " " '"麻痺"
+        Case DO_STATUS_TYPE.CONFUSION : msg &= STS_(STS_NO.DO_CONFUSION) & " " '"混乱"
+        Case DO_STATUS_TYPE.CHARM : msg &= STS_(STS_NO.DO_CHARM) & " " '"魅了"
+        Case DO_STATUS_TYPE.SLEEP_NATURE : msg &= STS_(STS_NO.DO_SLEEP) & " " '"眠る"
+        Case DO_STATUS_TYPE.SLEEP_SWITCH : msg &= STS_(STS_NO.DO_SLEEP) & " " '"眠る"
+        Case DO_STATUS_TYPE.BERSERK : msg &= STS_(STS_NO.DO_BERSERK) & " " '"暴走"
         Case Else
       End Select
       Select Case BindStatus
-        Case BIND_STATUS_TYPE.SEAL_ATTACK : msg &= STS_(25) & " " '"攻撃封"
-        Case BIND_STATUS_TYPE.SEAL_MOVE : msg &= STS_(26) & " " '"移動封"
-        Case BIND_STATUS_TYPE.SEAL_ABILITY : msg &= STS_(27) & " " '"能力封"
-        Case BIND_STATUS_TYPE.SEAL_RECOVERY : msg &= STS_(28) & " " '"回復封"
+        Case BIND_STATUS_TYPE.SEAL_ATTACK : msg &= STS_(STS_NO.SEAL_ATTACK) & " " '"攻撃封"
+        Case BIND_STATUS_TYPE.SEAL_MOVE : msg &= STS_(STS_NO.SEAL_MOVE) & " " '"移動封"
+        Case BIND_STATUS_TYPE.SEAL_ABILITY : msg &= STS_(STS_NO.SEAL_ABILITY) & " " '"能力封"
+        Case BIND_STATUS_TYPE.SEAL_RECOVERY : msg &= STS_(STS_NO.SEAL_RECOVERY) & " " '"回復封"
       End Select
       Select Case HealthStatus
-        Case HEALTH_STATUS_TYPE.POSION : msg &= STS_(29) & " " '"毒"
+        Case HEALTH_STATUS_TYPE.POSION : msg &= STS_(STS_NO.HEALTH_POSION) & " " '"毒"
       End Select
 
-      If msg.Length <= 0 Then msg = STS_(14) '"通常"
+      If msg.Length <= 0 Then msg = STS_(STS_NO.NORMAL) '"通常"
       Return msg
     End Get
   End Property
@@ -1102,51 +1102,51 @@ nLoop1:
       Dim hpLevel As Integer = LevelHp, fuelLevel As Integer = LevelFuel
 
       msg = Name & " "
-      msg &= STS_(3) & ":" '生命力
+      msg &= STS_(STS_NO.HP) & ":" '生命力
       ' Bands are strictly above 80, 50 and 20. So 81 to 100, 51 to 80, 21 to 50, and 20 or less
       ' each get their own word.
-      If hpLevel > 80 Then           '80%
-        msg &= HP_LEVEL_(0) '元気
-      ElseIf hpLevel > 50 Then       '50%
-        msg &= HP_LEVEL_(1) 'やや疲れ
-      ElseIf hpLevel > 20 Then       '20%
-        msg &= HP_LEVEL_(2) '著しく疲れ
+      If hpLevel > DL_GOOD Then           '80%
+        msg &= HP_LEVEL_(HP_LEVEL.FINE) '元気
+      ElseIf hpLevel > DL_LOW Then       '50%
+        msg &= HP_LEVEL_(HP_LEVEL.GOOD) 'やや疲れ
+      ElseIf hpLevel > DL_DANGER Then       '20%
+        msg &= HP_LEVEL_(HP_LEVEL.LOW) '著しく疲れ
       Else
-        msg &= HP_LEVEL_(3) '瀕死
+        msg &= HP_LEVEL_(HP_LEVEL.DANGER) '瀕死
       End If
       If detail_flg Then
         msg &= "(" & Hp & "/" & HpMax & ")" '表示
       End If
 
-      msg &= " " & STS_(4) & ":" '体力
-      If fuelLevel > 80 Then           '80%
-        msg &= FL_LEVEL_(0) '満腹
-      ElseIf fuelLevel > 50 Then      '50%
-        msg &= FL_LEVEL_(1) 'まだ大丈夫
-      ElseIf fuelLevel > 20 Then      '20%
-        msg &= FL_LEVEL_(2) '空腹
+      msg &= " " & STS_(STS_NO.FUEL) & ":" '体力
+      If fuelLevel > DL_GOOD Then           '80%
+        msg &= FL_LEVEL_(FL_LEVEL.FINE) '満腹
+      ElseIf fuelLevel > DL_LOW Then      '50%
+        msg &= FL_LEVEL_(FL_LEVEL.GOOD) 'まだ大丈夫
+      ElseIf fuelLevel > DL_DANGER Then      '20%
+        msg &= FL_LEVEL_(FL_LEVEL.LOW) '空腹
       Else
-        msg &= FL_LEVEL_(3) '飢餓
+        msg &= FL_LEVEL_(FL_LEVEL.DANGER) '飢餓
       End If
       If detail_flg Then
         ' Stamina is shown in hundreds, so 2350 out of 5000 prints as (23/50).
         msg &= "(" & Stamina \ 100 & "/" & StaminaMax \ 100 & ")" '表示
       End If
 
-      msg &= " " & STS_(13) & ":" '友好度
+      msg &= " " & STS_(STS_NO.FRI) & ":" '友好度
       ' Friendship shows three bands: above 7, 2 to 7, and 0 or 1.
       If FriendLevel > 7 Then   '7
-        msg &= FRIEND_LEVEL_(2) 'ベッタリ
+        msg &= FRIEND_LEVEL_(FRD_LEVEL.HIGH) 'ベッタリ
       ElseIf FriendLevel > 1 Then '1
-        msg &= FRIEND_LEVEL_(1) 'こなれ顔
+        msg &= FRIEND_LEVEL_(FRD_LEVEL.MID) 'こなれ顔
       Else
-        msg &= FRIEND_LEVEL_(0) 'カタサ顔
+        msg &= FRIEND_LEVEL_(FRD_LEVEL.LOW) 'カタサ顔
       End If
       If detail_flg Then
         msg &= "(" & FriendLevel & ")" '表示
       End If
 
-      msg &= " " & STS_(11) & ":" & StatusMsg '状態_改行はForm側で処理
+      msg &= " " & STS_(STS_NO.STATUS) & ":" & StatusMsg '状態_改行はForm側で処理
 
       Return True
     Catch ex As Exception
