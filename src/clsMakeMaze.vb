@@ -187,7 +187,7 @@ Public Class clsMakeMaze
         ' of 0 keeps the current fence thickness.
         If bR < RAMIFY_MIN Then
             bRamify = RAMIFY_MIN
-        ElseIf bR < HEIGHT_MAX Then
+        ElseIf bR < RAMIFY_MAX Then
             bRamify = bR
         End If
         If bT > 0 Then bThick = bT
