@@ -18,7 +18,7 @@ Imports System.Collections.Generic
 
 	'＠クラスのインスタンス作成
 	Public Sub New()
-		ReDim cResult(10)
+		ReDim cResult(RANK_MAX)
 
 		'ランク内データのインスタンス作成
 		For i As Integer = 1 To UBound(cResult)

@@ -258,7 +258,7 @@ Module mdlDraw
         iaDark.SetColorMatrix(cmDark)
 
         'フロア全体(80x80)と表示用バッファ
-        imgFloorBase = New Bitmap(80 * FLOORTIP_WIDTH, 80 * FLOORTIP_WIDTH)
+        imgFloorBase = New Bitmap(clsConst.FLOOR_WIDTH * FLOORTIP_WIDTH, clsConst.FLOOR_HEIGHT * FLOORTIP_WIDTH)
         gFloorBase = Graphics.FromImage(imgFloorBase)
         imgFloorBuf = New Bitmap(frmMain.PBFLOOR_WIDTH, frmMain.PBFLOOR_HEIGHT)
         gFloorBuf = Graphics.FromImage(imgFloorBuf)
@@ -327,8 +327,8 @@ Module mdlDraw
         Dim y As Integer, x As Integer
 
         Call InitFloorBase()
-        For y = 0 To 79
-            For x = 0 To 79
+        For y = 0 To clsConst.FLOOR_HEIGHT - 1
+            For x = 0 To clsConst.FLOOR_WIDTH - 1
                 If cGD.cFloor.GetFind(y, x) > 0 Then
                     Call UpdateFloorBase(y, x)
                 End If
@@ -344,9 +344,9 @@ Module mdlDraw
     Public Sub UpdateFloorBase(ByVal y As Integer, ByVal x As Integer)
         Dim t As Integer, pIndex As Byte
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= clsConst.FLOOR_HEIGHT Then
                 Exit Sub
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= clsConst.FLOOR_WIDTH Then
                 Exit Sub
             End If
 
@@ -405,8 +405,8 @@ Module mdlDraw
         Dim y As Integer, x As Integer
 
         Call InitMapBase()
-        For y = 0 To 79
-            For x = 0 To 79
+        For y = 0 To clsConst.FLOOR_HEIGHT - 1
+            For x = 0 To clsConst.FLOOR_WIDTH - 1
                 If cGD.cFloor.GetFind(y, x) > 0 Then
                     Call UpdateMapBase(y, x)
                 End If
@@ -422,9 +422,9 @@ Module mdlDraw
         Dim pType As clsConst.PLANT_TYPE, n As Integer
 
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= clsConst.FLOOR_HEIGHT Then
                 Exit Sub
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= clsConst.FLOOR_WIDTH Then
                 Exit Sub
             End If
 
@@ -517,13 +517,13 @@ Module mdlDraw
         'フロアタイル画像の描画
         For j = 0 To FLOOR_V_HEIGHT
             y = myY - FLOOR_OFFSET_H + j
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= clsConst.FLOOR_HEIGHT Then
                 'フロア拡張のための座標調整
                 '何もしない
             Else
                 For i = 0 To FLOOR_V_WIDTH
                     x = myX - FLOOR_OFFSET_W + i
-                    If x < 0 Or x >= 80 Then
+                    If x < 0 Or x >= clsConst.FLOOR_WIDTH Then
                         'フロア拡張のための座標調整
                         '何もしない
                     Else
@@ -573,15 +573,15 @@ Module mdlDraw
         ' The sound follows the attacker's index. The player sounds armed only when a weapon is
         ' equipped, and indices above 60 play nothing.
         Select Case tChara.Index
-            Case 1
+            Case clsConst.CHARA_INDEX.PLAYER
                 If cPlayer.sEquipEffect.iWepon > 0 Then
                     Call PlaySE(SE_TYPE.ATK_WEAPON)
                 Else
                     Call PlaySE(SE_TYPE.ATK_SUP)
                 End If
-            Case 2 To 10
+            Case clsConst.CHARA_INDEX.SUP_START To clsConst.CHARA_INDEX.SUP_END
                 Call PlaySE(SE_TYPE.ATK_SUP)
-            Case 11 To 60
+            Case clsConst.CHARA_INDEX.ENEMY_START To clsConst.CHARA_INDEX.ENEMY_END
                 Call PlaySE(SE_TYPE.ATK_ENEMY)
         End Select
 
@@ -656,13 +656,13 @@ Module mdlDraw
         'フロアタイル画像の描画
         For j = 0 To FLOOR_V_HEIGHT
             y = lY - FLOOR_OFFSET_H + j
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= clsConst.FLOOR_HEIGHT Then
                 'フロア拡張のための座標調整
                 '何もしない
             Else
                 For i = 0 To FLOOR_V_WIDTH
                     x = lX - FLOOR_OFFSET_W + i
-                    If x < 0 Or x >= 80 Then
+                    If x < 0 Or x >= clsConst.FLOOR_WIDTH Then
                         'フロア拡張のための座標調整
                         '何もしない
                     Else
@@ -809,13 +809,13 @@ Module mdlDraw
         'フロアタイル画像の描画
         For j = 0 To FLOOR_V_HEIGHT
             ay = myY - FLOOR_OFFSET_H + j
-            If ay < 0 Or ay >= 80 Then
+            If ay < 0 Or ay >= clsConst.FLOOR_HEIGHT Then
                 'フロア拡張のための座標調整
                 '何もしない
             Else
                 For i = 0 To FLOOR_V_WIDTH
                     ax = myX - FLOOR_OFFSET_W + i
-                    If ax < 0 Or ax >= 80 Then
+                    If ax < 0 Or ax >= clsConst.FLOOR_WIDTH Then
                         'フロア拡張のための座標調整
                         '何もしない
                     Else
@@ -863,16 +863,15 @@ Module mdlDraw
             aImg = imgFireArrow(dir)
         End If
 
-        ' The 5 matches FLOOR_OFFSET and the 11 matches the view size. For example, throwing from
-        ' y = myY + 2 starts at row 7.
-        ay = y - (myY - 5)
-        ax = x - (myX - 5)
+        ' For example, throwing from y = myY + 2 starts at row 7.
+        ay = y - (myY - FLOOR_OFFSET_H)
+        ax = x - (myX - FLOOR_OFFSET_W)
         ' Each step redraws the clean buffer first, which erases the previous position. Steps
         ' outside the 11 x 11 view draw nothing but still advance, so a throw that starts off
         ' screen appears once it enters the view. A len of 0 or less draws nothing.
         For i = 1 To len
-            If ay < 0 Or ay >= 11 Then
-            ElseIf ax < 0 Or ax >= 11 Then
+            If ay < 0 Or ay >= FLOOR_V_HEIGHT Then
+            ElseIf ax < 0 Or ax >= FLOOR_V_WIDTH Then
             Else
                 gFloor.DrawImage(imgFloorBuf, 0, 0)
                 gFloor.DrawImage(aImg, _
@@ -920,8 +919,8 @@ Module mdlDraw
             ' baseH and baseW cover the floor from the clamped start through myY+5 or myX+5, in 32
             ' px base pixels. For example, with myY = 2, displayY0 = 0 and baseH = (11 - 5 - 0 +
             ' 2) * 32 = 256, which is eight rows.
-            baseH = (11 - FLOOR_OFFSET_H - displayY0 + myY) * FLOORTIP_WIDTH
-            baseW = (11 - FLOOR_OFFSET_W - displayX0 + myX) * FLOORTIP_WIDTH
+            baseH = (FLOOR_V_HEIGHT - FLOOR_OFFSET_H - displayY0 + myY) * FLOORTIP_WIDTH
+            baseW = (FLOOR_V_WIDTH - FLOOR_OFFSET_W - displayX0 + myX) * FLOORTIP_WIDTH
             ' bufY0 moves the slice down when the player is near the top edge, so the player stays
             ' in view row 5. With myY = 2 it is (5 - 2) * 60 = 180, which leaves three black rows
             ' above the floor.
@@ -931,8 +930,8 @@ Module mdlDraw
             If bufX0 < 0 Then bufX0 = 0
             ' bufH and bufW take the same rows and columns as baseH and baseW, scaled from 32 px
             ' to 60 px tiles. With myY = 2 that gives eight rows, 8 * 60 = 480.
-            bufH = (11 - FLOOR_OFFSET_H - displayY0 + myY) * FLOORTIP_V_WIDTH
-            bufW = (11 - FLOOR_OFFSET_W - displayX0 + myX) * FLOORTIP_V_WIDTH
+            bufH = (FLOOR_V_HEIGHT - FLOOR_OFFSET_H - displayY0 + myY) * FLOORTIP_V_WIDTH
+            bufW = (FLOOR_V_WIDTH - FLOOR_OFFSET_W - displayX0 + myX) * FLOORTIP_V_WIDTH
             gFloorBuf.Clear(Color.Black)
             gFloorBuf.DrawImage(imgFloorBase, _
                         New Rectangle(bufX0, bufY0, bufW, bufH), _
@@ -967,9 +966,9 @@ Module mdlDraw
                 End If
                 'キャラクタ視界処理
                 '他キャラを追加
-                For i = 0 To 10
+                For i = 0 To FLOOR_V_HEIGHT - 1
                     y = myY - FLOOR_OFFSET_H + i
-                    For j = 0 To 10
+                    For j = 0 To FLOOR_V_WIDTH - 1
                         x = myX - FLOOR_OFFSET_W + j
                         If cPlayer.GetLook(y, x) <= 0 Then
                             iDarkFilter(i, j) = 1
@@ -987,7 +986,7 @@ Module mdlDraw
                             For k = 0 To UBound(FIRE_SCOPE_Y)
                                 ch_y = i + FIRE_SCOPE_Y(k)
                                 ch_x = j + FIRE_SCOPE_X(k)
-                                If ch_y >= 0 And ch_y < 11 And ch_x >= 0 And ch_x < 11 Then
+                                If ch_y >= 0 And ch_y < FLOOR_V_HEIGHT And ch_x >= 0 And ch_x < FLOOR_V_WIDTH Then
                                     iDarkFilter(ch_y, ch_x) = 0
                                 End If
                             Next k
@@ -1000,7 +999,7 @@ Module mdlDraw
                                 For k = 0 To UBound(FIRE_SCOPE_Y)
                                     ch_y = i + FIRE_SCOPE_Y(k)
                                     ch_x = j + FIRE_SCOPE_X(k)
-                                    If ch_y >= 0 And ch_y < 11 And ch_x >= 0 And ch_x < 11 Then
+                                    If ch_y >= 0 And ch_y < FLOOR_V_HEIGHT And ch_x >= 0 And ch_x < FLOOR_V_WIDTH Then
                                         iDarkFilter(ch_y, ch_x) = 0
                                     End If
                                 Next k
@@ -1012,13 +1011,13 @@ Module mdlDraw
             'フロア拡張による更新
             For j = 0 To FLOOR_V_HEIGHT - 1
                 y = (myY - FLOOR_OFFSET_H + j)
-                If y < 0 Or y >= 80 Then
+                If y < 0 Or y >= clsConst.FLOOR_HEIGHT Then
                     'フロア拡張のための座標調整
                     '何もしない
                 Else
                     For i = 0 To FLOOR_V_WIDTH - 1
                         x = (myX - FLOOR_OFFSET_W + i)
-                        If x < 0 Or x >= 80 Then
+                        If x < 0 Or x >= clsConst.FLOOR_WIDTH Then
                             'フロア拡張のための座標調整
                             '何もしない
                         Else
@@ -1068,7 +1067,7 @@ Module mdlDraw
                             ' This marker sits outside the found check, so it can appear on
                             ' unexplored cells. It only appears where GetLook is exactly 0 and the
                             ' index is above player_index.
-                            If cPlayer.sEquipEffect.iHtEff = 88 And _
+                            If cPlayer.sEquipEffect.iHtEff = clsConst.ITEM_MODEL.HT_THERMOGRAPHY And _
                                         cPlayer.GetLook(y, x) = 0 And ch_index2 > player_index Then
                                 'ＮＰＣが怒っていてプレイヤの視界内にいない場合
                                 gFloorBuf.DrawImage(imgCharaTip(CT_INDEX.THERMO), dstArea)
@@ -1084,8 +1083,8 @@ Module mdlDraw
             If imgMapBuf IsNot Nothing Then imgMapBuf.Dispose()
             imgMapBuf = imgMapBase.Clone
             gMapBuf = Graphics.FromImage(imgMapBuf)
-            For j = 0 To 79
-                For i = 0 To 79
+            For j = 0 To clsConst.FLOOR_HEIGHT - 1
+                For i = 0 To clsConst.FLOOR_WIDTH - 1
                     If cGD.SearchMode = True OrElse cGD.cFloor.GetFind(j, i) > 0 Then
                         'すでに訪問済もしくは捜索中ならば
                         'マップの描画
@@ -1110,19 +1109,19 @@ Module mdlDraw
                                 ' The index ranges match the attack sounds: 1 is the player, 2 to
                                 ' 10 are supporters, and 11 to 60 are enemies. Other indices get
                                 ' no mark.
-                                Case 1
+                                Case clsConst.CHARA_INDEX.PLAYER
                                     'プレイヤ
                                     gMapBuf.DrawRectangle(penCharaPlayer, _
                                         i * mdlDraw.MAPTIP_WIDTH, _
                                         j * mdlDraw.MAPTIP_WIDTH, _
                                         mdlDraw.MAPTIP_WIDTH - 1, mdlDraw.MAPTIP_WIDTH - 1)
-                                Case 2 To 10
+                                Case clsConst.CHARA_INDEX.SUP_START To clsConst.CHARA_INDEX.SUP_END
                                     'サポート効用中の味方
                                     gMapBuf.DrawRectangle(penCharaSup, _
                                         i * mdlDraw.MAPTIP_WIDTH, _
                                         j * mdlDraw.MAPTIP_WIDTH, _
                                         mdlDraw.MAPTIP_WIDTH - 1, mdlDraw.MAPTIP_WIDTH - 1)
-                                Case 11 To 60
+                                Case clsConst.CHARA_INDEX.ENEMY_START To clsConst.CHARA_INDEX.ENEMY_END
                                     '敵キャラクタ
                                     gMapBuf.DrawRectangle(penCharaEnemy, _
                                         i * mdlDraw.MAPTIP_WIDTH, _
@@ -1205,17 +1204,17 @@ Module mdlDraw
         Next
 
         '装備してるアイテムによる画像切り換え処理
-        DrawSettingPlayer(imgCharaTip(144), sex, hair, costume, wep, shld, arw, bow)
+        DrawSettingPlayer(imgCharaTip(CT_INDEX.PLAYER), sex, hair, costume, wep, shld, arw, bow)
         ' Compose first, then key out the top-left colour, which is the Lime from Clear unless a
         ' layer covers that pixel. Slots 144 and 145 are the PLAYER and PET tips and are
         ' overwritten in place.
-        col = imgCharaTip(144).GetPixel(0, 0)
-        imgCharaTip(144).MakeTransparent(col)
+        col = imgCharaTip(CT_INDEX.PLAYER).GetPixel(0, 0)
+        imgCharaTip(CT_INDEX.PLAYER).MakeTransparent(col)
 
         'ペットによる画像切り換え処理
-        DrawSettingPet(imgCharaTip(145), pet)
-        col = imgCharaTip(145).GetPixel(0, 0)
-        imgCharaTip(145).MakeTransparent(col)
+        DrawSettingPet(imgCharaTip(CT_INDEX.PET), pet)
+        col = imgCharaTip(CT_INDEX.PET).GetPixel(0, 0)
+        imgCharaTip(CT_INDEX.PET).MakeTransparent(col)
 
     End Sub
 

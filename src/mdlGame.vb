@@ -6,7 +6,7 @@ Module mdlGame
 
 #Region "変数・定数宣言"
     '"""主人公キャラのインデックス番号"""
-    Public player_index As Byte = 1
+    Public player_index As Byte = CHARA_INDEX.PLAYER
     Public cPlayer As clsChara
 
     Public cCommon As clsCommon
@@ -67,7 +67,7 @@ Module mdlGame
         Try
             With CType(cGD.htChara.Item(c_index), clsChara)
                 If .DoStatus = DO_STATUS_TYPE.SLEEP_NATURE Or .DoStatus = DO_STATUS_TYPE.SLEEP_SWITCH Then
-                    eff = 81
+                    eff = mdlDraw.CT_INDEX.EFF_SLEEP
                 Else
                     eff = 0
                 End If
@@ -119,10 +119,10 @@ Module mdlGame
                 .cFloor.InitDungeon()
                 .cGameResult.Init()
             End With
-            Dim wc As New clsChara(1)
+            Dim wc As New clsChara(CHARA_MODEL.PLAYER)
             Call mdlStatic.GetCharaProp(wc)
             wc.Index = player_index
-            wc.SetFloorScope(80, 80)
+            wc.SetFloorScope(FLOOR_HEIGHT, FLOOR_WIDTH)
             wc.Name = frmSetting.tbPlayerName.Text
             wc.Dir = clsConst.DIRECTION.N
             wc.UpdateEquipEffect()
@@ -135,9 +135,9 @@ Module mdlGame
                 .iFunds = 0
                 .htConceptItem.Clear() '前のゲームの識別・命名を持ち越さない
                 '●初期アイテム設定
-                Call TakeItem(146) '剣
+                Call TakeItem(ITEM_MODEL.BALL_IGNITE) '火炎薬品
                 If Not frmSetting.cbWithoutPet.Checked Then
-                    wc_index = CreateNPC(ATTACH_TYPE.PLAYER, 2)
+                    wc_index = CreateNPC(ATTACH_TYPE.PLAYER, CHARA_MODEL.DOG)
                     If wc_index > 0 Then
                         With CType(.htChara.Item(wc_index), clsChara)
                             .Name = frmSetting.tbPetName.Text
@@ -195,8 +195,8 @@ Module mdlGame
         Dim wSet As Integer
         Try
             '●NPCの削除
-            Dim wc_index As Byte = 11
-            Do While wc_index <= 60
+            Dim wc_index As Byte = CHARA_INDEX.ENEMY_START
+            Do While wc_index <= CHARA_INDEX.ENEMY_END
                 If cGD.htChara.Contains(wc_index) Then
                     cGD.htChara.Remove(wc_index)
                 End If
@@ -219,7 +219,7 @@ Module mdlGame
 
             End If
 
-            cGD.iMapTipPatanNo = cCommon.ShakeDice(6) - 1
+            cGD.iMapTipPatanNo = cCommon.ShakeDice(mdlDraw.MAP_TIP_PATAN_MAX) - 1
             mdlDraw.MapTipPatanNo = cGD.iMapTipPatanNo
 
             Call mdlDraw.InitFloorBase()
@@ -229,7 +229,7 @@ Module mdlGame
             cGD.LightMode = False
 
             If cGD.cFloor.FloorNo <= -25 And Not mdlItemEffect.IsHavingTarget() Then
-                Dim wt As New clsItem(1)
+                Dim wt As New clsItem(ITEM_MODEL.TARGET)
                 Call mdlStatic.GetItemProp(wt)
                 cGD.cFloor.GetSafePosition(wx, wy)
                 cGD.cFloor.PutItem(wt, wx, wy, True)
@@ -237,7 +237,7 @@ Module mdlGame
 
             With cGD.cFloor
                 'プレイヤーキャラの再配置
-                cPlayer.SetFloorScope(80, 80)
+                cPlayer.SetFloorScope(FLOOR_HEIGHT, FLOOR_WIDTH)
                 .GetSafePosition(wx, wy)
                 wSet = cGD.cFloor.SetChara(player_index, wx, wy, cPlayer)
                 frmMain.LastDir = DIRECTION.C
@@ -246,8 +246,8 @@ Module mdlGame
             End With
 
             'フレンズの再配置
-            wc_index = 2
-            Do While wc_index <= 10
+            wc_index = CHARA_INDEX.SUP_START
+            Do While wc_index <= CHARA_INDEX.SUP_END
                 If cGD.htChara.Contains(wc_index) Then
                     Dim wf As clsChara = CType(cGD.htChara.Item(wc_index), clsChara)
                     With wf
@@ -294,10 +294,10 @@ Module mdlGame
                     wi.UseCount = 0
                 End If
 
-                If wi.Model = 216 Then
+                If wi.Model = ITEM_MODEL.RAW_MEAT Then
                     wi.Strong -= 1
                     If wi.Strong <= 0 Then
-                        wi.Model = 217
+                        wi.Model = ITEM_MODEL.ROTTEN_MEAT
                         Call mdlStatic.GetItemProp(wi)
                     End If
                 End If
@@ -511,7 +511,7 @@ Module mdlGame
                 Dim wc_index As Byte
                 Dim wHp As Integer = cPlayer.Hp
                 'PC以外のキャラクター処理
-                For wc_index = 2 To 60
+                For wc_index = CHARA_INDEX.SUP_START To CHARA_INDEX.ENEMY_END
                     If Not cGD.htChara.Contains(wc_index) Then
                         Continue For
                     Else
@@ -646,7 +646,7 @@ Module mdlGame
                 Exit Function
             End If
             If cGD.cFloor.FloorNo >= 0 Then
-                Dim wi As clsItem = cGD.htConceptItem.Item(1)
+                Dim wi As clsItem = cGD.htConceptItem.Item(CInt(ITEM_MODEL.TARGET))
                 cGD.cGameResult.Comment = cCommon.FormatString(RES_(RES_NO.COMPLETE), wi.Name)
                 cGD.cGameResult.CommitDate = Date.Now()
                 cGD.cGameResult.ResultResume = ResumeType.COMPLETE
@@ -704,8 +704,8 @@ Module mdlGame
         End If
 
         If type = ATTACH_TYPE.PLAYER Then
-            Dim wn As Byte = 2
-            Do While wn <= 10
+            Dim wn As Byte = CHARA_INDEX.SUP_START
+            Do While wn <= CHARA_INDEX.SUP_END
                 If Not cGD.htChara.Contains(wn) Then
                     CreateNPC = wn
                     Exit Do
@@ -713,8 +713,8 @@ Module mdlGame
                 wn += 1
             Loop
         Else
-            Dim wn As Byte = 11
-            Do While wn <= 60
+            Dim wn As Byte = CHARA_INDEX.ENEMY_START
+            Do While wn <= CHARA_INDEX.ENEMY_END
                 If Not cGD.htChara.Contains(wn) Then
                     CreateNPC = wn
                     Exit Do
@@ -732,7 +732,7 @@ Module mdlGame
             End If
 
             wc.Index = CreateNPC
-            wc.SetFloorScope(80, 80)
+            wc.SetFloorScope(FLOOR_HEIGHT, FLOOR_WIDTH)
             wc.AttachType = type
 
             wc.UpdateEquipEffect()
@@ -748,14 +748,14 @@ Module mdlGame
             End If
 
             If (wc.RaceType = RACE_TYPE.BEAST Or wc.RaceType = RACE_TYPE.BIRD Or wc.RaceType = RACE_TYPE.CRUST Or wc.RaceType = RACE_TYPE.DRAGON Or wc.RaceType = RACE_TYPE.LIZARD) _
-            AndAlso (cCommon.DiceEqual(5, 2, 2) And type = ATTACH_TYPE.ENEMY) Then
-                Dim wi As New clsItem(216)
+            AndAlso (cCommon.DiceEqual(MEAT_DROP_RATE, 2, 2) And type = ATTACH_TYPE.ENEMY) Then
+                Dim wi As New clsItem(ITEM_MODEL.RAW_MEAT)
                 Call mdlStatic.GetItemProp(wi)
                 wi.String1 = wc.Name
                 wc.arItem.Add(wi)
             End If
 
-            If cCommon.DiceEqual(12, 2, 2) Then
+            If cCommon.DiceEqual(ETC_DROP_RATE, 2, 2) Then
                 Dim wi As New clsItem(mdlStatic.GetItemModelNo(cGD.cFloor.FloorNo))
                 If mdlStatic.GetItemProp(wi) Then wc.arItem.Add(wi) Else wi = Nothing
             End If
@@ -792,13 +792,13 @@ Module mdlGame
         Dim wNPCs As Integer = 0
         'NPC存在数のカウント（味方を除く）
         For Each wc_index In cGD.htChara.Keys
-            If wc_index >= 11 And wc_index <= 60 Then
+            If wc_index >= CHARA_INDEX.ENEMY_START And wc_index <= CHARA_INDEX.ENEMY_END Then
                 wNPCs += 1
             End If
         Next
-        If wNPCs < 10 Then
+        If wNPCs < ENEMY_MIN Then
             wCreate = True
-        ElseIf wNPCs < 30 Then
+        ElseIf wNPCs < ENEMY_MAX Then
             If cCommon.DiceEqual(6, 2, 2) Then
                 wCreate = True
             End If
@@ -941,7 +941,7 @@ Module mdlGame
                 Dim wRes As ACTION_RESULT
                 Select Case act.Command
                     Case ACTION_TYPE.REST
-                        wct = 4
+                        wct = STMN_WAIT
                         act.Command = ACTION_TYPE.WAIT
 
                     Case ACTION_TYPE.TRUN '「向き変え」でターンを消費しない
@@ -971,7 +971,7 @@ Module mdlGame
                         ElseIf wRes = ACTION_RESULT.NEGO Then
                             If mdlCharaAction.HandleNego(player_index) Then
                                 act.Command = ACTION_TYPE.WAIT
-                                wct = 12
+                                wct = STMN_ACTION
                             Else
                                 ActionPlayer = False
                                 Exit Function
@@ -982,7 +982,7 @@ Module mdlGame
 
                             cGD.cFloor.UpdateNPCGoal(player_index, cGD)
                             mdlCharaAction.HandleFoot(player_index, False, True)
-                            wct = 8
+                            wct = STMN_WALK
                             act.Command = ACTION_TYPE.WAIT
                         End If
                     Case ACTION_TYPE.DASH
@@ -1003,12 +1003,12 @@ Module mdlGame
 
                         If wRes = ACTION_RESULT.NEGO Then
                             ActionPlayer = mdlCharaAction.HandleNego(player_index)
-                            wct = 12
+                            wct = STMN_ACTION
                             act.Command = ACTION_TYPE.WAIT
                         Else
 
                             cGD.cFloor.UpdateNPCGoal(player_index, cGD)
-                            wct = 8
+                            wct = STMN_WALK
                             If mdlCharaAction.HandleFoot(player_index, False, False) Then
                                 Dashed = False
                                 act.Command = ACTION_TYPE.WAIT
@@ -1022,7 +1022,7 @@ Module mdlGame
 
                         End If
                     Case ACTION_TYPE.LONG_REST
-                        wct = 4
+                        wct = STMN_WAIT
                         If cPlayer.Hp = cPlayer.HpMax Then
                             act.Command = ACTION_TYPE.WAIT
                         ElseIf cPlayer.Stamina * 100 \ cPlayer.StaminaMax <= 20 Then
@@ -1033,7 +1033,7 @@ Module mdlGame
                     Case ACTION_TYPE.SHOOT
                         Dim wShot As Boolean = mdlItemEffect.Shoot(player_index)
                         ActionPlayer = wShot
-                        If wShot Then wct = 12
+                        If wShot Then wct = STMN_ACTION
                         act.Command = ACTION_TYPE.WAIT
 
                     Case ACTION_TYPE.FACE '前方を確認
@@ -1042,15 +1042,15 @@ Module mdlGame
                             cPlayer.Dir = cCommon.ShakeDice(8)
                         End If
                         ActionPlayer = mdlCharaAction.HandleFace(player_index)
-                        wct = 4
+                        wct = STMN_WAIT
                         act.Command = ACTION_TYPE.WAIT
                     Case ACTION_TYPE.FOOT '足下を確認
                         ActionPlayer = mdlCharaAction.HandleFoot(player_index, True, True)
-                        wct = 4
+                        wct = STMN_WAIT
                         act.Command = ACTION_TYPE.WAIT
                     Case ACTION_TYPE.KINDLING
                         ActionPlayer = mdlCharaAction.HandleKindling(player_index)
-                        wct = 12
+                        wct = STMN_ACTION
                         act.Command = ACTION_TYPE.WAIT
                     Case ACTION_TYPE.NEXT_FLOOR
                         Call mdlStatic.PlaySE(SE_TYPE.FOOTSTEP)
@@ -1165,7 +1165,7 @@ Module mdlGame
 
                     Case ACTION_TYPE.USE_ITEM
                         If mdlItemEffect.UseItem(act) Then
-                            wct = 12
+                            wct = STMN_ACTION
                         Else
                             ActionPlayer = False
                             Exit Function
@@ -1249,7 +1249,7 @@ Module mdlGame
                 '常に処理=============================================
 
                 'HT置きにマップがある
-                If cGD.bPrize <= 0 And cPlayer.sEquipEffect.iHtEff = 92 Then
+                If cGD.bPrize <= 0 And cPlayer.sEquipEffect.iHtEff = ITEM_MODEL.HT_PRIZE Then
                     If cCommon.DiceEqual(cPlayer.sEquipEffect.iHtEffValue, 2, 2) Then
                         cGD.bPrize += 1
                     End If
@@ -1294,21 +1294,21 @@ Module mdlGame
 
                             wResult = mdlCharaAction.HandleWalk(c_index)
                             If wResult = ACTION_RESULT.COMP Then
-                                wct = 8
+                                wct = STMN_WALK
                                 Call mdlCharaAction.HandleFoot(c_index, False, False)
 
                                 '何か特殊効果があれば、それを処理します。
 
                             ElseIf wResult = ACTION_RESULT.NEGO Then
                                 Call mdlCharaAction.HandleNego(c_index)
-                                wct = 12
+                                wct = STMN_ACTION
                             End If
                     End Select
                 End If
 
                 '●一歩も動いていなくても体力は回復
 
-                If c_index >= 2 And c_index <= 10 Then
+                If c_index >= CHARA_INDEX.SUP_START And c_index <= CHARA_INDEX.SUP_END Then
                     .RecoverHp()
 
                     .ReduceStamina(wct)
@@ -1436,7 +1436,7 @@ Module mdlGame
         Dim wStr As String = ""
         Try
             '部位番号の若い順に並べる
-            For wePart As Byte = 1 To 6
+            For wePart As Byte = EQUIP_PART.RIGHT_HAND To EQUIP_PART.ACCESSORY
                 For Each wi As clsItem In cPlayer.arItem
                     If wi.EquipPart = CType(wePart, EQUIP_PART) Then
                         wStr &= wi.DisplayName & vbCrLf
@@ -1462,7 +1462,7 @@ Module mdlGame
     End Sub
 
     Public Sub PutPrizeBox()
-        Dim wplant As New clsPlant(18)
+        Dim wplant As New clsPlant(PLANT_MODEL.NOENTRY_BOX)
         Try
             If Not mdlStatic.GetPlantProp(wplant) Then
                 wplant = Nothing
@@ -1476,29 +1476,29 @@ Module mdlGame
                     wplant.arObj.Add(wi)
 
                 Case 2
-                    Dim wi As New clsItem(56)
+                    Dim wi As New clsItem(ITEM_MODEL.BOW)
                     mdlStatic.GetItemProp(wi)
 
                     wplant.arObj.Add(wi)
-                    wi = New clsItem(61)
+                    wi = New clsItem(ITEM_MODEL.WOOD_ARROW)
                     mdlStatic.GetItemProp(wi)
 
                     wplant.arObj.Add(wi)
                 Case 3
-                    Dim wi As New clsItem(17)
+                    Dim wi As New clsItem(ITEM_MODEL.WEPON_BOKUTOU)
                     mdlStatic.GetItemProp(wi)
                     wi.Number = wi.NumberMax
                     wplant.arObj.Add(wi)
 
                 Case 4
-                    Dim wi As New clsItem(180)
+                    Dim wi As New clsItem(ITEM_MODEL.LQD_POISON)
                     mdlStatic.GetItemProp(wi)
                     wplant.arObj.Add(wi)
-                    wi = New clsItem(181)
+                    wi = New clsItem(ITEM_MODEL.LQD_PARALYZE)
                     mdlStatic.GetItemProp(wi)
                     wplant.arObj.Add(wi)
 
-                    wi = New clsItem(182)
+                    wi = New clsItem(ITEM_MODEL.LQD_SLEEP)
                     mdlStatic.GetItemProp(wi)
                     wplant.arObj.Add(wi)
                 Case 5
