@@ -111,14 +111,14 @@ Public Class clsFloor
 
         ' ReDim with 80 allocates 0 to 80 in each dimension. Every loop and bound check uses only
         ' 0 to 79.
-        ReDim flrMap(80, 80)
-        ReDim flrGeol(80, 80)
-        ReDim flrItem(80, 80)
-        ReDim flrPlant(80, 80)
-        ReDim flrChara(80, 80)
-        ReDim flrArea(80, 80)
-        ReDim flrFind(80, 80)
-        ReDim flrFire(80, 80)
+        ReDim flrMap(FLOOR_HEIGHT, FLOOR_WIDTH)
+        ReDim flrGeol(FLOOR_HEIGHT, FLOOR_WIDTH)
+        ReDim flrItem(FLOOR_HEIGHT, FLOOR_WIDTH)
+        ReDim flrPlant(FLOOR_HEIGHT, FLOOR_WIDTH)
+        ReDim flrChara(FLOOR_HEIGHT, FLOOR_WIDTH)
+        ReDim flrArea(FLOOR_HEIGHT, FLOOR_WIDTH)
+        ReDim flrFind(FLOOR_HEIGHT, FLOOR_WIDTH)
+        ReDim flrFire(FLOOR_HEIGHT, FLOOR_WIDTH)
 
         ' The order is the cell itself, the 4 straight neighbours, the 4 diagonals, then the 16
         ' cells at distance 2 going round. Offsets are (dy, dx). Index 0 must stay (0, 0) because
@@ -282,8 +282,8 @@ Public Class clsFloor
     Private Sub ClearArea(ByRef a(,) As Byte, ByVal value As Byte)
         Dim i As Integer
         Dim j As Integer
-        For j = 0 To 79
-            For i = 0 To 79
+        For j = 0 To FLOOR_HEIGHT - 1
+            For i = 0 To FLOOR_WIDTH - 1
                 a(j, i) = value
             Next
         Next
@@ -292,8 +292,8 @@ Public Class clsFloor
     Private Sub ClearArea(ByRef a(,) As Integer, ByVal value As Integer)
         Dim i As Integer
         Dim j As Integer
-        For j = 0 To 79
-            For i = 0 To 79
+        For j = 0 To FLOOR_HEIGHT - 1
+            For i = 0 To FLOOR_WIDTH - 1
                 a(j, i) = value
             Next
         Next
@@ -324,7 +324,7 @@ Public Class clsFloor
         Dim pos_x, pos_y As Integer
 
         '外側地図作成 
-        cMaze = New clsMakeMaze(80, 80)
+        cMaze = New clsMakeMaze(FLOOR_HEIGHT, FLOOR_WIDTH)
 
         Try
             'At First
@@ -359,16 +359,16 @@ Public Class clsFloor
             If dif < 6 Then dif = 6
             dif_area = 120
 
-            ReDim bAreaMake(80, 80)
+            ReDim bAreaMake(FLOOR_HEIGHT, FLOOR_WIDTH)
             ClearArea(bAreaMake, 0)
             '地域作成
             cMaze.MakeArea(bAreaMake, dif_area)
 
             '苔:ダンジョン独特 
-            For y = 0 To 79
-                For x = 0 To 79
+            For y = 0 To FLOOR_HEIGHT - 1
+                For x = 0 To FLOOR_WIDTH - 1
                     ' Only cells whose map value is 2 get moss or tar.
-                    If flrMap(y, x) = 2 Then
+                    If flrMap(y, x) = clsMakeMaze.MAP_TIP.Room Then
                         ' Moss takes priority, so a value divisible by 6 is never tested for tar.
                         ' Tar appears only from floor -5 down, on values that leave remainder 1
                         ' modulo dif.
@@ -412,7 +412,7 @@ Public Class clsFloor
                 ' At most one area per floor is filled with traps and items, because the loop
                 ' exits after the first area MakeMonhou accepts. Monhou = 1 then keeps later
                 ' GetSafePosition calls out of that area.
-                If cCommon.DiceEqual(60, 2, 2) Then
+                If cCommon.DiceEqual(MONHOU_RATE, 2, 2) Then
                     If MakeMonhou(area) Then
                         area.GetAreaScope(y0, x0, y1, x1)
 
@@ -429,7 +429,7 @@ Public Class clsFloor
                             End If
                         Next
 
-                        If i_max > 12 Then i_max = 12
+                        If i_max > MONHOU_ITEM_MAX Then i_max = MONHOU_ITEM_MAX
                         For i_cnt = 1 To i_max
                             If GetItemPosition(pos_y, pos_x, y0, x0, y1, x1) Then
                                 i_index = CreateItem(0)
@@ -443,7 +443,7 @@ Public Class clsFloor
                             End If
                         Next
 
-                        area.Monhou = 1
+                        area.Monhou = MONHOU_STATUS.HONHOU
 
                         Exit For
                     End If
@@ -498,9 +498,9 @@ Public Class clsFloor
     '発見地判定
     Public Function GetFind(ByVal y As Integer, ByVal x As Integer) As Byte
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return 0
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return 0
             Else
                 Return flrFind(y, x)
@@ -514,9 +514,9 @@ Public Class clsFloor
     '地形取得
     Public Function GetMap(ByVal y As Integer, ByVal x As Integer) As clsMakeMaze.MAP_TIP
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return clsMakeMaze.MAP_TIP.None
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return clsMakeMaze.MAP_TIP.None
             Else
                 Return flrMap(y, x)
@@ -530,9 +530,9 @@ Public Class clsFloor
     '特殊地形取得
     Public Function GetGeol(ByVal y As Integer, ByVal x As Integer) As GEOL_TYPE
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return GEOL_TYPE.NONE
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return GEOL_TYPE.NONE
             Else
                 Return flrGeol(y, x)
@@ -546,9 +546,9 @@ Public Class clsFloor
     '特殊地形セット
     Public Sub SetGeol(ByVal y As Integer, ByVal x As Integer, ByVal value As GEOL_TYPE)
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Exit Sub
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Exit Sub
             Else
                 flrGeol(y, x) = value
@@ -563,9 +563,9 @@ Public Class clsFloor
     Public Function GetArea(ByVal y As Integer, ByVal x As Integer) As clsArea
         Dim area_id As Byte
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return Nothing
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return Nothing
             Else
                 area_id = flrArea(y, x)
@@ -587,9 +587,9 @@ Public Class clsFloor
     Public Function CanBeing(ByVal y As Integer, ByVal x As Integer) As Boolean
         Dim cPlant As clsPlant
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             ElseIf flrMap(y, x) <> clsMakeMaze.MAP_TIP.Room And flrMap(y, x) <> clsMakeMaze.MAP_TIP.Way Then
                 Return False
@@ -615,9 +615,9 @@ Public Class clsFloor
     Public Function CanThrow(ByVal y As Integer, ByVal x As Integer) As Boolean
         Dim cPlant As clsPlant
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             ElseIf flrMap(y, x) = clsMakeMaze.MAP_TIP.None Or flrMap(y, x) = clsMakeMaze.MAP_TIP.Wall Then
                 Return False
@@ -677,9 +677,9 @@ Public Class clsFloor
     'アイテムインデックス取得（takeで呼ばれる）
     Public Function GetItemIndex(ByVal y As Integer, ByVal x As Integer, ByRef i_index As Byte) As Boolean
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             End If
 
@@ -709,9 +709,9 @@ Public Class clsFloor
     Public Function GetItemCT(ByVal y As Integer, ByVal x As Integer, ByRef ct As Integer) As Boolean
         Dim item_index As Byte
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             End If
 
@@ -736,9 +736,9 @@ Public Class clsFloor
     Public Sub RemoveItem(ByVal y As Integer, ByVal x As Integer)
         Dim i_index As Byte
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Exit Sub
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Exit Sub
             End If
 
@@ -762,9 +762,9 @@ Public Class clsFloor
     '階段には置けないとか（罠でＯＫなら真偽を返す）
     Public Function CanPutItem(ByVal y As Integer, ByVal x As Integer) As Boolean
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             ElseIf Not CanBeing(y, x) Then
                 Return False
@@ -839,9 +839,9 @@ Public Class clsFloor
         PutItem = False
 
         Try
-            'AtFirst 岩石にはアイテムを置けない
+            'AtFirst 水辺にはアイテムを置けない
 
-            If flrMap(y, x) = 4 Then
+            If flrMap(y, x) = clsMakeMaze.MAP_TIP.Water Then
                 ' Map value 4 refuses items even with force.
                 Exit Function
             End If
@@ -948,9 +948,9 @@ Public Class clsFloor
                 Select Case t
                     Case PLANT_TYPE.STAIR
                         If Me.DownFloor Then
-                            model = 1
+                            model = PLANT_MODEL.DOWNER_STAIR
                         Else
-                            model = 2
+                            model = PLANT_MODEL.UPPER_STAIR
                         End If
                     Case PLANT_TYPE.TRAP
                         model = GetPlantModelNo() ''テーブルからの引き当て
@@ -1050,9 +1050,9 @@ Public Class clsFloor
     '位置から取得
     Public Function GetPlantIndex(ByVal y As Integer, ByVal x As Integer, ByRef p_index As Byte) As Boolean
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             End If
 
@@ -1073,9 +1073,9 @@ Public Class clsFloor
     Public Function GetPlantType(ByVal y As Integer, ByVal x As Integer, ByVal force As Boolean) As PLANT_TYPE
         Dim tmp_plant As clsPlant
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return PLANT_TYPE.NONE
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return PLANT_TYPE.NONE
             End If
 
@@ -1123,9 +1123,9 @@ Public Class clsFloor
     Public Function GetCharaIndex(ByVal y As Integer, ByVal x As Integer, ByRef c_index As Byte) As Boolean
         Try
             c_index = 0
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             End If
 
@@ -1170,18 +1170,18 @@ Public Class clsFloor
         Dim cPlant As clsPlant
 
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return True
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return True
             End If
             ' Neighbours outside the map are skipped. Only character indexes 11 to 60 count here.
             For yy = y - 1 To y + 1
-                If yy < 0 Or yy >= 80 Then
+                If yy < 0 Or yy >= FLOOR_HEIGHT Then
                     Continue For
                 End If
                 For xx = x - 1 To x + 1
-                    If xx < 0 Or xx >= 80 Then
+                    If xx < 0 Or xx >= FLOOR_WIDTH Then
                         Continue For
                     End If
                     If yy = y And xx = x Then
@@ -1189,7 +1189,7 @@ Public Class clsFloor
                     End If
 
                     ''！！キャラチェック
-                    If flrChara(yy, xx) >= 11 And flrChara(yy, xx) <= 60 Then
+                    If flrChara(yy, xx) >= CHARA_INDEX.ENEMY_START And flrChara(yy, xx) <= CHARA_INDEX.ENEMY_END Then
                         Check8Way = True
                         Exit For
                     End If
@@ -1641,7 +1641,7 @@ Public Class clsFloor
 
             CheckGoline(iY, iX, iDir, type, index)
             If type = OBJECT_TYPE.NONE Then
-                If chara.Model = 2 Then
+                If chara.Model = CHARA_MODEL.DOG Then
 
                     ' For model 2 the straight step is rejected when it lands on a trap aimed at
                     ' the player, so the side directions below are searched instead. A hidden one
@@ -1876,7 +1876,7 @@ Public Class clsFloor
 
                     ' On a Way cell, model 2 looks around itself through SetLookWide; others see
                     ' only the cell they stand on.
-                    If cChara.Model = 2 Then ''犬
+                    If cChara.Model = CHARA_MODEL.DOG Then ''犬
                         cChara.SetLookWide(iY, iX)
                     Else
                         cChara.SetLook(iY, iX)
@@ -1931,11 +1931,11 @@ Public Class clsFloor
                     ' On a Way cell the 3 by 3 block around the character is revealed, whatever
                     ' its look data says.
                     For i = iY - 1 To iY + 1
-                        If i < 0 Or i >= 80 Then
+                        If i < 0 Or i >= FLOOR_HEIGHT Then
                             Continue For
                         End If
                         For j = iX - 1 To iX + 1
-                            If j < 0 Or j >= 80 Then
+                            If j < 0 Or j >= FLOOR_WIDTH Then
                                 Continue For
                             End If
                             If Me.flrFind(i, j) = 0 Then
@@ -1961,8 +1961,8 @@ Public Class clsFloor
     Public Sub AllFind()
         Dim y, x As Integer
         Try
-            For y = 0 To 79
-                For x = 0 To 79
+            For y = 0 To FLOOR_HEIGHT - 1
+                For x = 0 To FLOOR_WIDTH - 1
                     ' Only Room and Way cells are marked; other terrain stays undiscovered.
                     If flrMap(y, x) = clsMakeMaze.MAP_TIP.Room Or flrMap(y, x) = clsMakeMaze.MAP_TIP.Way Then
                         Me.flrFind(y, x) = 1
@@ -2278,7 +2278,7 @@ NEXT_LOOP:
                     Exit Function
                 End If
             End If
-            If x < 79 Then
+            If x < FLOOR_WIDTH - 1 Then
                 ny = y
                 nx = x + 1
                 If flrMap(ny, nx) = tip Then
@@ -2287,7 +2287,7 @@ NEXT_LOOP:
                 End If
             End If
 
-            If y < 79 Then
+            If y < FLOOR_HEIGHT - 1 Then
                 ny = y + 1
                 nx = x
                 If flrMap(ny, nx) = tip Then
@@ -2323,9 +2323,9 @@ NEXT_LOOP:
         SeekNearyChara = False
 
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             End If
 
@@ -2346,7 +2346,7 @@ NEXT_LOOP:
                 ' found in N, NE, E, ... order wins. Neighbours are read unchecked, so the centre
                 ' must not be on the map edge.
                 If flrChara(ny, nx) > 0 Then
-                    If flrChara(ny, nx) >= 11 Then
+                    If flrChara(ny, nx) >= CHARA_INDEX.ENEMY_START Then
                         If f_index = 0 Then
                             f_index = flrChara(ny, nx)
                             f_dir = l.eDir
@@ -2361,7 +2361,7 @@ NEXT_LOOP:
             Next
             ' The caller's own index sets the preference. An index of 10 or less takes the
             ' 11-and-up neighbour first; any other index takes the 1-to-10 neighbour first.
-            If own_index <= 10 Then
+            If own_index <= CHARA_INDEX.SUP_END Then
                 If f_index > 0 Then ''モンスター
                     dir = f_dir
                     c_index = f_index
@@ -2453,9 +2453,9 @@ NEXT_LOOP:
     '炎の値取得
     Public Function FireValue(ByVal y As Integer, ByVal x As Integer) As Integer
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return 0
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return 0
             End If
 
@@ -2479,9 +2479,9 @@ NEXT_LOOP:
         Try
             lit_flg = False
             redraw_flg = False
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             End If
 
@@ -2499,7 +2499,7 @@ NEXT_LOOP:
                         fire_ent += cItem.Entropy
                     Next
 
-                    RegisterMsg(cCommon.FormatString(ETC_(0), cItem.DisplayName))
+                    RegisterMsg(cCommon.FormatString(ETC_(ETC_MSG.BURNUP), cItem.DisplayName))
                     Call RemoveItem(y, x)
                 End If
             End If
@@ -2508,7 +2508,7 @@ NEXT_LOOP:
                 cPlant = GetPlant(plant_index)
                 If cPlant.Entropy > 0 Then
                     fire_ent += cPlant.Entropy
-                    RegisterMsg(cCommon.FormatString(ETC_(0), cPlant.Name))
+                    RegisterMsg(cCommon.FormatString(ETC_(ETC_MSG.BURNUP), cPlant.Name))
                     Call RemovePlant(plant_index)
                     redraw_flg = True
                 End If
@@ -2553,9 +2553,9 @@ NEXT_LOOP:
     'Chara以外が対象
     Public Function OffFire(ByVal y As Integer, ByVal x As Integer) As Boolean
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             End If
 
@@ -2584,10 +2584,10 @@ NEXT_LOOP:
             ' Spread targets are collected in n_fire during the scan and lit only afterwards. A
             ' cell lit this turn is therefore neither burned down nor spread from in the same
             ' call. Lighting in place would let fire run along a whole tar strip in one pass.
-            ReDim n_fire(80, 80)
+            ReDim n_fire(FLOOR_HEIGHT, FLOOR_WIDTH)
             ClearArea(n_fire, 0)
-            For iY = 0 To 79
-                For iX = 0 To 79
+            For iY = 0 To FLOOR_HEIGHT - 1
+                For iX = 0 To FLOOR_WIDTH - 1
                     If flrFire(iY, iX) > 0 Then
                         ' Each call burns one unit off every burning cell, so a cell given 8 by
                         ' moss stays lit for 8 calls.
@@ -2607,8 +2607,8 @@ NEXT_LOOP:
             Next
 
             ''燃え広がる
-            For i = 0 To 79
-                For j = 0 To 79
+            For i = 0 To FLOOR_HEIGHT - 1
+                For j = 0 To FLOOR_WIDTH - 1
                     If n_fire(i, j) > 0 Then
                         OnFire(i, j, 0)
                     End If
@@ -2623,9 +2623,9 @@ NEXT_LOOP:
     '燃え広がる場所
     Public Function CheckSpreadFire(ByVal y As Integer, ByVal x As Integer) As Boolean
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return False
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return False
             End If
 
@@ -2643,9 +2643,9 @@ NEXT_LOOP:
     Public Function CheckNearyFire(ByVal y As Integer, ByVal x As Integer) As DIRECTION
         CheckNearyFire = DIRECTION.C
         Try
-            If y < 0 Or y >= 80 Then
+            If y < 0 Or y >= FLOOR_HEIGHT Then
                 Return (DIRECTION.C)
-            ElseIf x < 0 Or x >= 80 Then
+            ElseIf x < 0 Or x >= FLOOR_WIDTH Then
                 Return (DIRECTION.C)
             End If
             Dim ny, nx As Integer
@@ -2658,7 +2658,7 @@ NEXT_LOOP:
                 End If
             End If
 
-            If x < 79 Then
+            If x < FLOOR_WIDTH - 1 Then
                 ny = y
                 nx = x + 1
                 If flrFire(ny, nx) > 0 Then
@@ -2667,7 +2667,7 @@ NEXT_LOOP:
                 End If
             End If
 
-            If y < 79 Then
+            If y < FLOOR_HEIGHT - 1 Then
                 ny = y + 1
                 nx = x
                 If flrFire(ny, nx) > 0 Then
