@@ -91,7 +91,7 @@ Module mdlItemEffect
                     If cGD.cFloor.CheckNearyFire(x, y) = clsConst.DIRECTION.C Then
                         RegisterMsg(MSG_(84))   '焚じがないといけない
                     Else
-                        Dim flg As Boolean = False
+                        Dim bFound As Boolean = False
                         Dim iPan As clsItem
                         Dim u_item As clsItem
                         For Each iPan In mdlGame.cPlayer.arItem
@@ -107,13 +107,13 @@ Module mdlItemEffect
                                     '収まりきらない
                                     RegisterMsg(cCommon.FormatString(MSG_(13), iPan.DisplayName))
                                 End If
-                                flg = True
+                                bFound = True
                                 Exit For
                             End If
                         Next
                         ' With no model 102 stack owned, a new one is added at the end of the list
                         ' and the grilled item is spent.
-                        If Not flg Then '所有していない
+                        If Not bFound Then '所有していない
                             '持ち物に追加する
                             u_item = New clsItem(102)
                             GetItemProp(u_item)
@@ -222,10 +222,10 @@ Module mdlItemEffect
             Case clsConst.USE_TYPE.NAME
                 frmNamed.lInst.Text = cCommon.FormatString(MSG_(87), cItem.DisplayName)
                 If frmNamed.ShowDialog = Windows.Forms.DialogResult.OK AndAlso frmNamed.IsValid Then
-                    Dim Type As String
+                    Dim sName As String
                     ' The stored name is the typed text followed by the item type in parentheses.
-                    Type = frmNamed.NewText + "(" + ITEM_TYPE_(cItem.Type) + ")"
-                    NamedUnknown(cItem.Model, Type)
+                    sName = frmNamed.NewText + "(" + ITEM_TYPE_(cItem.Type) + ")"
+                    NamedUnknown(cItem.Model, sName)
                 End If
                 drop = True
                 act.Command = clsConst.ACTION_TYPE.WAIT
@@ -526,7 +526,7 @@ Module mdlItemEffect
     '===========================================================================
     Function ThrowItem(ByVal item As clsItem, ByVal y As Int32, ByVal x As Int32, ByVal dir As clsConst.DIRECTION, Optional ByVal str As Int32 = 0, Optional ByVal drop As Boolean = True) As Boolean
         Dim result As clsConst.OBJECT_TYPE
-        Dim damage As Int32 = 0
+        Dim iResult As Int32 = 0
         Dim i1 As Int32
         Dim ix As Int32, iy As Int32
         Dim target As clsChara
@@ -573,7 +573,7 @@ Module mdlItemEffect
             Next
             If result = clsConst.OBJECT_TYPE.CHARA Then
                 'キャラに当たった場合
-                damage = -1
+                iResult = -1
                 AnimationThrow(item.TipNo, y, x, dir, i1 + 1)
                 'キャラの場合はその直前に落ちる
                 iy += sDirection(dir).iY
@@ -695,14 +695,14 @@ Module mdlItemEffect
                         RegisterMsg(cCommon.FormatString(MSG_(32), item.DisplayName))
                     End If
             End Select
-            damage = -1
+            iResult = -1
 end_process:
         Catch ex As Exception
         End Try
         ' The Int32 result is read as a Boolean. It is -1 (True) once the item hit a character or
         ' reached the drop code. It stays 0 (False) when a no-drop throw stopped short, or when an
         ' exception was swallowed.
-        Return damage
+        Return iResult
     End Function
 
     '===========================================================================
@@ -783,7 +783,7 @@ end_process:
     ''' models return False, which sends thrown items on to HitItem.
     ''' </summary>
     Function EffectItem(ByRef chara As clsChara, ByVal item As clsItem) As Boolean
-        Dim r_false As Boolean = True
+        Dim ret_true As Boolean = True
         Dim msg As String = ""
         Dim x As Int32, y As Int32
         Try
@@ -876,13 +876,13 @@ end_process:
                     Case 232    '土くれ(混乱魔方陣)
                         EffectChara(chara, clsConst.EFFECT_TYPE.DO_CONFUSION, item.Param1)
                     Case Else
-                        r_false = False
+                        ret_true = False
                 End Select
             End If
             If msg.Length > 0 Then
                 RegisterMsg(msg)
             End If
-            Return r_false
+            Return ret_true
         Catch ex As Exception
             Return False
         End Try
@@ -1204,7 +1204,7 @@ end_process:
         Dim drop As Boolean = False
         Dim c_index As Byte
         Dim iy As Int32, ix As Int32, i_num As Int32
-        Dim ineed As Byte
+        Dim t_index As Byte
         Try
             drop = False
             'アイテムの種類の処理
@@ -1229,14 +1229,14 @@ end_process:
                     ret_true = True
                 Case 142    'タイプSカプセル
                     drop = True 'falseの場合は生き物ではないのでその場に落とす必要あり
-                    If cGD.cFloor.GetCharaIndex(y, x, ineed) Then
+                    If cGD.cFloor.GetCharaIndex(y, x, t_index) Then
                         ' Only characters with index 11 to 60 can be captured.
-                        If ineed >= 11 And ineed <= 60 Then
+                        If t_index >= 11 And t_index <= 60 Then
                             '捕らえた相手をボールに詰め込む
                             Dim cChara As clsChara
                             Dim cBall As clsItem
                             Dim msg As String
-                            cChara = cGD.htChara(ineed)
+                            cChara = cGD.htChara(t_index)
                             msg = cCommon.FormatString(MSG_(63), cChara.Name)
                             cBall = New clsItem(143)
                             GetItemProp(cBall)
@@ -1244,7 +1244,7 @@ end_process:
                             cBall.String1 = cChara.Name
                             ' The NPC is deleted before the new ball is placed. If placement
                             ' fails, the type S ball itself drops and no capture message is shown.
-                            DeleteNPC(ineed)
+                            DeleteNPC(t_index)
                             If cGD.cFloor.PutItem(cBall, y, x, True) Then
                                 DefineUnknown(item.Model, True)
                                 PlaySE(SE_TYPE.CRACK)
@@ -1544,7 +1544,7 @@ end_process:
         Dim msg As String
         Dim cChara As clsChara
         Dim cItem As clsItem
-        Dim tmp As String
+        Dim sOldName As String
         Try
             cConcept = cGD.htConceptItem(model)
             ' A model that is already known is left alone and produces no message.
@@ -1553,9 +1553,9 @@ end_process:
             End If
             ' The old display name is captured before Unknown is cleared, so the message shows the
             ' old and new names.
-            tmp = cConcept.DisplayName
+            sOldName = cConcept.DisplayName
             cConcept.Unknown = False
-            msg = cCommon.FormatString(MSG_(3), tmp, cConcept.DisplayName)
+            msg = cCommon.FormatString(MSG_(3), sOldName, cConcept.DisplayName)
             If msgflg Then
                 RegisterMsg(msg)
             End If
