@@ -307,8 +307,7 @@ Module mdlItemEffect
                     act.ItemIndex = cChara.arItem.IndexOf(cItemTemp)
                     ' The throw is delegated to UseItem, which reads the item list of the
                     ' character at player_index.
-                    success = UseItem(act)
-                    Return success
+                    Return UseItem(act)
                 End If
             Next
             If ibow < 0 Then
@@ -360,8 +359,7 @@ Module mdlItemEffect
             End If
             u_arrow = Nothing
             DisplayPlayerInfo(clsConst.PLAYER_INFO_TYPE.EQUIP)
-            success = True
-            Return success
+            Return True
         Catch ex As Exception
             ' Any exception counts as a failed shot.
             Return False
@@ -1754,9 +1752,7 @@ end_process:
             If item.Count <= 0 Then
                 Exit Try
             End If
-            Dim str As String
-            str = cCommon.FormatString(MSG_(98), cGD.cFloor.FloorNoName, item.String1)
-            item.String1 = str '名前の保存
+            item.String1 = cCommon.FormatString(MSG_(98), cGD.cFloor.FloorNoName, item.String1) '名前の保存
             ' Setting Count to 0 also makes a second label on the same item fail.
             item.Count = 0 '汚損
             res = True
