@@ -29,7 +29,7 @@ Module mdlItemEffect
                 cItem.CopyTo(u_item)
                 u_item.Number = 1
                 t_item = cPlayer.arItem(act.Item2Index)
-                RegisterMsg(cCommon.FormatString(MSG_(67), cPlayer.Name, u_item.DisplayName, t_item.DisplayName))
+                RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.USE_TO), cPlayer.Name, u_item.DisplayName, t_item.DisplayName))
                 If UseTo(u_item, t_item) Then
                     success = True
                 End If
@@ -59,7 +59,7 @@ Module mdlItemEffect
                     cItem.CopyTo(u_item)
                     u_item.Number = 1
                     success = True
-                    RegisterMsg(cCommon.FormatString(MSG_(48), cPlayer.Name, u_item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.EAT), cPlayer.Name, u_item.DisplayName))
 
                     'アイテムの識別をする
                     DefineUnknown(u_item.Model, True)
@@ -89,7 +89,7 @@ Module mdlItemEffect
                 If cItem.Model = 216 Then
                     'フライパン
                     If cGD.cFloor.CheckNearyFire(x, y) = clsConst.DIRECTION.C Then
-                        RegisterMsg(MSG_(84))   '焚じがないといけない
+                        RegisterMsg(MSG_(clsConst.MSG_NO.NO_FIRE))   '焚じがないといけない
                     Else
                         Dim bFound As Boolean = False
                         Dim iPan As clsItem
@@ -100,12 +100,12 @@ Module mdlItemEffect
                                 If iPan.Number < iPan.NumberMax Then
                                     'まだ入る
                                     iPan.Number += 1 '1個追加される
-                                    RegisterMsg(cCommon.FormatString(MSG_(83), cPlayer.Name, cItem.DisplayName))
+                                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.GRILL), cPlayer.Name, cItem.DisplayName))
                                     success = True
                                     PlaySE(SE_TYPE.GRILL)
                                 Else
                                     '収まりきらない
-                                    RegisterMsg(cCommon.FormatString(MSG_(13), iPan.DisplayName))
+                                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.WEIGHT_OVER), iPan.DisplayName))
                                 End If
                                 bFound = True
                                 Exit For
@@ -118,7 +118,7 @@ Module mdlItemEffect
                             u_item = New clsItem(102)
                             GetItemProp(u_item)
                             mdlGame.cPlayer.arItem.Add(u_item)
-                            RegisterMsg(cCommon.FormatString(MSG_(83), cPlayer.Name, cItem.DisplayName))
+                            RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.GRILL), cPlayer.Name, cItem.DisplayName))
                             success = True
                             PlaySE(SE_TYPE.GRILL)
                         End If
@@ -131,12 +131,12 @@ Module mdlItemEffect
                 'スプレー
                 If cItem.Type = clsConst.ITEM_TYPE.SPRAY Then
                     Dim u_item As clsItem
-                    RegisterMsg(cCommon.FormatString(MSG_(80), cPlayer.Name, cItem.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.SPRAY), cPlayer.Name, cItem.DisplayName))
                     ' A can counts as empty with no content model, or once UseCount has reached
                     ' Count. Spraying never sets success, so the can itself is never spent here.
                     If cItem.Param1 <= 0 Or cItem.UseCount = cItem.Count Then
                         '中身は空
-                        RegisterMsg(MSG_(1))
+                        RegisterMsg(MSG_(clsConst.MSG_NO.NO_EFFECT))
                     Else
                         '中身の作成
                         u_item = New clsItem(cItem.Param1)
@@ -168,13 +168,13 @@ Module mdlItemEffect
                     '水タンク
                     If cGD.cFloor.CheckNearyMap(x, y, clsMakeMaze.MAP_TIP.Water) = clsConst.DIRECTION.C Then
                         '水辺にいない場合
-                        RegisterMsg(MSG_(82))
+                        RegisterMsg(MSG_(clsConst.MSG_NO.NO_WATER))
                     Else
                         ' Count is carried across the model change to 192, because GetItemProp
                         ' would reset it.
                         Dim u_cnt As Byte
                         '水辺にいる場合
-                        RegisterMsg(cCommon.FormatString(MSG_(81), cPlayer.Name, cItem.DisplayName))
+                        RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.SUPPLY_WATER), cPlayer.Name, cItem.DisplayName))
                         '水をくむ
                         u_cnt = cItem.Count
                         cItem.Model = 192
@@ -195,7 +195,7 @@ Module mdlItemEffect
                 If cItem.EquipPart <> clsConst.EQUIP_PART.NONE AndAlso (cItem.Type <> clsConst.ITEM_TYPE.ARROW _
                     And cItem.Type <> clsConst.ITEM_TYPE.THROW_WEAPON) Then
                     'すでに装備されている場合は投げられない
-                    RegisterMsg(cCommon.FormatString(MSG_(25), cItem.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CANT_THROW_EQUIP), cItem.DisplayName))
                     act.Command = clsConst.ACTION_TYPE.WAIT
                     ' Returning Nothing from a Boolean function yields False, so no item is spent
                     ' and no refresh happens.
@@ -211,7 +211,7 @@ Module mdlItemEffect
                     success = True
                     '表記の更新
                     DisplayPlayerInfo(clsConst.PLAYER_INFO_TYPE.EQUIP)
-                    RegisterMsg(cCommon.FormatString(MSG_(26), cPlayer.Name, u_item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.THROW_ITEM), cPlayer.Name, u_item.DisplayName))
                     PlaySE(SE_TYPE.THROW_ITEM)
                     ThrowItem(u_item, x, y, cPlayer.Dir, cPlayer.sEquipEffect.iStrength, True)
                     u_item = Nothing
@@ -220,7 +220,7 @@ Module mdlItemEffect
                 drop = True
                 act.Command = clsConst.ACTION_TYPE.WAIT
             Case clsConst.USE_TYPE.NAME
-                frmNamed.lInst.Text = cCommon.FormatString(MSG_(87), cItem.DisplayName)
+                frmNamed.lInst.Text = cCommon.FormatString(MSG_(clsConst.MSG_NO.INST_NAMED), cItem.DisplayName)
                 If frmNamed.ShowDialog = Windows.Forms.DialogResult.OK AndAlso frmNamed.IsValid Then
                     Dim sName As String
                     ' The stored name is the typed text followed by the item type in parentheses.
@@ -232,7 +232,7 @@ Module mdlItemEffect
             Case clsConst.USE_TYPE.DROP
                 If cItem.EquipPart <> clsConst.EQUIP_PART.NONE Then
                     '装備されているものは置けない
-                    RegisterMsg(cCommon.FormatString(MSG_(24), cItem.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CANT_DROP_EQUIP), cItem.DisplayName))
                 Else
                     ' The item leaves the inventory right here while success stays False, so the
                     ' success block does not remove it a second time. drop is set only when the
@@ -240,12 +240,12 @@ Module mdlItemEffect
                     If cGD.cFloor.PutItem(cItem, x, y, False) Then
                         '持ち物から削除
                         cPlayer.arItem.RemoveAt(act.ItemIndex)
-                        RegisterMsg(cCommon.FormatString(MSG_(22), cItem.DisplayName))
+                        RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.PUT_ITEM), cItem.DisplayName))
                         PlaySE(SE_TYPE.PUT)
                         drop = True
                     Else
                         '置けない場合
-                        RegisterMsg(MSG_(23))
+                        RegisterMsg(MSG_(clsConst.MSG_NO.CANT_DROP_ITEM))
                     End If
                 End If
                 act.Command = clsConst.ACTION_TYPE.WAIT
@@ -311,11 +311,11 @@ Module mdlItemEffect
                 End If
             Next
             If ibow < 0 Then
-                RegisterMsg(MSG_(28))
+                RegisterMsg(MSG_(clsConst.MSG_NO.NO_BOW))
                 Return success
             End If
             If iarrow < 0 Then
-                RegisterMsg(MSG_(29))
+                RegisterMsg(MSG_(clsConst.MSG_NO.NO_ARROW))
                 Return success
             End If
             cChara.GetLocation(ix, iy)
@@ -592,14 +592,14 @@ Module mdlItemEffect
                     target.arItem.Add(item)
                     ' The catcher now holds this very item object, not a copy. The jump past the
                     ' drop code keeps it from also being placed on the floor.
-                    RegisterMsg(cCommon.FormatString(MSG_(107), target.Name, item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.RECEIVE), target.Name, item.DisplayName))
                     GoTo end_process
                 End If
 
                 'キャラにぶつかった場合は半分の確率でもどってくる
                 If item.Type = clsConst.ITEM_TYPE.FORMLESS Or Not cCommon.DiceEqual(6, 2, 2) Then
                     'キャラに当たってアイテムが戻ってきた
-                    RegisterMsg(cCommon.FormatString(MSG_(33), target.Name))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.STRIKE_ITEM), target.Name))
                     If item.Model = 234 Then '掃除機筒だった場合
                         Dim u_y As Int32
                         Dim u_x As Int32
@@ -610,10 +610,10 @@ Module mdlItemEffect
                         If cGD.cFloor.SetChara(burst, u_y, u_x, target) = clsConst.SETCHARA_RESULT.OK Then
                             '押し出す 
                             PlaySE(SE_TYPE.VACUUM)
-                            RegisterMsg(cCommon.FormatString(MSG_(85), target.Name))
+                            RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.VACUUM), target.Name))
                             GoTo end_process
                         Else
-                            RegisterMsg(MSG_(1))
+                            RegisterMsg(MSG_(clsConst.MSG_NO.NO_EFFECT))
                             GoTo end_process
                         End If
                     End If
@@ -658,7 +658,7 @@ Module mdlItemEffect
                     End If
                 Case clsConst.ITEM_TYPE.LIQUID
                     'その場で割れる
-                    RegisterMsg(cCommon.FormatString(MSG_(31), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.LQD_BREAK), item.DisplayName))
                     PlaySE(SE_TYPE.CRASH_GLASS)
                 Case clsConst.ITEM_TYPE.ARROW
                     ' GetItemProp overwrites the item with its model's base values. This drops the
@@ -668,10 +668,10 @@ Module mdlItemEffect
                     GetItemProp(item)
                     item.Number = n_num
                     If cGD.cFloor.PutItem(item, iy, ix, True) Then
-                        RegisterMsg(cCommon.FormatString(MSG_(30), item.DisplayName))
+                        RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.DROP_ITEM), item.DisplayName))
                         PlaySE(SE_TYPE.DROP)
                     Else
-                        RegisterMsg(cCommon.FormatString(MSG_(32), item.DisplayName))
+                        RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.LOST_ITEM), item.DisplayName))
                     End If
                 ' Resetting Master to 0 on a non-player item means whoever picks it up next is not
                 ' blamed by HitItem for its owner's throw.
@@ -681,7 +681,7 @@ Module mdlItemEffect
                         '持ち主のリセット
                         item.Master = 0
                     End If
-                    RegisterMsg(cCommon.FormatString(MSG_(30), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.DROP_ITEM), item.DisplayName))
                     ' A dropped item can set off a trap on its square. The drop sound plays only
                     ' when StepTrap returns False.
                     If cGD.cFloor.PutItem(item, iy, ix, True) Then
@@ -690,7 +690,7 @@ Module mdlItemEffect
                             PlaySE(SE_TYPE.DROP)
                         End If
                     Else
-                        RegisterMsg(cCommon.FormatString(MSG_(32), item.DisplayName))
+                        RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.LOST_ITEM), item.DisplayName))
                     End If
             End Select
             iResult = -1
@@ -740,7 +740,7 @@ end_process:
                 '解除
                 IgniteItem(cItem, False)
                 cItem.EquipPart = clsConst.EQUIP_PART.NONE
-                RegisterMsg(cCommon.FormatString(MSG_(35), cItem.DisplayName))
+                RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.UNEQUIP_ITEM), cItem.DisplayName))
                 PlaySE(SE_TYPE.EQUIP_OFF)
                 ret = True
             Else
@@ -752,18 +752,18 @@ end_process:
                     If eitem.EquipPart = equip Then
                         IgniteItem(eitem, False)
                         eitem.EquipPart = clsConst.EQUIP_PART.NONE
-                        RegisterMsg(cCommon.FormatString(MSG_(35), eitem.DisplayName))
+                        RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.UNEQUIP_ITEM), eitem.DisplayName))
                     ElseIf eitem.EquipPart = clsConst.EQUIP_PART.LEFT_HAND And cItem.Type = clsConst.ITEM_TYPE.TH_WEAPON Then
                         '両手武器インバースではずす
                         eitem.EquipPart = clsConst.EQUIP_PART.NONE
-                        RegisterMsg(cCommon.FormatString(MSG_(35), eitem.DisplayName))
+                        RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.UNEQUIP_ITEM), eitem.DisplayName))
                     ElseIf eitem.EquipPart = clsConst.EQUIP_PART.RIGHT_HAND And eitem.Type = clsConst.ITEM_TYPE.TH_WEAPON And equip = clsConst.EQUIP_PART.LEFT_HAND Then
                         '両手武器インバースではずす
                         eitem.EquipPart = clsConst.EQUIP_PART.NONE
-                        RegisterMsg(cCommon.FormatString(MSG_(35), eitem.DisplayName))
+                        RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.UNEQUIP_ITEM), eitem.DisplayName))
                     End If
                 Next
-                RegisterMsg(cCommon.FormatString(MSG_(34), cItem.DisplayName))
+                RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.EQUIP_ITEM), cItem.DisplayName))
                 cItem.EquipPart = equip
                 PlaySE(SE_TYPE.EQUIP_ON)
                 ret = True
@@ -830,7 +830,7 @@ end_process:
                             InitFloorBase()
                             InitMapBase()
                             cGD.cFloor.UpdateFind(chara)
-                            msg = MSG_(59)
+                            msg = MSG_(clsConst.MSG_NO.FORGET)
                             PlaySE(SE_TYPE.UNLUCKEY)
                         Else
                             EffectChara(chara, clsConst.EFFECT_TYPE.DO_CONFUSION, item.Param1)
@@ -860,7 +860,7 @@ end_process:
                     Case 127    '透明なのに光るもの(宝探し)
                         If chara.Index = 1 Then
                             cGD.SearchMode = True
-                            msg = cCommon.FormatString(MSG_(61), chara.Name)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.SEARCH), chara.Name)
                             PlaySE(SE_TYPE.LUCKEY)
                         End If
                     Case 128    '固い魔法のプレート(はらへり戦士)
@@ -901,7 +901,7 @@ end_process:
                         DefineUnknown(t_item.Model, True)
                         PlaySE(SE_TYPE.LUCKEY)
                     Else
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                 Case 172 'ものの怪薬
@@ -911,18 +911,18 @@ end_process:
                         ' so repeated uses keep stacking Ext on property 0.
                         If t_item.Ext > 0 And t_item.Prop <> 0 Then
                             'すでに属性が付与されている
-                            msg = cCommon.FormatString(MSG_(70), t_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.NOT_GAIN_DEF), t_item.DisplayName)
                             PlaySE(SE_TYPE.UNLUCKEY)
                             ret_true = False
                         Else
-                            msg = cCommon.FormatString(MSG_(69), t_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.GAIN_DEF), t_item.DisplayName)
                             t_item.Prop = 0
                             t_item.Ext += 1
                             PlaySE(SE_TYPE.ITEM_P_UP)
                         End If
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
 
@@ -939,10 +939,10 @@ end_process:
                     cPlayer.GetLocation(ix, iy)
                     If cGD.cFloor.PutItem(iitem, ix, iy, True) Then
                         'アイテム生成
-                        msg = cCommon.FormatString(MSG_(73), iitem.DisplayName)
+                        msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.TWIN_ITEM), iitem.DisplayName)
                         PlaySE(SE_TYPE.LUCKEY)
                     Else
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                     iitem = Nothing
@@ -951,18 +951,18 @@ end_process:
                     If t_item.Type = clsConst.ITEM_TYPE.WEAPON Or t_item.Type = clsConst.ITEM_TYPE.TH_WEAPON Then
                         'アイテムの能力低下
                         t_item.Count = 0
-                        msg = cCommon.FormatString(MSG_(74), t_item.DisplayName)
+                        msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.REMOVE_PROP), t_item.DisplayName)
                         PlaySE(SE_TYPE.ITEM_P_DOWN)
                     ElseIf t_item.Type = clsConst.ITEM_TYPE.ARMOR Or t_item.Type = clsConst.ITEM_TYPE.SHIELD Then
                         'アイテムの能力低下
                         t_item.Prop = 0
                         t_item.Ext = 0
                         t_item.Count = 0
-                        msg = cCommon.FormatString(MSG_(75), t_item.DisplayName)
+                        msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.REMOVE_EXT), t_item.DisplayName)
                         PlaySE(SE_TYPE.ITEM_P_DOWN)
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
 
@@ -972,7 +972,7 @@ end_process:
                     ' Entropy is 0 or below.
                     If (t_item.Type = clsConst.ITEM_TYPE.WEAPON Or t_item.Type = clsConst.ITEM_TYPE.TH_WEAPON) And t_item.Entropy <= 0 Then
                         'アイテムの能力復活
-                        msg = cCommon.FormatString(MSG_(78), t_item.DisplayName)
+                        msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.REPAIR), t_item.DisplayName)
                         Dim a_item As clsItem = New clsItem(t_item.Model)
                         GetItemProp(a_item)
                         t_item.StrongMax = a_item.StrongMax
@@ -981,7 +981,7 @@ end_process:
                         PlaySE(SE_TYPE.ITEM_P_UP)
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                 Case 177 '転換薬
@@ -990,16 +990,16 @@ end_process:
                         ' Weapons with positive Entropy are refused.
                         If t_item.Entropy > 0 Then
                             '使用中アイテムが変化してしまうため使えない
-                            msg = cCommon.FormatString(MSG_(86), t_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.NO_GAIN_ATT), t_item.DisplayName)
                             ret_true = False
                         Else
-                            msg = cCommon.FormatString(MSG_(68), t_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.GAIN_EXT), t_item.DisplayName)
                             t_item.Ext += 1
                             PlaySE(SE_TYPE.ITEM_P_UP)
                         End If
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                 Case 178 '気化素
@@ -1009,18 +1009,18 @@ end_process:
                         ' property is refused.
                         If t_item.Ext > 0 And t_item.Prop <> 1 Then
                             'すでに属性が付与されている
-                            msg = cCommon.FormatString(MSG_(72), t_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.NOT_GAIN_DEFMGC), t_item.DisplayName)
                             PlaySE(SE_TYPE.UNLUCKEY)
                             ret_true = False
                         Else
-                            msg = cCommon.FormatString(MSG_(71), t_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.GAIN_DEFMGC), t_item.DisplayName)
                             t_item.Prop = 1
                             t_item.Ext += 1
                             PlaySE(SE_TYPE.ITEM_P_UP)
                         End If
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                 Case 179 '脱却酵素
@@ -1033,14 +1033,14 @@ end_process:
                     t_item.EquipPart = clsConst.EQUIP_PART.NONE
                     PlaySE(SE_TYPE.EXTINCTION)
                     UpdatePlayerFigure(CType(cGD.cGameResult.PlayerSex, Byte), CType(cGD.cGameResult.PlayerHair, Byte), CType(cGD.cGameResult.PlayerCos, Byte), cPlayer.arItem, cGD.ctPetFigure)
-                    msg = cCommon.FormatString(MSG_(79), t_nam, t_item.DisplayName)
+                    msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.CHANGE), t_nam, t_item.DisplayName)
                 ' Unlike the other cases, this model does not identify itself. It needs a damaged
                 ' weapon with Entropy 0 or below.
                 Case 211 '無限化素
                     'アイテムの知的データが参照されていないものは識別しない
                     If (t_item.Type = clsConst.ITEM_TYPE.WEAPON Or t_item.Type = clsConst.ITEM_TYPE.TH_WEAPON) And t_item.Strong < t_item.StrongMax And t_item.Entropy <= 0 Then
                         'アイテムの能力復活
-                        msg = cCommon.FormatString(MSG_(77), t_item.DisplayName)
+                        msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.HONE), t_item.DisplayName)
                         ' Repairing costs 10 of the maximum. Example: StrongMax 50 and Strong 20
                         ' become 40 and 40.
                         t_item.StrongMax -= 10
@@ -1048,7 +1048,7 @@ end_process:
                         PlaySE(SE_TYPE.ITEM_P_UP)
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                 Case 180 'そのもの
@@ -1063,16 +1063,16 @@ end_process:
                         t_item.Model = 62
                         GetItemProp(t_item)
                         t_item.Number = i_num
-                        msg = cCommon.FormatString(MSG_(79), orig_name, t_item.Name)
+                        msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.CHANGE), orig_name, t_item.Name)
                         PlaySE(SE_TYPE.ITEM_P_UP)
                         ret_true = True
                     ElseIf t_item.Type = clsConst.ITEM_TYPE.WEAPON And t_item.FormType = clsConst.FORM_TYPE.SWORD Then
                         '片刃の剣は破壊される
                         If t_item.Prop <> 0 Then
-                            msg = cCommon.FormatString(MSG_(104), t_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.NOT_APPLY), t_item.DisplayName)
                             ret_true = False
                         Else
-                            msg = cCommon.FormatString(MSG_(103), t_item.DisplayName, u_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.APPLY), t_item.DisplayName, u_item.DisplayName)
                             ' A sword with no property gains property 5 (3 and 4 in the next
                             ' cases), the used item's Param1 and a UseCount of 1. A sword that
                             ' already has a property is refused.
@@ -1084,7 +1084,7 @@ end_process:
                         End If
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                 Case 181
@@ -1097,16 +1097,16 @@ end_process:
                         t_item.Model = 63
                         GetItemProp(t_item)
                         t_item.Number = i_num
-                        msg = cCommon.FormatString(MSG_(79), orig_name, t_item.Name)
+                        msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.CHANGE), orig_name, t_item.Name)
                         PlaySE(SE_TYPE.ITEM_P_UP)
                         ret_true = True
                     ElseIf t_item.Type = clsConst.ITEM_TYPE.WEAPON And t_item.FormType = clsConst.FORM_TYPE.SWORD Then
                         '片刃の剣は破壊される
                         If t_item.Prop <> 0 Then
-                            msg = cCommon.FormatString(MSG_(104), t_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.NOT_APPLY), t_item.DisplayName)
                             ret_true = False
                         Else
-                            msg = cCommon.FormatString(MSG_(103), t_item.DisplayName, u_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.APPLY), t_item.DisplayName, u_item.DisplayName)
                             t_item.Prop = 3
                             t_item.Param1 = u_item.Param1
                             t_item.UseCount = 1
@@ -1115,7 +1115,7 @@ end_process:
                         End If
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                 Case 182
@@ -1128,16 +1128,16 @@ end_process:
                         t_item.Model = 64
                         GetItemProp(t_item)
                         t_item.Number = i_num
-                        msg = cCommon.FormatString(MSG_(79), orig_name, t_item.Name)
+                        msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.CHANGE), orig_name, t_item.Name)
                         PlaySE(SE_TYPE.ITEM_P_UP)
                         ret_true = True
                     ElseIf t_item.Type = clsConst.ITEM_TYPE.WEAPON And t_item.FormType = clsConst.FORM_TYPE.SWORD Then
                         '片刃の剣は破壊される
                         If t_item.Prop <> 0 Then
-                            msg = cCommon.FormatString(MSG_(104), t_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.NOT_APPLY), t_item.DisplayName)
                             ret_true = False
                         Else
-                            msg = cCommon.FormatString(MSG_(103), t_item.DisplayName, u_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.APPLY), t_item.DisplayName, u_item.DisplayName)
                             t_item.Prop = 4
                             t_item.Param1 = u_item.Param1
                             t_item.UseCount = 1
@@ -1146,39 +1146,39 @@ end_process:
                         End If
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                 Case 183 '光る元素
                     DefineUnknown(u_item.Model, True)
                     If t_item.Type = clsConst.ITEM_TYPE.ACCESSORY Then
                         '元気いっぱい
-                        msg = cCommon.FormatString(MSG_(102), t_item.DisplayName)
+                        msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.SUPPLY_BATT), t_item.DisplayName)
                         t_item.Strong = t_item.StrongMax
                         t_item.UpdateBattBar()
                         PlaySE(SE_TYPE.ITEM_P_UP)
                         ret_true = True
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                 Case 184 '団子
                     DefineUnknown(u_item.Model, True)
                     If t_item.Type = clsConst.ITEM_TYPE.WEAPON Or t_item.Type = clsConst.ITEM_TYPE.TH_WEAPON Or t_item.Type = clsConst.ITEM_TYPE.SHIELD Or t_item.Type = clsConst.ITEM_TYPE.ARMOR Then
                         '増やす
-                        msg = cCommon.FormatString(MSG_(132), t_item.DisplayName)
+                        msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.ANTISEPSIS), t_item.DisplayName)
                         ' Adds the DiceSum of the used item's Side and Param1 to Count.
                         t_item.Count += cCommon.DiceSum(u_item.Side, u_item.Param1)
                         PlaySE(SE_TYPE.ITEM_P_UP)
                         ret_true = True
                     Else
                         'だめ
-                        msg = MSG_(1)
+                        msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
                 Case Else
-                    msg = MSG_(1)
+                    msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                     ret_true = False
             End Select
             If msg.Length > 0 Then
@@ -1208,7 +1208,7 @@ end_process:
             'アイテムの種類の処理
             Select Case item.Model
                 Case 141    'からっぽボール
-                    RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
                     ' DiceSum(item.Side, 1) enemies of model Param1 are spawned. The loop stops
@@ -1235,7 +1235,7 @@ end_process:
                             Dim cBall As clsItem
                             Dim msg As String
                             cChara = cGD.htChara(t_index)
-                            msg = cCommon.FormatString(MSG_(63), cChara.Name)
+                            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.CAPTURED), cChara.Name)
                             cBall = New clsItem(143)
                             GetItemProp(cBall)
                             cBall.Param1 = cChara.Model
@@ -1253,7 +1253,7 @@ end_process:
                     End If
                     ret_true = True
                 Case 143    '対人キャプール
-                    RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     PlaySE(SE_TYPE.CRACK)
                     c_index = CreateNPC(clsConst.ATTACH_TYPE.ENEMY, item.Param1)
                     If c_index > 0 Then
@@ -1267,15 +1267,15 @@ end_process:
                     End If
                     ret_true = True
                 Case 144    'ホワイトレーザー
-                    RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
                     cGD.cFloor.AllFind()
                     cGD.LightMode = True
-                    RegisterMsg(MSG_(64))
+                    RegisterMsg(MSG_(clsConst.MSG_NO.FLOOR_LIGHT))
                     ret_true = True
                 Case 145    '悪魔の楽譜
-                    RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.NOISE)
                     For Each cChara As clsChara In cGD.htChara.Values
@@ -1283,7 +1283,7 @@ end_process:
                             cChara.SetDoStatus(clsConst.DO_STATUS_TYPE.NONE, 0)
                         End If
                     Next
-                    RegisterMsg(MSG_(65))
+                    RegisterMsg(MSG_(clsConst.MSG_NO.WAKEUP))
                     ret_true = True
                 Case 146    '火炎薬品
                     ' ret_true stays False on both paths. When fire cannot be set, the item drops
@@ -1296,7 +1296,7 @@ end_process:
                         drop = True
                     End If
                 Case 147    '好色の煙
-                    RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
                     ' Covers the 3x3 block around the landing square, including the centre and
@@ -1313,7 +1313,7 @@ end_process:
                     Next
                     ret_true = True
                 Case 148    'γ゜線
-                    RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
                     For iy = y - 1 To y + 1
@@ -1328,7 +1328,7 @@ end_process:
                     Next
                     ret_true = True
                 Case 149    'カメラフラッシュ
-                    RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
                     ' Inside an area the whole area is blinded; otherwise the 3x3 block is. The
@@ -1365,7 +1365,7 @@ end_process:
                     ret_true = True
                 Case 150 'オレンジペンキ
                     If cGD.cFloor.GetCharaIndex(y, x, c_index) Then
-                        RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                        RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                         DefineUnknown(item.Model, True)
                         PlaySE(SE_TYPE.WARP)
                         Dim cChara As clsChara
@@ -1375,7 +1375,7 @@ end_process:
                         cGD.cFloor.GetAnotherPosition(ty, tx)
                         cGD.cFloor.SetChara(c_index, ty, tx, cChara)
                         AnimationDamage(c_index, 87, SE_TYPE.NONE)
-                        RegisterMsg(cCommon.FormatString(MSG_(66), cChara.Name))
+                        RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.WARP), cChara.Name))
                     Else
                         ' Nobody on the square: the ball drops, yet ret_true is still set.
                         drop = True
@@ -1383,10 +1383,10 @@ end_process:
                     ret_true = True
                 ' This model only identifies itself. It neither drops nor reports an effect.
                 Case 151 'イライラ時計
-                    RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                 Case 152 '高性能爆弾
-                    RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.BOMB)
                     For iy = y - 1 To y + 1
@@ -1403,7 +1403,7 @@ end_process:
                     Next
                     ret_true = True
                 Case 153 'クエポン
-                    RegisterMsg(cCommon.FormatString(MSG_(62), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
                     AnimationQuake()
@@ -1444,10 +1444,10 @@ end_process:
             End Select
             If drop Then
                 If cGD.cFloor.PutItem(item, y, x, True) Then
-                    RegisterMsg(cCommon.FormatString(MSG_(30), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.DROP_ITEM), item.DisplayName))
                     PlaySE(SE_TYPE.DROP)
                 Else
-                    RegisterMsg(cCommon.FormatString(MSG_(32), item.DisplayName))
+                    RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.LOST_ITEM), item.DisplayName))
                 End If
             End If
             Return ret_true
@@ -1509,13 +1509,13 @@ end_process:
                     '相手がnpcの場合アイテムの持ち主を死因にする
                     Dim cChara As clsChara
                     cChara = cGD.htChara(item.Master)
-                    msg = cCommon.FormatString(MSG_(27), cChara.Name, item.DisplayName)
+                    msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.WHO_THROW), cChara.Name, item.DisplayName)
                 End If
                 SetDamageReason(clsConst.DAMAGE_TYPE.ITEM, msg)
             End If
 
             'メッセージ登録
-            RegisterMsg(cCommon.FormatString(MSG_(43), chara.Name, CStr(d_total)))
+            RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.DAMAGE), chara.Name, CStr(d_total)))
             Return True
         Catch ex As Exception
             Return False
@@ -1553,7 +1553,7 @@ end_process:
             ' old and new names.
             sOldName = cConcept.DisplayName
             cConcept.Unknown = False
-            msg = cCommon.FormatString(MSG_(3), sOldName, cConcept.DisplayName)
+            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.WAS), sOldName, cConcept.DisplayName)
             If msgflg Then
                 RegisterMsg(msg)
             End If
@@ -1581,7 +1581,7 @@ end_process:
             If Not cConcept.Unknown Then
                 Exit Try
             End If
-            msg = cCommon.FormatString(MSG_(88), cConcept.DisplayName)
+            msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.NAME_CHANGE), cConcept.DisplayName)
             cConcept.NamedName = str
             RegisterMsg(msg)
             For Each cChara In cGD.htChara.Values
@@ -1675,7 +1675,7 @@ end_process:
                 Exit Try 'まだ使える
             End If
             '使い切った
-            RegisterMsg(cCommon.FormatString(MSG_(90), item.DisplayName))
+            RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.BURNOUT), item.DisplayName))
             '装備解除
             item.EquipPart = clsConst.EQUIP_PART.NONE
             cPlayer.arItem.RemoveAt(pos)
@@ -1752,7 +1752,7 @@ end_process:
             If item.Count <= 0 Then
                 Exit Try
             End If
-            item.String1 = cCommon.FormatString(MSG_(98), cGD.cFloor.FloorNoName, item.String1) '名前の保存
+            item.String1 = cCommon.FormatString(MSG_(clsConst.MSG_NO.PICKUP_AT), cGD.cFloor.FloorNoName, item.String1) '名前の保存
             ' Setting Count to 0 also makes a second label on the same item fail.
             item.Count = 0 '汚損
             res = True
