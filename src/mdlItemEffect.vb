@@ -76,7 +76,7 @@ Module mdlItemEffect
                         Else
                             'マズい飲み物(仮想アイテム）
                             '水の増加効果アリ（仮想アイテム）
-                            cPlayer.Stamina += 500
+                            cPlayer.Stamina += clsConst.DRINK_STAMINA
                         End If
                     End If
                     u_item = Nothing
@@ -86,7 +86,7 @@ Module mdlItemEffect
                 act.Command = clsConst.ACTION_TYPE.WAIT
 
             Case clsConst.USE_TYPE.GRILL
-                If cItem.Model = 216 Then
+                If cItem.Model = clsConst.ITEM_MODEL.RAW_MEAT Then
                     'フライパン
                     If cGD.cFloor.CheckNearyFire(x, y) = clsConst.DIRECTION.C Then
                         RegisterMsg(MSG_(clsConst.MSG_NO.NO_FIRE))   '焚じがないといけない
@@ -95,7 +95,7 @@ Module mdlItemEffect
                         Dim iPan As clsItem
                         Dim u_item As clsItem
                         For Each iPan In mdlGame.cPlayer.arItem
-                            If iPan.Model = 102 Then
+                            If iPan.Model = clsConst.ITEM_MODEL.GRILL_MEAT Then
                                 'フライパン　発見
                                 If iPan.Number < iPan.NumberMax Then
                                     'まだ入る
@@ -115,7 +115,7 @@ Module mdlItemEffect
                         ' and the grilled item is spent.
                         If Not bFound Then '所有していない
                             '持ち物に追加する
-                            u_item = New clsItem(102)
+                            u_item = New clsItem(clsConst.ITEM_MODEL.GRILL_MEAT)
                             GetItemProp(u_item)
                             mdlGame.cPlayer.arItem.Add(u_item)
                             RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.GRILL), cPlayer.Name, cItem.DisplayName))
@@ -148,7 +148,7 @@ Module mdlItemEffect
                             ' GetItemProp resets Count, so it is saved first. Count and UseCount
                             ' are then set equal so the emptied can stays empty.
                             Dim u_cnt As Byte = cItem.Count
-                            cItem.Model = 191
+                            cItem.Model = clsConst.ITEM_MODEL.SPR_EMPTY
                             GetItemProp(cItem)
                             cItem.Count = u_cnt
                             cItem.UseCount = u_cnt
@@ -164,7 +164,7 @@ Module mdlItemEffect
                 drop = True
                 act.Command = clsConst.ACTION_TYPE.WAIT
             Case clsConst.USE_TYPE.SUPPLY
-                If cItem.Model = 191 Then
+                If cItem.Model = clsConst.ITEM_MODEL.SPR_EMPTY Then
                     '水タンク
                     If cGD.cFloor.CheckNearyMap(x, y, clsMakeMaze.MAP_TIP.Water) = clsConst.DIRECTION.C Then
                         '水辺にいない場合
@@ -177,7 +177,7 @@ Module mdlItemEffect
                         RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.SUPPLY_WATER), cPlayer.Name, cItem.DisplayName))
                         '水をくむ
                         u_cnt = cItem.Count
-                        cItem.Model = 192
+                        cItem.Model = clsConst.ITEM_MODEL.SPR_WATER
                         GetItemProp(cItem)
                         cItem.Count = u_cnt
                         PlaySE(SE_TYPE.WATER)
@@ -324,9 +324,9 @@ Module mdlItemEffect
             Dim u_arrow As clsItem
             ' Model 61 fired next to fire is replaced by a fresh model 236, which takes the bow's
             ' Range but not its Side.
-            If cItemArrow.Model = 61 And cGD.cFloor.CheckNearyFire(ix, iy) <> clsConst.DIRECTION.C Then
+            If cItemArrow.Model = clsConst.ITEM_MODEL.WOOD_ARROW And cGD.cFloor.CheckNearyFire(ix, iy) <> clsConst.DIRECTION.C Then
                 'ペットボトルロケット
-                u_arrow = New clsItem(236)
+                u_arrow = New clsItem(clsConst.ITEM_MODEL.NFM_FIRE_ARROW)
                 GetItemProp(u_arrow)
             Else
                 u_arrow = New clsItem(cItemArrow.Model)
@@ -342,7 +342,7 @@ Module mdlItemEffect
             u_str = cChara.sEquipEffect.iStrength + cItemBow.Att
             PlaySE(SE_TYPE.SHOOT)
             ' Homing applies when the equipment effect is 97 or the bow is model 58.
-            If cChara.sEquipEffect.iHtEff = 97 Or cItemBow.Model = 58 Then
+            If cChara.sEquipEffect.iHtEff = clsConst.ITEM_MODEL.HT_SIDEWINDER Or cItemBow.Model = clsConst.ITEM_MODEL.BOW_HOMING Then
                 'ロックオンの場合ホーミングする
                 HomingItem(u_arrow, cChara, u_str)
             Else
@@ -545,8 +545,8 @@ Module mdlItemEffect
                         Select Case item.Model
                             ' Only these three models fly through fire. Every other model stops at
                             ' the first fire square.
-                            Case 226, 231, 235 '導火線、トングッ、松明は焼かれない
-                            Case 227, 228, 229, 230, 232, 233, 234 'それ以外はやかれる
+                            Case clsConst.ITEM_MODEL.NFM_FIRE_BALL, clsConst.ITEM_MODEL.NFM_EXTINCTION, clsConst.ITEM_MODEL.NFM_FIRE_LINE '導火線、トングッ、松明は焼かれない
+                            Case clsConst.ITEM_MODEL.NFM_WATER, clsConst.ITEM_MODEL.NFM_BIND_MOVE, clsConst.ITEM_MODEL.NFM_BIND_ATTACK, clsConst.ITEM_MODEL.NFM_LOSE_DEF, clsConst.ITEM_MODEL.NFM_CONFUSION, clsConst.ITEM_MODEL.NFM_THUNDER, clsConst.ITEM_MODEL.NFM_VACUUM 'それ以外はやかれる
                                 Exit For
                             Case Else
                                 Exit For
@@ -559,11 +559,11 @@ Module mdlItemEffect
                 iy += sDirection(dir).iY
                 ix += sDirection(dir).iX
                 '消火器チェック
-                If item.Model = 231 Then
+                If item.Model = clsConst.ITEM_MODEL.NFM_EXTINCTION Then
                     cGD.cFloor.OffFire(iy, ix)
                 End If
                 '松明チェック
-                If item.Model = 235 Then
+                If item.Model = clsConst.ITEM_MODEL.NFM_FIRE_LINE Then
                     ' Fire left by a torch grows with distance. For example, Param1 3 at step 2
                     ' gives 3 + 2 * 2 = 7.
                     cGD.cFloor.OnFire(iy, ix, item.Param1 + i1 * 2)
@@ -583,7 +583,7 @@ Module mdlItemEffect
                     target.SetDoStatus(clsConst.DO_STATUS_TYPE.NONE, 0)
                 End If
                 '火炎キャラに当たった場合
-                If item.Model = 235 Then
+                If item.Model = clsConst.ITEM_MODEL.NFM_FIRE_LINE Then
                     cGD.cFloor.OnFire(iy, ix, item.Param1 + (i1 + 1) * 2)
                 End If
                 'アイテムキャッチの処理
@@ -600,7 +600,7 @@ Module mdlItemEffect
                 If item.Type = clsConst.ITEM_TYPE.FORMLESS Or Not cCommon.DiceEqual(6, 2, 2) Then
                     'キャラに当たってアイテムが戻ってきた
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.STRIKE_ITEM), target.Name))
-                    If item.Model = 234 Then '掃除機筒だった場合
+                    If item.Model = clsConst.ITEM_MODEL.NFM_VACUUM Then '掃除機筒だった場合
                         Dim u_y As Int32
                         Dim u_x As Int32
                         ' The target is pushed to the square one step from the throw's start. Both
@@ -649,10 +649,10 @@ Module mdlItemEffect
                 Case clsConst.ITEM_TYPE.BALL
                     CrackBall(item, iy, ix)
                 Case clsConst.ITEM_TYPE.FORMLESS
-                    If item.Prop = 6 Then
+                    If item.Prop = clsConst.ATTPROP_TYPE.WATER Then
                         '消火器
                         cGD.cFloor.OffFire(iy, ix)
-                    ElseIf item.Prop = 1 Then
+                    ElseIf item.Prop = clsConst.ATTPROP_TYPE.FIRE Then
                         '火炎薬品
                         cGD.cFloor.OnFire(iy, ix, item.Entropy)
                     End If
@@ -788,13 +788,13 @@ end_process:
             If item.Type = clsConst.ITEM_TYPE.BALL Then
                 chara.GetLocation(x, y)
                 CrackBall(item, x, y)
-            ElseIf item.Type = clsConst.ITEM_TYPE.FORMLESS AndAlso item.Prop = 1 Then
+            ElseIf item.Type = clsConst.ITEM_TYPE.FORMLESS AndAlso item.Prop = clsConst.ATTPROP_TYPE.FIRE Then
                 'fire
                 FireDamage(chara.Index, item.Param1)
-            ElseIf item.Type = clsConst.ITEM_TYPE.FORMLESS AndAlso item.Prop = 2 Then
+            ElseIf item.Type = clsConst.ITEM_TYPE.FORMLESS AndAlso item.Prop = clsConst.ATTPROP_TYPE.THUNDER Then
                 'thunder
                 ThunderDamage(chara.Index, item.Param1)
-            ElseIf item.Type = clsConst.ITEM_TYPE.FORMLESS AndAlso item.Prop = 6 Then
+            ElseIf item.Type = clsConst.ITEM_TYPE.FORMLESS AndAlso item.Prop = clsConst.ATTPROP_TYPE.WATER Then
                 'water
                 WaterDamage(chara.Index, item.Param1)
             Else
@@ -802,30 +802,30 @@ end_process:
                 Select Case item.Model
                     Case 53     '漆黒のプレート(目くらまし)
                         EffectChara(chara, clsConst.EFFECT_TYPE.DO_BLIND, item.Param1)
-                    Case 111    '点滴(死の針)
+                    Case clsConst.ITEM_MODEL.MUSH_QUICK    '点滴(死の針)
                         EffectChara(chara, clsConst.EFFECT_TYPE.TURN_QUICK, item.Param1)
-                    Case 112, 181  '霧硝石(麻痺の霧)
+                    Case clsConst.ITEM_MODEL.MUSH_PALALYZE, clsConst.ITEM_MODEL.LQD_PARALYZE  '霧硝石(麻痺の霧)
                         EffectChara(chara, clsConst.EFFECT_TYPE.DO_PARALYZE, item.Param1)
-                    Case 182 '憂鬱の銀貨(スタンプ覚え)
+                    Case clsConst.ITEM_MODEL.LQD_SLEEP '憂鬱の銀貨(スタンプ覚え)
                         EffectChara(chara, clsConst.EFFECT_TYPE.DO_SLEEP, item.Param1)
-                    Case 113    '塵紙切れ(スリープダスト)
+                    Case clsConst.ITEM_MODEL.MUSH_LOSE_STR    '塵紙切れ(スリープダスト)
                         EffectChara(chara, clsConst.EFFECT_TYPE.LOSE_STR, item.Param1)
-                    Case 114    '小麦袋(香ばし麦茶)
+                    Case clsConst.ITEM_MODEL.MUSH_LOSE_STAMINAMAX    '小麦袋(香ばし麦茶)
                         EffectChara(chara, clsConst.EFFECT_TYPE.LOSE_STAMINAMAX, item.Param1)
-                    Case 115    'ろし金(ダメージゲージ)
+                    Case clsConst.ITEM_MODEL.MUSH_LOSE_HPMAX    'ろし金(ダメージゲージ)
                         EffectChara(chara, clsConst.EFFECT_TYPE.LOSE_HPMAX, item.Param1)
-                    Case 116    '液体金属(スローム)
+                    Case clsConst.ITEM_MODEL.MUSH_SLOW    '液体金属(スローム)
                         EffectChara(chara, clsConst.EFFECT_TYPE.TURN_SLOW, item.Param1)
-                    Case 117    '上物の土くれ(すまーとタイル)
+                    Case clsConst.ITEM_MODEL.MUSH_GAIN_HPMAX    '上物の土くれ(すまーとタイル)
                         EffectChara(chara, clsConst.EFFECT_TYPE.GAIN_HPMAX, item.Param1)
-                    Case 118    '砂袋(フレッシュエアー)
+                    Case clsConst.ITEM_MODEL.MUSH_GAIN_STAMINAMAX    '砂袋(フレッシュエアー)
                         EffectChara(chara, clsConst.EFFECT_TYPE.GAIN_STAMINAMAX, item.Param1)
-                    Case 119    '焙煎鉄(ディフェンダー)
+                    Case clsConst.ITEM_MODEL.MUSH_GAIN_STR    '焙煎鉄(ディフェンダー)
                         EffectChara(chara, clsConst.EFFECT_TYPE.GAIN_STR, item.Param1)
-                    Case 120    '目隠しのあいす(迷路生成)
+                    Case clsConst.ITEM_MODEL.MUSH_FORGET    '目隠しのあいす(迷路生成)
                         ' Index 1 gets the floor-reset effect. Any other character is confused
                         ' instead.
-                        If chara.Index = 1 Then
+                        If chara.Index = clsConst.CHARA_INDEX.PLAYER Then
                             cGD.cFloor.ClearFind()
                             InitFloorBase()
                             InitMapBase()
@@ -835,43 +835,43 @@ end_process:
                         Else
                             EffectChara(chara, clsConst.EFFECT_TYPE.DO_CONFUSION, item.Param1)
                         End If
-                    Case 121    '微妙な書(能力封鎖)
-                        If chara.Index = 1 Then
+                    Case clsConst.ITEM_MODEL.MUSH_FORGET_G    '微妙な書(能力封鎖)
+                        If chara.Index = clsConst.CHARA_INDEX.PLAYER Then
                             PlaySE(SE_TYPE.UNLUCKEY)
                         Else
                             EffectChara(chara, clsConst.EFFECT_TYPE.BIND_ABILITY, item.Param1)
                         End If
-                    Case 122, 180    '毒胞子(そのもの)
+                    Case clsConst.ITEM_MODEL.MUSH_POISON, clsConst.ITEM_MODEL.LQD_POISON    '毒胞子(そのもの)
                         EffectChara(chara, clsConst.EFFECT_TYPE.HEALTH_POISON, item.Param1)
-                    Case 123    '赤いくだもの(お肉)
+                    Case clsConst.ITEM_MODEL.MUSH_RECOVER_HP    '赤いくだもの(お肉)
                         ' When the HP recovery reports no effect, max HP rises instead: by 1 here
                         ' and by 2 for model 124.
                         If Not EffectChara(chara, clsConst.EFFECT_TYPE.RECOVER_HP, item.Param1) Then
                             EffectChara(chara, clsConst.EFFECT_TYPE.GAIN_HPMAX, 1)
                         End If
-                    Case 124    '黄色いくだもの(ダメージセーブ)
+                    Case clsConst.ITEM_MODEL.MUSH_RECOVER_HP_G    '黄色いくだもの(ダメージセーブ)
                         If Not EffectChara(chara, clsConst.EFFECT_TYPE.RECOVER_HP, item.Param1) Then
                             EffectChara(chara, clsConst.EFFECT_TYPE.GAIN_HPMAX, 2)
                         End If
-                    Case 125    'ヨーグルト(力ずく)-but
+                    Case clsConst.ITEM_MODEL.MUSH_RECOVER_STR    'ヨーグルト(力ずく)-but
                         EffectChara(chara, clsConst.EFFECT_TYPE.RECOVER_STR, item.Param1)
-                    Case 126    'みりん(気合い)
+                    Case clsConst.ITEM_MODEL.MUSH_DBL_STR    'みりん(気合い)
                         EffectChara(chara, clsConst.EFFECT_TYPE.STR_DBL, item.Param1)
-                    Case 127    '透明なのに光るもの(宝探し)
-                        If chara.Index = 1 Then
+                    Case clsConst.ITEM_MODEL.MUSH_SEARCH    '透明なのに光るもの(宝探し)
+                        If chara.Index = clsConst.CHARA_INDEX.PLAYER Then
                             cGD.SearchMode = True
                             msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.SEARCH), chara.Name)
                             PlaySE(SE_TYPE.LUCKEY)
                         End If
-                    Case 128    '固い魔法のプレート(はらへり戦士)
+                    Case clsConst.ITEM_MODEL.MUSH_RESET    '固い魔法のプレート(はらへり戦士)
                         EffectChara(chara, clsConst.EFFECT_TYPE.RESET, 1)
-                    Case 229    '爆弾仕掛けのクランク(アタックバインド)
+                    Case clsConst.ITEM_MODEL.NFM_BIND_ATTACK    '爆弾仕掛けのクランク(アタックバインド)
                         EffectChara(chara, clsConst.EFFECT_TYPE.BIND_ATTACK, item.Param1)
-                    Case 228    'まきびし(ムーブバインド)
+                    Case clsConst.ITEM_MODEL.NFM_BIND_MOVE    'まきびし(ムーブバインド)
                         EffectChara(chara, clsConst.EFFECT_TYPE.BIND_MOVE, item.Param1)
-                    Case 230    '瞬間接着剤(防御無効)
+                    Case clsConst.ITEM_MODEL.NFM_LOSE_DEF    '瞬間接着剤(防御無効)
                         LoseDefense(chara)
-                    Case 232    '土くれ(混乱魔方陣)
+                    Case clsConst.ITEM_MODEL.NFM_CONFUSION    '土くれ(混乱魔方陣)
                         EffectChara(chara, clsConst.EFFECT_TYPE.DO_CONFUSION, item.Param1)
                     Case Else
                         ret_true = False
@@ -895,7 +895,7 @@ end_process:
         Dim msg As String = ""
         Try
             Select Case u_item.Model
-                Case 171 'あやしい薬
+                Case clsConst.ITEM_MODEL.LQD_DEFINE 'あやしい薬
                     DefineUnknown(u_item.Model, True)
                     If t_item.Unknown Then
                         DefineUnknown(t_item.Model, True)
@@ -904,19 +904,19 @@ end_process:
                         msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
-                Case 172 'ものの怪薬
+                Case clsConst.ITEM_MODEL.LQD_GAIN_DEF 'ものの怪薬
                     DefineUnknown(u_item.Model, True)
                     If t_item.Type = clsConst.ITEM_TYPE.ARMOR Or t_item.Type = clsConst.ITEM_TYPE.SHIELD Then
                         ' Only armor whose property is already something other than 0 is refused,
                         ' so repeated uses keep stacking Ext on property 0.
-                        If t_item.Ext > 0 And t_item.Prop <> 0 Then
+                        If t_item.Ext > 0 And t_item.Prop <> clsConst.DEFPROP_TYPE.PHYSIC Then
                             'すでに属性が付与されている
                             msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.NOT_GAIN_DEF), t_item.DisplayName)
                             PlaySE(SE_TYPE.UNLUCKEY)
                             ret_true = False
                         Else
                             msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.GAIN_DEF), t_item.DisplayName)
-                            t_item.Prop = 0
+                            t_item.Prop = clsConst.DEFPROP_TYPE.PHYSIC
                             t_item.Ext += 1
                             PlaySE(SE_TYPE.ITEM_P_UP)
                         End If
@@ -926,7 +926,7 @@ end_process:
                         ret_true = False
                     End If
 
-                Case 173 '異世界の欠片
+                Case clsConst.ITEM_MODEL.LQD_TWIN '異世界の欠片
                     DefineUnknown(u_item.Model, True)
                     Dim iitem As clsItem
                     Dim ix As Int32, iy As Int32
@@ -946,7 +946,7 @@ end_process:
                         ret_true = False
                     End If
                     iitem = Nothing
-                Case 175 '無頓着薬
+                Case clsConst.ITEM_MODEL.LQD_REMOVE '無頓着薬
                     DefineUnknown(u_item.Model, True)
                     If t_item.Type = clsConst.ITEM_TYPE.WEAPON Or t_item.Type = clsConst.ITEM_TYPE.TH_WEAPON Then
                         'アイテムの能力低下
@@ -966,7 +966,7 @@ end_process:
                         ret_true = False
                     End If
 
-                Case 176 'リジェネレーター
+                Case clsConst.ITEM_MODEL.LQD_REPAIR 'リジェネレーター
                     DefineUnknown(u_item.Model, True)
                     ' Restores Strong to the model's fresh StrongMax, and only for weapons whose
                     ' Entropy is 0 or below.
@@ -984,7 +984,7 @@ end_process:
                         msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
-                Case 177 '転換薬
+                Case clsConst.ITEM_MODEL.LQD_GAIN_ATT '転換薬
                     DefineUnknown(u_item.Model, True)
                     If t_item.Type = clsConst.ITEM_TYPE.WEAPON Or t_item.Type = clsConst.ITEM_TYPE.TH_WEAPON Then
                         ' Weapons with positive Entropy are refused.
@@ -1002,19 +1002,19 @@ end_process:
                         msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
-                Case 178 '気化素
+                Case clsConst.ITEM_MODEL.LQD_GAIN_DEFMGC '気化素
                     DefineUnknown(u_item.Model, True)
                     If t_item.Type = clsConst.ITEM_TYPE.ARMOR Or t_item.Type = clsConst.ITEM_TYPE.SHIELD Then
                         ' The same stacking rule holds for property 1: only a different existing
                         ' property is refused.
-                        If t_item.Ext > 0 And t_item.Prop <> 1 Then
+                        If t_item.Ext > 0 And t_item.Prop <> clsConst.DEFPROP_TYPE.MASIC Then
                             'すでに属性が付与されている
                             msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.NOT_GAIN_DEFMGC), t_item.DisplayName)
                             PlaySE(SE_TYPE.UNLUCKEY)
                             ret_true = False
                         Else
                             msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.GAIN_DEFMGC), t_item.DisplayName)
-                            t_item.Prop = 1
+                            t_item.Prop = clsConst.DEFPROP_TYPE.MASIC
                             t_item.Ext += 1
                             PlaySE(SE_TYPE.ITEM_P_UP)
                         End If
@@ -1023,7 +1023,7 @@ end_process:
                         msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
-                Case 179 '脱却酵素
+                Case clsConst.ITEM_MODEL.LQD_CHANGE '脱却酵素
                     DefineUnknown(u_item.Model, True)
                     Dim t_nam As String = t_item.DisplayName
                     ' The target becomes a random model for this floor. Its old name is kept for
@@ -1036,7 +1036,7 @@ end_process:
                     msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.CHANGE), t_nam, t_item.DisplayName)
                 ' Unlike the other cases, this model does not identify itself. It needs a damaged
                 ' weapon with Entropy 0 or below.
-                Case 211 '無限化素
+                Case clsConst.ITEM_MODEL.STONE_HONE '無限化素
                     'アイテムの知的データが参照されていないものは識別しない
                     If (t_item.Type = clsConst.ITEM_TYPE.WEAPON Or t_item.Type = clsConst.ITEM_TYPE.TH_WEAPON) And t_item.Strong < t_item.StrongMax And t_item.Entropy <= 0 Then
                         'アイテムの能力復活
@@ -1051,16 +1051,16 @@ end_process:
                         msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
-                Case 180 'そのもの
+                Case clsConst.ITEM_MODEL.LQD_POISON 'そのもの
                     '毒胞子
                     DefineUnknown(u_item.Model, True)
                     ' Model 61 becomes 62 here (63 and 64 in the next two cases), with Number
                     ' carried over GetItemProp.
-                    If t_item.Model = 61 Then
+                    If t_item.Model = clsConst.ITEM_MODEL.WOOD_ARROW Then
                         'キュプキュプの場合
                         Dim orig_name As String = t_item.DisplayName
                         Dim i_num As Byte = t_item.Number
-                        t_item.Model = 62
+                        t_item.Model = clsConst.ITEM_MODEL.POISON_ARROW
                         GetItemProp(t_item)
                         t_item.Number = i_num
                         msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.CHANGE), orig_name, t_item.Name)
@@ -1076,7 +1076,7 @@ end_process:
                             ' A sword with no property gains property 5 (3 and 4 in the next
                             ' cases), the used item's Param1 and a UseCount of 1. A sword that
                             ' already has a property is refused.
-                            t_item.Prop = 5
+                            t_item.Prop = clsConst.ATTPROP_TYPE.POISON
                             t_item.Param1 = u_item.Param1
                             t_item.UseCount = 1
                             PlaySE(SE_TYPE.ITEM_P_UP)
@@ -1087,14 +1087,14 @@ end_process:
                         msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
-                Case 181
+                Case clsConst.ITEM_MODEL.LQD_PARALYZE
                     '霧硝石
                     DefineUnknown(u_item.Model, True)
-                    If t_item.Model = 61 Then
+                    If t_item.Model = clsConst.ITEM_MODEL.WOOD_ARROW Then
                         'キュプキュプの場合
                         Dim orig_name As String = t_item.DisplayName
                         Dim i_num As Byte = t_item.Number
-                        t_item.Model = 63
+                        t_item.Model = clsConst.ITEM_MODEL.PARALYZE_ARROW
                         GetItemProp(t_item)
                         t_item.Number = i_num
                         msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.CHANGE), orig_name, t_item.Name)
@@ -1107,7 +1107,7 @@ end_process:
                             ret_true = False
                         Else
                             msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.APPLY), t_item.DisplayName, u_item.DisplayName)
-                            t_item.Prop = 3
+                            t_item.Prop = clsConst.ATTPROP_TYPE.PARALYZE
                             t_item.Param1 = u_item.Param1
                             t_item.UseCount = 1
                             PlaySE(SE_TYPE.ITEM_P_UP)
@@ -1118,14 +1118,14 @@ end_process:
                         msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
-                Case 182
+                Case clsConst.ITEM_MODEL.LQD_SLEEP
                     '憂鬱の銀貨
                     DefineUnknown(u_item.Model, True)
-                    If t_item.Model = 61 Then
+                    If t_item.Model = clsConst.ITEM_MODEL.WOOD_ARROW Then
                         'キュプキュプの場合
                         Dim orig_name As String = t_item.DisplayName
                         Dim i_num As Byte = t_item.Number
-                        t_item.Model = 64
+                        t_item.Model = clsConst.ITEM_MODEL.SLEEP_ARROW
                         GetItemProp(t_item)
                         t_item.Number = i_num
                         msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.CHANGE), orig_name, t_item.Name)
@@ -1138,7 +1138,7 @@ end_process:
                             ret_true = False
                         Else
                             msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.APPLY), t_item.DisplayName, u_item.DisplayName)
-                            t_item.Prop = 4
+                            t_item.Prop = clsConst.ATTPROP_TYPE.SLEEP
                             t_item.Param1 = u_item.Param1
                             t_item.UseCount = 1
                             PlaySE(SE_TYPE.ITEM_P_UP)
@@ -1149,7 +1149,7 @@ end_process:
                         msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
-                Case 183 '光る元素
+                Case clsConst.ITEM_MODEL.LQD_BATTERY '光る元素
                     DefineUnknown(u_item.Model, True)
                     If t_item.Type = clsConst.ITEM_TYPE.ACCESSORY Then
                         '元気いっぱい
@@ -1163,7 +1163,7 @@ end_process:
                         msg = MSG_(clsConst.MSG_NO.NO_EFFECT)
                         ret_true = False
                     End If
-                Case 184 '団子
+                Case clsConst.ITEM_MODEL.LQD_ANTISEPSIS '団子
                     DefineUnknown(u_item.Model, True)
                     If t_item.Type = clsConst.ITEM_TYPE.WEAPON Or t_item.Type = clsConst.ITEM_TYPE.TH_WEAPON Or t_item.Type = clsConst.ITEM_TYPE.SHIELD Or t_item.Type = clsConst.ITEM_TYPE.ARMOR Then
                         '増やす
@@ -1207,7 +1207,7 @@ end_process:
             drop = False
             'アイテムの種類の処理
             Select Case item.Model
-                Case 141    'からっぽボール
+                Case clsConst.ITEM_MODEL.BALL_SUMMON    'からっぽボール
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
@@ -1225,18 +1225,18 @@ end_process:
                         End If
                     Next
                     ret_true = True
-                Case 142    'タイプSカプセル
+                Case clsConst.ITEM_MODEL.BALL_CAPTURE    'タイプSカプセル
                     drop = True 'falseの場合は生き物ではないのでその場に落とす必要あり
                     If cGD.cFloor.GetCharaIndex(y, x, t_index) Then
                         ' Only characters with index 11 to 60 can be captured.
-                        If t_index >= 11 And t_index <= 60 Then
+                        If t_index >= clsConst.CHARA_INDEX.ENEMY_START And t_index <= clsConst.CHARA_INDEX.ENEMY_END Then
                             '捕らえた相手をボールに詰め込む
                             Dim cChara As clsChara
                             Dim cBall As clsItem
                             Dim msg As String
                             cChara = cGD.htChara(t_index)
                             msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.CAPTURED), cChara.Name)
-                            cBall = New clsItem(143)
+                            cBall = New clsItem(clsConst.ITEM_MODEL.BALL_CAPTURED)
                             GetItemProp(cBall)
                             cBall.Param1 = cChara.Model
                             cBall.String1 = cChara.Name
@@ -1252,7 +1252,7 @@ end_process:
                         End If
                     End If
                     ret_true = True
-                Case 143    '対人キャプール
+                Case clsConst.ITEM_MODEL.BALL_CAPTURED    '対人キャプール
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     PlaySE(SE_TYPE.CRACK)
                     c_index = CreateNPC(clsConst.ATTACH_TYPE.ENEMY, item.Param1)
@@ -1266,7 +1266,7 @@ end_process:
                         End If
                     End If
                     ret_true = True
-                Case 144    'ホワイトレーザー
+                Case clsConst.ITEM_MODEL.BALL_LIGHT    'ホワイトレーザー
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
@@ -1274,7 +1274,7 @@ end_process:
                     cGD.LightMode = True
                     RegisterMsg(MSG_(clsConst.MSG_NO.FLOOR_LIGHT))
                     ret_true = True
-                Case 145    '悪魔の楽譜
+                Case clsConst.ITEM_MODEL.BALL_NOISE    '悪魔の楽譜
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.NOISE)
@@ -1285,7 +1285,7 @@ end_process:
                     Next
                     RegisterMsg(MSG_(clsConst.MSG_NO.WAKEUP))
                     ret_true = True
-                Case 146    '火炎薬品
+                Case clsConst.ITEM_MODEL.BALL_IGNITE    '火炎薬品
                     ' ret_true stays False on both paths. When fire cannot be set, the item drops
                     ' instead.
                     If cGD.cFloor.OnFire(y, x, 0) Then '無限に燃える
@@ -1295,7 +1295,7 @@ end_process:
                         'その場で混ざり合えない
                         drop = True
                     End If
-                Case 147    '好色の煙
+                Case clsConst.ITEM_MODEL.BALL_SLEEP    '好色の煙
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
@@ -1306,13 +1306,13 @@ end_process:
                             If cGD.cFloor.GetCharaIndex(iy, ix, c_index) Then
                                 Dim cChara As clsChara
                                 cChara = cGD.htChara(c_index)
-                                AnimationDamage(c_index, 87, SE_TYPE.NONE)
+                                AnimationDamage(c_index, mdlDraw.CT_INDEX.EFF_SMOKE, SE_TYPE.NONE)
                                 EffectChara(cChara, clsConst.EFFECT_TYPE.DO_SLEEP, item.Param1)
                             End If
                         Next
                     Next
                     ret_true = True
-                Case 148    'γ゜線
+                Case clsConst.ITEM_MODEL.BALL_CHARM    'γ゜線
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
@@ -1321,13 +1321,13 @@ end_process:
                             If cGD.cFloor.GetCharaIndex(iy, ix, c_index) Then
                                 Dim cChara As clsChara
                                 cChara = cGD.htChara(c_index)
-                                AnimationDamage(c_index, 87, SE_TYPE.NONE)
+                                AnimationDamage(c_index, mdlDraw.CT_INDEX.EFF_SMOKE, SE_TYPE.NONE)
                                 EffectChara(cChara, clsConst.EFFECT_TYPE.DO_CHARM, item.Param1)
                             End If
                         Next
                     Next
                     ret_true = True
-                Case 149    'カメラフラッシュ
+                Case clsConst.ITEM_MODEL.BALL_SMOKE    'カメラフラッシュ
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
@@ -1342,7 +1342,7 @@ end_process:
                                 If cGD.cFloor.GetCharaIndex(uy, ux, c_index) Then
                                     If c_index <> player_index Then
                                         Dim cChara As clsChara = cGD.htChara(c_index)
-                                        AnimationDamage(c_index, 87, SE_TYPE.NONE)
+                                        AnimationDamage(c_index, mdlDraw.CT_INDEX.EFF_SMOKE, SE_TYPE.NONE)
                                         EffectChara(cChara, clsConst.EFFECT_TYPE.DO_BLIND, item.Param1)
                                     End If
                                 End If
@@ -1355,7 +1355,7 @@ end_process:
                                 If cGD.cFloor.GetCharaIndex(iy, ix, c_index) Then
                                     If c_index <> player_index Then
                                         Dim cChara As clsChara = cGD.htChara(c_index)
-                                        AnimationDamage(c_index, 87, SE_TYPE.NONE)
+                                        AnimationDamage(c_index, mdlDraw.CT_INDEX.EFF_SMOKE, SE_TYPE.NONE)
                                         EffectChara(cChara, clsConst.EFFECT_TYPE.DO_BLIND, item.Param1)
                                     End If
                                 End If
@@ -1363,7 +1363,7 @@ end_process:
                         Next
                     End If
                     ret_true = True
-                Case 150 'オレンジペンキ
+                Case clsConst.ITEM_MODEL.BALL_WARP 'オレンジペンキ
                     If cGD.cFloor.GetCharaIndex(y, x, c_index) Then
                         RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                         DefineUnknown(item.Model, True)
@@ -1374,7 +1374,7 @@ end_process:
                         'ターゲットの位置を移動後避けて移動
                         cGD.cFloor.GetAnotherPosition(ty, tx)
                         cGD.cFloor.SetChara(c_index, ty, tx, cChara)
-                        AnimationDamage(c_index, 87, SE_TYPE.NONE)
+                        AnimationDamage(c_index, mdlDraw.CT_INDEX.EFF_SMOKE, SE_TYPE.NONE)
                         RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.WARP), cChara.Name))
                     Else
                         ' Nobody on the square: the ball drops, yet ret_true is still set.
@@ -1382,10 +1382,10 @@ end_process:
                     End If
                     ret_true = True
                 ' This model only identifies itself. It neither drops nor reports an effect.
-                Case 151 'イライラ時計
+                Case clsConst.ITEM_MODEL.BALL_MIMIC 'イライラ時計
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
-                Case 152 '高性能爆弾
+                Case clsConst.ITEM_MODEL.BALL_BOMB '高性能爆弾
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.BOMB)
@@ -1402,7 +1402,7 @@ end_process:
                         Next
                     Next
                     ret_true = True
-                Case 153 'クエポン
+                Case clsConst.ITEM_MODEL.BALL_EARTHQUAKE 'クエポン
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.CRACK), item.DisplayName))
                     DefineUnknown(item.Model, True)
                     PlaySE(SE_TYPE.CRACK)
@@ -1602,7 +1602,7 @@ end_process:
         Try
             Dim b_return As Boolean = False
             For Each cItem As clsItem In cPlayer.arItem
-                If cItem.Model = 1 Then
+                If cItem.Model = clsConst.ITEM_MODEL.TARGET Then
                     b_return = True
                     Exit For
                 End If
@@ -1622,17 +1622,17 @@ end_process:
             wEntropy = item.Entropy
             equip = item.EquipPart
             'アイテムのタイプ
-            If item.Model = 11 And onoff Then
+            If item.Model = clsConst.ITEM_MODEL.WOOD_STICK And onoff Then
                 '着火
-                item.Model = 12
+                item.Model = clsConst.ITEM_MODEL.FIRE_STICK
                 GetItemProp(item)
                 item.Entropy = wEntropy
                 item.EquipPart = equip
                 PlaySE(SE_TYPE.IGNITE)
                 b_return = True
-            ElseIf item.Model = 12 And Not onoff Then
+            ElseIf item.Model = clsConst.ITEM_MODEL.FIRE_STICK And Not onoff Then
                 '消火
-                item.Model = 11
+                item.Model = clsConst.ITEM_MODEL.WOOD_STICK
                 GetItemProp(item)
                 item.Entropy = wEntropy
                 item.EquipPart = equip
@@ -1660,7 +1660,7 @@ end_process:
                 Exit Try 'トーチを持っていない
             End If
             item = cPlayer.arItem(pos)
-            If item.Model <> 12 Then
+            If item.Model <> clsConst.ITEM_MODEL.FIRE_STICK Then
                 Exit Try '点火していない
             End If
             'entropyの減少
@@ -1700,7 +1700,7 @@ end_process:
         Dim b_return As Boolean = False
         Try
             'まず罠を感知できる能力を所持し得ているか
-            If cChara.sEquipEffect.iHtEff <> 87 Then
+            If cChara.sEquipEffect.iHtEff <> clsConst.ITEM_MODEL.HT_TRAP_SEARCH Then
                 Exit Try
             End If
 
