@@ -546,7 +546,8 @@ Module mdlItemEffect
                             ' Only these three models fly through fire. Every other model stops at
                             ' the first fire square.
                             Case clsConst.ITEM_MODEL.NFM_FIRE_BALL, clsConst.ITEM_MODEL.NFM_EXTINCTION, clsConst.ITEM_MODEL.NFM_FIRE_LINE '導火線、トングッ、松明は焼かれない
-                            Case clsConst.ITEM_MODEL.NFM_WATER, clsConst.ITEM_MODEL.NFM_BIND_MOVE, clsConst.ITEM_MODEL.NFM_BIND_ATTACK, clsConst.ITEM_MODEL.NFM_LOSE_DEF, clsConst.ITEM_MODEL.NFM_CONFUSION, clsConst.ITEM_MODEL.NFM_THUNDER, clsConst.ITEM_MODEL.NFM_VACUUM 'それ以外はやかれる
+                            Case clsConst.ITEM_MODEL.NFM_WATER, clsConst.ITEM_MODEL.NFM_BIND_MOVE, clsConst.ITEM_MODEL.NFM_BIND_ATTACK, clsConst.ITEM_MODEL.NFM_LOSE_DEF, _
+                                 clsConst.ITEM_MODEL.NFM_CONFUSION, clsConst.ITEM_MODEL.NFM_THUNDER, clsConst.ITEM_MODEL.NFM_VACUUM 'それ以外はやかれる
                                 Exit For
                             Case Else
                                 Exit For
