@@ -279,14 +279,14 @@ DecideDirectionOut:
     '' y,x     : [I/O] 取得位置
     '' [succsess]
     '' [failure ]
-    Private Function ScountFood(ByVal chara As clsChara, ByVal pl As PLEY_LEVEL, _
+    Private Function ScoutFood(ByVal chara As clsChara, ByVal pl As PLEY_LEVEL, _
                         ByRef y As Integer, ByRef x As Integer) As Boolean
 
         ' Finds raw meat for a pet. Inside a room it searches the whole room rectangle, but only
         ' tiles in sight; outside a room, only the 3 by 3 block around the character. Unless pl is
         ' UNLIMITED, only meat whose Master is the player counts. Any exception during the search
         ' yields False.
-        Dim flag As Boolean
+        Dim bFound As Boolean
         Dim i_index As Byte
         Dim cy, cx As Integer
         Dim i, j As Integer
@@ -295,7 +295,7 @@ DecideDirectionOut:
         Dim i_item As clsItem
 
         '' 初期化
-        flag = False
+        bFound = False
         '' 位置取得
         chara.GetLocation(cx, cy)
         '' エリア内なら、エリア内への距離計算
@@ -316,7 +316,7 @@ DecideDirectionOut:
                             If pl = PLEY_LEVEL.UNLIMITED Or i_item.Master = player_index Then
                                 '' 位置取得
                                 y = i : x = j
-                                flag = True
+                                bFound = True
                                 GoTo SearchEnd
                             End If
                         End If
@@ -340,7 +340,7 @@ DecideDirectionOut:
                         If pl <> PLEY_LEVEL.UNLIMITED And i_item.Master <> player_index Then Continue For
                         '' 発見
                         y = i : x = j
-                        flag = True
+                        bFound = True
                         GoTo SearchEnd
                     Next
                 Next
@@ -348,7 +348,7 @@ DecideDirectionOut:
 SearchEnd:
 
             '' 戻り値設定
-            Return flag
+            Return bFound
 
         Catch ex As Exception
 
@@ -934,12 +934,12 @@ HandleAddEffectOut:
         Dim dir_t As DIRECTION
         Dim m_index As Byte
         Dim m_x, m_y, t_x, t_y, tx, ty As Integer
-        Dim o_count As Byte
-        Dim flag As Boolean
+        Dim o_index As Byte
+        Dim bCanThrow As Boolean
 
         Try
             '' 初期化
-            flag = False
+            bCanThrow = False
             '' 自己の位置取得
             m_chara.GetLocation(m_x, m_y)
             '' ターゲットの位置取得
@@ -961,7 +961,7 @@ HandleAddEffectOut:
             ' range is a Byte from GetItemRange; 0 means no tile is checked and no throw happens.
             For i = 1 To 8
                 '' 初期化
-                tx = m_x : ty = m_y : o_count = 0
+                tx = m_x : ty = m_y : o_index = 0
                 '' 射程距離までチェック
                 For i_index = 1 To range
                     '' チップ移動
@@ -975,16 +975,16 @@ HandleAddEffectOut:
                             ' behind another character still ends the scan, with False.
                             dir_t = i '' 方向取得
                             '' 既に投射オブジェクトがあればスルー
-                            If o_count > 0 Then
+                            If o_index > 0 Then
                                 '' すでに投射してオブジェクトがあるので意味なし
                                 Exit For
                             Else
-                                flag = True
+                                bCanThrow = True
                                 Exit For
                             End If
                         Else
                             '' ターゲット以外を発見
-                            o_count = m_index
+                            o_index = m_index
                         End If
                     End If
                 Next
@@ -992,11 +992,11 @@ HandleAddEffectOut:
                 If dir_t <> DIRECTION.C Then Exit For
             Next
             '' 投射できる状態なら方向を向ける
-            If flag Then
+            If bCanThrow Then
                 m_chara.Dir = dir_t
             End If
             '' 戻り値設定
-            Return flag
+            Return bCanThrow
 
         Catch ex As Exception
             '' 戻り値設定
@@ -1012,7 +1012,7 @@ HandleAddEffectOut:
     Public Function DecideFeed(ByVal chara As clsChara) As ACTION_TYPE
 
         ' Pet food decision. PLEY_LEVEL.NONE never feeds. Standing on meat returns FEED at once.
-        ' Otherwise, visible meat found by ScountFood gives WALK, with the facing set toward it.
+        ' Otherwise, visible meat found by ScoutFood gives WALK, with the facing set toward it.
         ' Anything else, including an exception, gives WAIT.
         Dim act As ACTION_TYPE
         Dim pl As PLEY_LEVEL
@@ -1036,7 +1036,7 @@ HandleAddEffectOut:
                 If i_item.Type = ITEM_TYPE.RAW_MEAT Then
                     ' And binds tighter than Or here: UNLIMITED eats any meat, while FEED eats
                     ' only the player's. Other levels do not eat from this tile, but they can
-                    ' still walk to player-owned meat through ScountFood.
+                    ' still walk to player-owned meat through ScoutFood.
                     If pl = PLEY_LEVEL.UNLIMITED Or pl = PLEY_LEVEL.FEED And i_item.Master = player_index Then
                         '' 喰えや
                         Return ACTION_TYPE.FEED
@@ -1044,7 +1044,7 @@ HandleAddEffectOut:
                 End If
             End If
             '' 偵察してみる
-            If ScountFood(chara, pl, x, y) Then
+            If ScoutFood(chara, pl, x, y) Then
                 '' えさ発見
                 '' 一旦そこへ移動してみるにゃん
                 If cGD.cFloor.SeekDirection(chara, x, y, dir, OBJECT_TYPE.ETC) Then
@@ -1104,13 +1104,13 @@ HandleAddEffectOut:
         ' FriendLevel by 1. A non-meat item is picked up instead and the result is False; an
         ' exception also yields False.
         Dim msg As String
-        Dim flag As Boolean
+        Dim bAte As Boolean
         Dim x, y As Integer
         Dim i_index As Byte
         Dim item As clsItem
 
         '' 初期化
-        flag = False
+        bAte = False
         '' チップ取得
         Try
             '' 明示参照
@@ -1146,14 +1146,14 @@ HandleAddEffectOut:
                 '' えさ消費
                 cGD.cFloor.RemoveItem(y, x)
                 '' 完了
-                flag = True
+                bAte = True
             Else
                 '' 喰い物じゃない場合はどく
                 HandlePickup(chara.Index, y, x)
             End If
 
             '' 行動完了
-            Return flag
+            Return bAte
 
         Catch ex As Exception
 
@@ -1445,7 +1445,7 @@ Last:
         ' TRAP with name.
         Dim dmg As Integer
         Dim r_chara As clsChara
-        Dim idx As Integer
+        Dim iSide As Integer
         Dim msg As String
 
         Try
@@ -1456,10 +1456,10 @@ Last:
                 Case Is <= 0
                     Return False
                 Case Else
-                    idx = side
+                    iSide = side
             End Select
             '' ダメージ算出
-            dmg = cCommon.DiceSum(idx, 5)
+            dmg = cCommon.DiceSum(iSide, 5)
             If dmg <= 0 Then Return False
 
             '' とどめ
@@ -1501,7 +1501,7 @@ Last:
         ' False.
         Dim dmg As Integer
         Dim r_chara As clsChara
-        Dim idx As Integer
+        Dim iSide As Integer
         Dim msg As String
 
         Try
@@ -1510,14 +1510,14 @@ Last:
             '' ダメージ量計算
             Select Case side
                 Case Is <= 0
-                    idx = 6 - r_chara.sEquipEffect.iResistFire
+                    iSide = 6 - r_chara.sEquipEffect.iResistFire
                 Case Else
-                    idx = side - r_chara.sEquipEffect.iResistFire
+                    iSide = side - r_chara.sEquipEffect.iResistFire
             End Select
             '' 耐性が大きい場合被害がない
-            If idx <= 0 Then Return False
+            If iSide <= 0 Then Return False
             '' ダメージ算出
-            dmg = cCommon.DiceSum(idx, 6)
+            dmg = cCommon.DiceSum(iSide, 6)
             '' 魔法防御分値を減らす
             dmg -= r_chara.sEquipEffect.iMgcDef
             If dmg <= 0 Then Return False
@@ -1557,7 +1557,7 @@ Last:
         ' doubled to 20 for MACHINE targets, and magic defense is subtracted after the roll.
         Dim dmg As Integer
         Dim r_chara As clsChara
-        Dim idx, idx_max As Integer
+        Dim iSide, iDices As Integer
         Dim msg As String
 
         Try
@@ -1566,17 +1566,17 @@ Last:
             '' ダメージ量計算
             Select Case side
                 Case Is <= 0
-                    idx = 3 - r_chara.sEquipEffect.iResistThunder
+                    iSide = 3 - r_chara.sEquipEffect.iResistThunder
                 Case Else
-                    idx = side - r_chara.sEquipEffect.iResistThunder
+                    iSide = side - r_chara.sEquipEffect.iResistThunder
             End Select
             '' 耐性が大きい場合被害がない
-            If idx <= 0 Then Return False
+            If iSide <= 0 Then Return False
             '' ダメージ定数決定
-            idx_max = 10
-            If r_chara.RaceType = RACE_TYPE.MACHINE Then idx_max *= 2
+            iDices = 10
+            If r_chara.RaceType = RACE_TYPE.MACHINE Then iDices *= 2
             '' ダメージ算出
-            dmg = cCommon.DiceSum(idx, idx_max)
+            dmg = cCommon.DiceSum(iSide, iDices)
             '' 魔法防御分値を減らす
             dmg -= r_chara.sEquipEffect.iMgcDef
             If dmg <= 0 Then Return False
@@ -1617,7 +1617,7 @@ Last:
         ' rather than sets, the player's death reason.
         Dim dmg As Integer
         Dim r_chara As clsChara
-        Dim idx, idx_max As Integer
+        Dim iSide, iDices As Integer
         Dim msg As String
 
         Try
@@ -1628,16 +1628,16 @@ Last:
             '' ダメージ量計算
             Select Case side
                 Case Is <= 0
-                    idx = 3
+                    iSide = 3
                 Case Else
-                    idx = side
+                    iSide = side
             End Select
             '' 耐性が大きい場合被害がない
-            If idx <= 0 Then Return False
+            If iSide <= 0 Then Return False
             '' ダメージ定数決定
-            idx_max = 6
+            iDices = 6
             '' ダメージ算出
-            dmg = cCommon.DiceSum(idx, idx_max)
+            dmg = cCommon.DiceSum(iSide, iDices)
             '' 魔法防御分値を減らす
             dmg -= r_chara.sEquipEffect.iMgcDef
             If dmg <= 0 Then Return False
@@ -1676,7 +1676,7 @@ Last:
         ' defense; there is no resistance or side parameter.
         Dim dmg As Integer
         Dim r_chara As clsChara
-        Dim idx, idx_max As Integer
+        Dim iDices, iSide As Integer
         Dim msg As String
 
         Try
@@ -1689,10 +1689,10 @@ Last:
                 Return False
             End If
             '' ダメージ定数決定
-            idx_max = 12
-            idx = 3
+            iSide = 12
+            iDices = 3
             '' ダメージ算出
-            dmg = cCommon.DiceSum(idx_max, idx)
+            dmg = cCommon.DiceSum(iSide, iDices)
             '' 魔法防御分値を減らす
             dmg -= r_chara.sEquipEffect.iMgcDef
             If dmg <= 0 Then Return False
@@ -2059,25 +2059,25 @@ Last:
         ' it empties. The unit's effect is applied to chara itself. With no BALL items the result
         ' is False.
         Dim x, y As Integer
-        Dim arx As ArrayList
+        Dim arIndex As ArrayList
         Dim nitem, oitem As clsItem
 
-        arx = New ArrayList
+        arIndex = New ArrayList
         Try
             '' 爆弾をチェック
             For Each nitem In chara.arItem
                 If nitem.Type = ITEM_TYPE.BALL Then
-                    arx.Add(chara.arItem.IndexOf(nitem))
+                    arIndex.Add(chara.arItem.IndexOf(nitem))
                 End If
             Next
             '' 爆弾があるならば
-            If arx.Count > 0 Then
+            If arIndex.Count > 0 Then
                 '' 位置取得
                 chara.GetLocation(y, x)
                 '' シャッフル
-                cCommon.ShuffleArr(arx)
+                cCommon.ShuffleArr(arIndex)
                 '' 先頭を取得
-                oitem = chara.arItem(arx(0))
+                oitem = chara.arItem(arIndex(0))
                 nitem = New clsItem(oitem.Model)
                 oitem.CopyTo(nitem)
                 nitem.Number = 1
@@ -2085,7 +2085,7 @@ Last:
                 oitem.Number -= 1
                 '' 終了ならば消滅
                 If oitem.Number <= 0 Then
-                    chara.arItem.RemoveAt(arx(0))
+                    chara.arItem.RemoveAt(arIndex(0))
                 End If
                 If EffectItem(chara, nitem) Then
                     '' 一つでも成功したら無条件で成功！
@@ -2098,7 +2098,7 @@ Last:
             Return False
         Finally
             '' 解放
-            arx = Nothing
+            arIndex = Nothing
         End Try
 
         '' 戻り値設定
@@ -2201,18 +2201,18 @@ Last:
         ' Returns True when the trap acted.
         Dim overlap, val As Integer
         Dim c_index, p_index, i_index, n_index, t_index As Byte
-        Dim flag_succses, flag_delete As Boolean
+        Dim flag_succses, bJustFound As Boolean
         Dim x2, y2 As Integer
         Dim r_chara, o_chara As clsChara
         Dim r_item, n_item As clsItem
         Dim r_plant As clsPlant
         Dim o_arItem As clsItem
         Dim bresult As Boolean
-        Dim idx0, idx1 As Integer
+        Dim nx, ny As Integer
 
 
         '' 初期化
-        flag_succses = False : flag_delete = False
+        flag_succses = False : bJustFound = False
         Try
             '' プラントデータがあるならば
             If cGD.cFloor.GetPlantIndex(y, x, p_index) Then
@@ -2246,7 +2246,7 @@ Last:
                     UpdateMapBase(y, x)
                     ' A trap revealed by this step is never removed by the ClearRate roll in the
                     ' same call.
-                    flag_delete = True
+                    bJustFound = True
                 End If
                 If force = False Then
                     '' 入っちゃだめ
@@ -2297,15 +2297,15 @@ Last:
                     ' even if none appear.
                     Case CHIP_TYPE.GRASS '' 草むらの物体
                         For overlap = 1 To r_plant.Param1
-                            idx0 = x : idx1 = y
+                            nx = x : ny = y
                             '' 周辺の生成位置決定
-                            If Not cGD.cFloor.GetNearlyPosition(idx1, idx0) Then Exit For
+                            If Not cGD.cFloor.GetNearlyPosition(ny, nx) Then Exit For
                             '' 生成
                             n_index = CreateNPC(ATTACH_TYPE.ETC, 0)
                             If n_index <= 0 Then Exit For
                             '' キャラセット
                             o_chara = cGD.htChara(n_index)
-                            cGD.cFloor.SetChara(n_index, idx1, idx0, o_chara)
+                            cGD.cFloor.SetChara(n_index, ny, nx, o_chara)
                         Next
                         '' 成功フラグセット
                         flag_succses = True
@@ -2472,7 +2472,7 @@ Last:
                 ' any success.
                 If flag_succses Then
                     '' 削除？
-                    If Not flag_delete AndAlso cCommon.DiceEqual(r_plant.ClearRate, 2, 2) Then
+                    If Not bJustFound AndAlso cCommon.DiceEqual(r_plant.ClearRate, 2, 2) Then
                         cGD.cFloor.RemovePlant(p_index)
                         '' 床更新
                         UpdateFloorBase(y, x)
@@ -2654,7 +2654,7 @@ Last:
         Dim r_final As Integer              '' 最終ダメージ
         Dim r_dff, r_wsd, r_str, r_ncr As Integer      '' 防御面数
         Dim r_num, r_rmd As Integer         '' 攻撃量数
-        Dim idx1, idx2 As Integer
+        Dim r_strength, r_weapon As Integer
         Dim msg As String
         Dim flag As Boolean
 
@@ -2729,8 +2729,8 @@ Last:
 
             '' 面数と増強量決定
             r_wsd = cA.sEquipEffect.iWepSide
-            idx1 = cA.sEquipEffect.iStrength
-            idx2 = cA.sEquipEffect.iWepon
+            r_strength = cA.sEquipEffect.iStrength
+            r_weapon = cA.sEquipEffect.iWepon
             '' クリティカルの場合装甲無視
             If isCritical Then
                 r_dff = 0
@@ -2738,17 +2738,17 @@ Last:
                 r_dff = cB.sEquipEffect.iArmor       '' 装甲定数
             End If
             '' 装甲が力を上回る分
-            r_str = (r_dff - idx1)
+            r_str = (r_dff - r_strength)
             If r_str < 0 Then r_str = 0
-            r_ncr = (idx2 - r_dff)
+            r_ncr = (r_weapon - r_dff)
             If r_ncr < 0 Then r_ncr = 0
             '' ダメージ量決定
             '' 面数１⇒１の法則;増強量が大きい場合
             ' - ダメージが高いほど下がる
-            r_num = (idx1 + idx2) \ r_wsd
+            r_num = (r_strength + r_weapon) \ r_wsd
             '' 計算上生じた余りはサイコロ振ってボーナス
             ' - ダメージが高いほど大きく振れる
-            r_rmd = (idx1 + idx2) Mod r_wsd
+            r_rmd = (r_strength + r_weapon) Mod r_wsd
             '' 防御力による面数減少
             '' 面数１⇒１の法則;装備防御力が高い場合
             ' - ダメージが高いほど大きく効く
@@ -3073,10 +3073,10 @@ HandlePickupOut:
                 If r_plant.Model = CHIP_TYPE.LOCKER Then '' ロッカー
                     '' 表示変更
                     RegisterMsg(cCommon.FormatString(MSG_(101), r_chara.Name, r_plant.Name))
-                    Dim flag_searchitem As Integer = 0
+                    Dim iDropCount As Integer = 0
                     For Each iItem As clsItem In r_plant.arObj
                         If cGD.cFloor.PutItem(iItem, dy, dx, True) Then
-                            flag_searchitem += 1
+                            iDropCount += 1
                         End If
                     Next
                     '' ロッカー除去
@@ -3084,14 +3084,14 @@ HandlePickupOut:
                     '' 更新
                     UpdateFloorBase(dy, dx)
                     UpdateMapBase(dy, dx)
-                    '' キー
-                    Dim r_key As New clsItem(3)
-                    If GetItemProp(r_key) Then
-                        cGD.cFloor.PutItem(r_key, dy, dx, True)
+                    '' 空き箱
+                    Dim r_box As New clsItem(3)
+                    If GetItemProp(r_box) Then
+                        cGD.cFloor.PutItem(r_box, dy, dx, True)
                     End If
-                    r_key = Nothing
+                    r_box = Nothing
                     '' 中身があれば効果音
-                    If flag_searchitem > 0 Then PlaySE(SE_TYPE.EQUIP_OFF)
+                    If iDropCount > 0 Then PlaySE(SE_TYPE.EQUIP_OFF)
                     Exit Try
                 ElseIf r_plant.Model = CHIP_TYPE.SPECTACLE Then '' 鏡
                 End If
@@ -3184,7 +3184,7 @@ HandleFootOut:
         ' same-faction or neutral character when ChengeChara allows it.
         Dim eNTyp_Sub As ATTACH_TYPE
         Dim cChara_Main, cChara_Sub As clsChara
-        Dim iLIch As Byte
+        Dim cIndexSub As Byte
         Dim s_result As Boolean
         Dim eDir As DIRECTION
         Dim eNTyp_Main As ATTACH_TYPE
@@ -3198,26 +3198,26 @@ HandleFootOut:
             eNTyp_Main = cChara_Main.AttachType
             '' ゴーラインチェック
             '' ゴーラインなしなら交渉なし
-            If Not cGD.cFloor.CheckGoline(cChara_Main, eType, iLIch) Then
+            If Not cGD.cFloor.CheckGoline(cChara_Main, eType, cIndexSub) Then
                 Return False
             End If
             '' キャラでないなら交渉なし
             If eType <> OBJECT_TYPE.CHARA Then Return False
             '' キャラがいる場合
-            cChara_Sub = cGD.htChara(iLIch)
+            cChara_Sub = cGD.htChara(cIndexSub)
             '' 相手の勢力を保管
             eNTyp_Sub = cChara_Sub.AttachType
             '' 自キャラの状態チェック
             Select Case cChara_Main.DoStatus
                 Case DO_STATUS_TYPE.BERSERK '' 狂走中、誰でも攻撃してしまう
                     If HandleAttack(cChara_Main, cChara_Sub) Then
-                        DecideDoA(iLIch)
+                        DecideDoA(cIndexSub)
                     End If
                     s_result = True
                 Case DO_STATUS_TYPE.CHARM '' 魅了中、味方を攻撃
                     If eNTyp_Main = eNTyp_Sub Then
                         If HandleAttack(cChara_Main, cChara_Sub) Then
-                            DecideDoA(iLIch)
+                            DecideDoA(cIndexSub)
                         End If
                     End If
                 Case Else
@@ -3226,7 +3226,7 @@ HandleFootOut:
                         '' 方向キー攻撃が無効なら攻撃しない
                         If cIndexMain = 1 And Not My.Settings.DirKeyAttack Then Exit Select
                         If HandleAttack(cChara_Main, cChara_Sub) Then
-                            DecideDoA(iLIch)
+                            DecideDoA(cIndexSub)
                         End If
                         s_result = True
                     ElseIf cIndexMain = 1 Then
@@ -3254,7 +3254,7 @@ HandleFootOut:
         ' OnFire's third argument.
         Dim x, y As Integer
         Dim n_item As clsItem
-        Dim flag, result As Boolean
+        Dim bHasTorch, result As Boolean
 
         '' 初期化
         result = False
@@ -3262,15 +3262,15 @@ HandleFootOut:
             '' 明示参照
             With CType(cGD.htChara(c_index), clsChara)
                 '' 発火物を持っているか
-                flag = False
+                bHasTorch = False
                 For Each n_item In .arItem
                     If n_item.EquipPart = EQUIP_PART.RIGHT_HAND And n_item.Model = 12 Then
-                        flag = True
+                        bHasTorch = True
                         Exit For
                     End If
                 Next
                 '' 発火物持ってなかったらあきらめる
-                If Not flag Then
+                If Not bHasTorch Then
                     RegisterMsg(MSG_(106))
                     GoTo HandleKindleOut
                 End If
