@@ -214,10 +214,8 @@ DecideDirectionOut:
         Dim x, y, fx As Integer
         Dim index1, index2 As Integer
         Dim i, j, level As Integer
-        Dim scp As Integer
 
         '' [1] 初期化
-        scp = 0
         chara.GetLocation(x, y)
         t.Clear()
         '' [2] 視界チップ周囲8方向にキャラがいればその数を足す
@@ -269,9 +267,7 @@ DecideDirectionOut:
         Next
 
         '' [3] 取得した配列内のキャラの数を数える
-        scp = t.Count
-
-        Return scp
+        Return t.Count
 
     End Function
     '' キャラ周囲にある食物の位置を取得する
@@ -3024,7 +3020,7 @@ HandlePickupOut:
                 ElseIf eType = OBJECT_TYPE.FIRE Then
                     '' 火
                     '' 攻撃アニメーション
-                    AnimationAttack(CByte(c_index), dir)
+                    AnimationAttack(c_index, dir)
                     Dim i_index As Integer
                     If r_chara.GetEquipItem(EQUIP_PART.RIGHT_HAND, i_index) Then
                         '' 右手の装備品
@@ -3045,11 +3041,11 @@ HandlePickupOut:
                     End If
                 Else
                     '' 攻撃アニメーション
-                    AnimationAttack(CByte(c_index), dir)
+                    AnimationAttack(c_index, dir)
                 End If
             Else
                 '' 攻撃アニメーション
-                AnimationAttack(CByte(c_index), dir)
+                AnimationAttack(c_index, dir)
             End If
             '' 設置物
             If cGD.cFloor.GetPlantIndex(dy, dx, n_index) Then
