@@ -453,7 +453,7 @@ SearchEnd:
                     '' キャラセット
                     cGD.cFloor.SetChara(i_index, x2, y2, a_chara)
                     '' 繁殖しました
-                    RegisterMsg(cCommon.FormatString(MSG_(91), chara.Name))
+                    RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.FISSION), chara.Name))
                     '' 複製成功
                     result = True
                 ' Calling summons a character of model Param1. It is placed by GetAnotherPosition
@@ -472,7 +472,7 @@ SearchEnd:
                     a_chara = cGD.htChara(i_index)
                     cGD.cFloor.SetChara(i_index, x2, y2, a_chara)
                     '' 仲間を呼びました
-                    RegisterMsg(cCommon.FormatString(MSG_(92), chara.Name, a_chara.Name))
+                    RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.CALLING), chara.Name, a_chara.Name))
                     '' 救援成功
                     result = True
                 ' Sleep gas fires only once Hp is 0 or less. It puts every character in the
@@ -557,7 +557,7 @@ HandleAbilityEnd:
 
         '' 初期化
         Dim result As Boolean = False
-        ' Applies the attacker's AttEffect to d_chara. The MSG_(37) line is posted before the
+        ' Applies the attacker's AttEffect to d_chara. The MSG_(MSG_NO.ATTACK_EFFECT) line is posted before the
         ' effect is tried, so it shows even when the effect is resisted. Returns True only when
         ' the effect took hold.
         Dim msg As String
@@ -577,7 +577,7 @@ HandleAbilityEnd:
                 Case ATT_EFFECT_TYPE.TURN_SLOW
                     ' ATT_ indices 0 to 15 follow the effect order in this Select; LOSE_ATT,
                     ' LOSE_DEF, REMOVE_EFF and CRACK use 20 to 23.
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(0))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.TURN_SLOW))
                     RegisterMsg(msg)
                     '' スロウ
                     If Not EffectChara(d_chara, EFFECT_TYPE.TURN_SLOW, a_chara.AttEffectValue) Then Exit Try
@@ -585,7 +585,7 @@ HandleAbilityEnd:
                     result = True
                 Case ATT_EFFECT_TYPE.STR_HULF
                     '' ストレングス
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(1))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.STR_HULF))
                     RegisterMsg(msg)
                     '' ハーフ
                     If Not EffectChara(d_chara, EFFECT_TYPE.STR_HULF, a_chara.AttEffectValue) Then Exit Try
@@ -593,7 +593,7 @@ HandleAbilityEnd:
                     result = True
                 Case ATT_EFFECT_TYPE.DO_SLEEP
                     '' 失神攻撃
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(2))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.DO_SLEEP))
                     RegisterMsg(msg)
                     '' 効果あり
                     If Not EffectChara(d_chara, EFFECT_TYPE.DO_SLEEP, a_chara.AttEffectValue) Then Exit Try
@@ -601,42 +601,42 @@ HandleAbilityEnd:
                     result = True
                 Case ATT_EFFECT_TYPE.DO_BLIND
                     '' 盲目攻撃
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(3))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.DO_BLIND))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.DO_BLIND, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.DO_CONFUSION
                     '' 混乱攻撃
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(4))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.DO_CONFUSION))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.DO_CONFUSION, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.DO_PARALYZE
                     '' 麻痺攻撃
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(5))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.DO_PARALYZE))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.DO_PARALYZE, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.DO_BERSERK
                     '' 狂走攻撃
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(6))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.DO_BERSERK))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.DO_BERSERK, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.DO_CHARM
                     '' 魅了攻撃
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(7))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.DO_CHARM))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.DO_CHARM, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.BIND_RECOVERY
                     '' リジェネ攻撃
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(8))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.BIND_RECOVERY))
                     RegisterMsg(msg)
                     '' リジェネ
                     If Not EffectChara(d_chara, EFFECT_TYPE.BIND_RECOVERY, a_chara.AttEffectValue) Then Exit Try
@@ -644,50 +644,50 @@ HandleAbilityEnd:
                     result = True
                 Case ATT_EFFECT_TYPE.BIND_MOVE
                     '' 捕縛攻撃
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(9))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.BIND_MOVE))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.BIND_MOVE, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.HEALTH_POISON
                     '' 毒攻撃
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(10))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.POISON))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.HEALTH_POISON, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.LOSE_HPMAX
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(11))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.LOSE_HPMAX))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.LOSE_HPMAX, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.LOSE_STAMINA
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(12))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.LOSE_STAMINA))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.LOSE_STAMINA, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.LOSE_STAMINAMAX
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(13))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.LOSE_STAMINAMAX))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.LOSE_STAMINAMAX, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.LOSE_STR
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(14))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.LOSE_STR))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.LOSE_STR, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.LOSE_STRMAX
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(15))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.LOSE_STRMAX))
                     RegisterMsg(msg)
                     If Not EffectChara(d_chara, EFFECT_TYPE.LOSE_STRMAX, a_chara.AttEffectValue) Then Exit Try
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.LOSE_ATT
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(20))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.LOSE_ATT))
                     RegisterMsg(msg)
                     If Not LoseAttak(d_chara) Then Exit Try
                     DisplayPlayerInfo(PLAYER_INFO_TYPE.ATT)
@@ -695,7 +695,7 @@ HandleAbilityEnd:
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.LOSE_DEF
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(21))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.LOSE_DEF))
                     RegisterMsg(msg)
                     If Not LoseDefense(d_chara) Then Exit Try
                     DisplayPlayerInfo(PLAYER_INFO_TYPE.DEF)
@@ -703,7 +703,7 @@ HandleAbilityEnd:
                     '' 攻撃効果発動
                     result = True
                 Case ATT_EFFECT_TYPE.REMOVE_EFF
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(22))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.REMOVE_EFF))
                     RegisterMsg(msg)
                     If Not RemoveAttEffect(d_chara) Then Exit Try
                     DisplayPlayerInfo(PLAYER_INFO_TYPE.ATT)
@@ -712,7 +712,7 @@ HandleAbilityEnd:
                     result = True
 
                 Case ATT_EFFECT_TYPE.CRACK
-                    msg = cCommon.FormatString(MSG_(37), a_chara.Name, d_chara.Name, ATT_(23))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK_EFFECT), a_chara.Name, d_chara.Name, ATT_(ATT_NO.CRACK))
                     RegisterMsg(msg)
                     If Not AttEffectCrack(d_chara) Then Exit Try
                     '' 攻撃効果発動
@@ -740,7 +740,7 @@ HandleAbilityEnd:
                         ' makes DecideDirection skip chasing and throwing.
                         a_chara.TurnSpeed = 1
                         a_chara.DoType = DO_TYPE.FEAR
-                        msg = cCommon.FormatString(MSG_(108), a_chara.Name, d_chara.Name, nditem.DisplayName)
+                        msg = cCommon.FormatString(MSG_(MSG_NO.STEAL), a_chara.Name, d_chara.Name, nditem.DisplayName)
                         RegisterMsg(msg)
                         result = True
                     End If
@@ -768,7 +768,7 @@ HandleAbilityEnd:
                         End If
                         a_chara.TurnSpeed = 1
                         a_chara.DoType = DO_TYPE.FEAR
-                        msg = cCommon.FormatString(MSG_(108), a_chara.Name, d_chara.Name, nhtem.DisplayName)
+                        msg = cCommon.FormatString(MSG_(MSG_NO.STEAL), a_chara.Name, d_chara.Name, nhtem.DisplayName)
                         RegisterMsg(msg)
                         result = True
                     End If
@@ -851,7 +851,7 @@ Last:
                     If d_chara.RaceType <> RACE_TYPE.MACHINE Then GoTo HandleAddEffectOut
                     '' 混乱させた
                     d_chara.SetDoStatus(DO_STATUS_TYPE.CONFUSION, a_chara.sEquipEffect.iHtEffValue)
-                    RegisterMsg(cCommon.FormatString(MSG_(110), d_chara.Name))
+                    RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.IS_CONFUSED), d_chara.Name))
                     result = True
             End Select
 
@@ -1116,7 +1116,7 @@ HandleAddEffectOut:
             item = cGD.cFloor.GetItem(i_index)
             If item.Type = ITEM_TYPE.RAW_MEAT Then
                 '' 喰う！
-                msg = cCommon.FormatString(MSG_(48), chara.Name, item.DisplayName)
+                msg = cCommon.FormatString(MSG_(MSG_NO.EAT), chara.Name, item.DisplayName)
                 RegisterMsg(msg)
                 '' スタミナ回復
                 EffectChara(chara, EFFECT_TYPE.RECOVER_STAMINA, item.Param1)
@@ -1182,7 +1182,7 @@ HandleAddEffectOut:
         If chara.RaceType = RACE_TYPE.MACHINE Then
             ' MACHINE characters ignore every effect type, recovery included. result stays True on
             ' this path, so callers count the effect as applied and UpdateEquipEffect still runs.
-            msg = cCommon.FormatString(MSG_(2), chara.Name)
+            msg = cCommon.FormatString(MSG_(MSG_NO.INVALID), chara.Name)
             GoTo Last
         End If
 
@@ -1191,84 +1191,84 @@ HandleAddEffectOut:
             Case EFFECT_TYPE.TURN_QUICK
                 '' クイック
                 chara.SetTurnStatus(TURN_STATUS_TYPE.QUICK, value)
-                msg = cCommon.FormatString(MSG_(113), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.IS_QUICKED), chara.Name)
                 se_t = SE_TYPE.POWER_UP
             Case EFFECT_TYPE.TURN_SLOW
                 '' スロウ
                 chara.SetTurnStatus(TURN_STATUS_TYPE.SLOW, value)
-                msg = cCommon.FormatString(MSG_(114), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.IS_SLOWED), chara.Name)
                 se_t = SE_TYPE.POWER_DOWN
             Case EFFECT_TYPE.STR_DBL
                 '' ストレングスＵＰ：なんか強くなった
                 chara.SetStrStatus(STR_STATUS_TYPE.DBL, value)
-                msg = cCommon.FormatString(MSG_(115), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.IS_DBLSTRED), chara.Name)
                 se_t = SE_TYPE.POWER_UP
             Case EFFECT_TYPE.STR_HULF
                 '' ハーフ：急に力がなくなった
                 chara.SetStrStatus(STR_STATUS_TYPE.HULF, value)
-                msg = cCommon.FormatString(MSG_(116), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.IS_HLFSTRED), chara.Name)
                 se_t = SE_TYPE.POWER_DOWN
             Case EFFECT_TYPE.DO_SLEEP
                 '' 失神：ぐっすり眠って起きれない
                 If chara.sEquipEffect.iHtEff = HTEFF_TYPE.ANTI_SLEEP Then
                     '' 眠りそうにない
-                    msg = cCommon.FormatString(MSG_(2), chara.Name)
+                    msg = cCommon.FormatString(MSG_(MSG_NO.INVALID), chara.Name)
                     ' ANTI_SLEEP equipment blocks only sleep. result stays True here, as it does
                     ' for machines.
                     GoTo Last
                 End If
                 chara.SetDoStatus(DO_STATUS_TYPE.SLEEP_NATURE, value)
-                msg = cCommon.FormatString(MSG_(51), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.SLEEP), chara.Name)
                 se_t = SE_TYPE.UNLUCKEY
             Case EFFECT_TYPE.DO_BLIND
                 '' 盲目：あれ、なんも見えへんわ
                 chara.SetDoStatus(DO_STATUS_TYPE.BLIND, value)
-                msg = cCommon.FormatString(MSG_(109), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.IS_BLINED), chara.Name)
                 se_t = SE_TYPE.UNLUCKEY
             Case EFFECT_TYPE.DO_CONFUSION
                 '' 混乱：およよ、どうしよう
                 chara.SetDoStatus(DO_STATUS_TYPE.CONFUSION, value)
-                msg = cCommon.FormatString(MSG_(110), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.IS_CONFUSED), chara.Name)
                 se_t = SE_TYPE.UNLUCKEY
             Case EFFECT_TYPE.DO_PARALYZE
                 '' 麻痺：おお、カラダが動かない
                 chara.SetDoStatus(DO_STATUS_TYPE.PARALYZE, value)
-                msg = cCommon.FormatString(MSG_(111), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.IS_PARALYZED), chara.Name)
                 se_t = SE_TYPE.UNLUCKEY
             Case EFFECT_TYPE.DO_BERSERK
                 '' 狂走：ああ～ん、とまらない～
                 chara.SetDoStatus(DO_STATUS_TYPE.BERSERK, value)
-                msg = cCommon.FormatString(MSG_(112), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.IS_BERSERKED), chara.Name)
                 se_t = SE_TYPE.UNLUCKEY
             Case EFFECT_TYPE.DO_CHARM
                 '' 魅了：うわぁ～、とりこになってしまった～
                 chara.SetDoStatus(DO_STATUS_TYPE.CHARM, value)
-                msg = cCommon.FormatString(MSG_(52), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.CHARM), chara.Name)
                 se_t = SE_TYPE.UNLUCKEY
             Case EFFECT_TYPE.BIND_RECOVERY
                 '' 回復封縛
                 chara.SetBindStatus(BIND_STATUS_TYPE.SEAL_RECOVERY, value)
-                msg = cCommon.FormatString(MSG_(56), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.BIND_RECOVERY), chara.Name)
                 se_t = SE_TYPE.POWER_DOWN
             Case EFFECT_TYPE.BIND_MOVE
                 '' 移動封縛：チャクラが乱れた
                 chara.SetBindStatus(BIND_STATUS_TYPE.SEAL_MOVE, value)
-                msg = cCommon.FormatString(MSG_(54), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.BIND_MOVE), chara.Name)
                 se_t = SE_TYPE.POWER_DOWN
             Case EFFECT_TYPE.BIND_ABILITY
                 '' 能力封縛：ちょっとだけ疲れる
                 chara.SetBindStatus(BIND_STATUS_TYPE.SEAL_ABILITY, value)
-                msg = cCommon.FormatString(MSG_(55), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.BIND_ABILITY), chara.Name)
                 se_t = SE_TYPE.POWER_DOWN
             Case EFFECT_TYPE.BIND_ATTACK
                 '' 攻撃封縛：殴ると痛い
                 chara.SetBindStatus(BIND_STATUS_TYPE.SEAL_ATTACK, value)
-                msg = cCommon.FormatString(MSG_(53), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.BIND_ATTACK), chara.Name)
                 se_t = SE_TYPE.POWER_DOWN
             Case EFFECT_TYPE.HEALTH_POISON
                 '' 毒：私を食べないで～
                 chara.SetHealthStatus(HEALTH_STATUS_TYPE.POSION, value)
-                msg = cCommon.FormatString(MSG_(57), chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.HEALTH_POISON), chara.Name)
                 se_t = SE_TYPE.POWER_DOWN
 
             Case EFFECT_TYPE.RECOVER_HP
@@ -1278,7 +1278,7 @@ HandleAddEffectOut:
                     chara.Hp += value
                     If chara.Hp > chara.HpMax Then chara.Hp = chara.HpMax
                     '' ３はＨＰ
-                    msg = cCommon.FormatString(MSG_(49), chara.Name, STS_(3))
+                    msg = cCommon.FormatString(MSG_(MSG_NO.RECOVER), chara.Name, STS_(STS_NO.HP))
                 Else
                     '' 満タンだし〜
                     msg = ""
@@ -1296,13 +1296,13 @@ HandleAddEffectOut:
                 '' ＨＰ最大値増加：なんか元気が出た気がする
                 chara.HpMax += value
                 '' ３はＨＰ
-                msg = cCommon.FormatString(MSG_(4), chara.Name, MSG_(7) & STS_(3), value)
+                msg = cCommon.FormatString(MSG_(MSG_NO.GAIN), chara.Name, MSG_(MSG_NO.MAX) & STS_(STS_NO.HP), value)
                 se_t = SE_TYPE.POWER_UP
             Case EFFECT_TYPE.LOSE_HPMAX
                 '' ＨＰ最大値減少：力が湧かない
                 chara.HpMax -= value
                 '' ３はＨＰ
-                msg = cCommon.FormatString(MSG_(5), chara.Name, MSG_(7) & STS_(3), value)
+                msg = cCommon.FormatString(MSG_(MSG_NO.LOSE), chara.Name, MSG_(MSG_NO.MAX) & STS_(STS_NO.HP), value)
                 se_t = SE_TYPE.POWER_DOWN
 
             Case EFFECT_TYPE.RECOVER_STAMINA
@@ -1310,7 +1310,7 @@ HandleAddEffectOut:
                 If chara.Stamina < chara.StaminaMax Then
                     chara.Stamina += value
                     If chara.Stamina > chara.StaminaMax Then chara.Stamina = chara.StaminaMax
-                    msg = cCommon.FormatString(MSG_(50), chara.Name)
+                    msg = cCommon.FormatString(MSG_(MSG_NO.RECOVER_STAMINA), chara.Name)
                 Else
                     '' 満タンだし〜
                     msg = ""
@@ -1328,13 +1328,13 @@ HandleAddEffectOut:
                 '' スタミナ最大値増加：自分にはまだまだ満腹野知らず
                 chara.StaminaMax += value
                 '' ４はスタミナ
-                msg = cCommon.FormatString(MSG_(4), chara.Name, MSG_(7) & STS_(4), value \ 100)
+                msg = cCommon.FormatString(MSG_(MSG_NO.GAIN), chara.Name, MSG_(MSG_NO.MAX) & STS_(STS_NO.FUEL), value \ 100)
                 se_t = SE_TYPE.POWER_UP
             Case EFFECT_TYPE.LOSE_STAMINAMAX
                 '' スタミナ最大値減少：たくさん食べたからお腹がはちきれそう
                 chara.StaminaMax -= value
                 '' ４はスタミナ
-                msg = cCommon.FormatString(MSG_(5), chara.Name, MSG_(7) & STS_(4), value \ 100)
+                msg = cCommon.FormatString(MSG_(MSG_NO.LOSE), chara.Name, MSG_(MSG_NO.MAX) & STS_(STS_NO.FUEL), value \ 100)
                 se_t = SE_TYPE.POWER_DOWN
 
             ' RECOVER_STR ignores value and restores Strength straight to StrengthMax. The message
@@ -1346,12 +1346,12 @@ HandleAddEffectOut:
                     se_t = SE_TYPE.HEAL
                 End If
                 '' ５はストレングス
-                msg = cCommon.FormatString(MSG_(49), chara.Name, STS_(5))
+                msg = cCommon.FormatString(MSG_(MSG_NO.RECOVER), chara.Name, STS_(STS_NO.STRENGTH))
             Case EFFECT_TYPE.LOSE_STR
                 '' ストレングス減少
                 chara.Strength -= value
                 '' ５はストレングス
-                msg = cCommon.FormatString(MSG_(5), chara.Name, STS_(5), value)
+                msg = cCommon.FormatString(MSG_(MSG_NO.LOSE), chara.Name, STS_(STS_NO.STRENGTH), value)
                 se_t = SE_TYPE.POWER_DOWN
             ' Example: Strength 6 of 8 with value 1 becomes 7 of 8. At 8 of 8, both rise and it
             ' becomes 9 of 9.
@@ -1361,26 +1361,26 @@ HandleAddEffectOut:
                 If chara.Strength < chara.StrengthMax Then
                     chara.Strength += value
                     '' ５はストレングス
-                    msg = cCommon.FormatString(MSG_(4), chara.Name, STS_(5), value)
+                    msg = cCommon.FormatString(MSG_(MSG_NO.GAIN), chara.Name, STS_(STS_NO.STRENGTH), value)
                 Else
                     chara.StrengthMax += value
                     chara.Strength += value
                     '' ５はストレングス
-                    msg = cCommon.FormatString(MSG_(4), chara.Name, MSG_(7) & STS_(5), value)
+                    msg = cCommon.FormatString(MSG_(MSG_NO.GAIN), chara.Name, MSG_(MSG_NO.MAX) & STS_(STS_NO.STRENGTH), value)
                 End If
                 se_t = SE_TYPE.POWER_UP
             Case EFFECT_TYPE.LOSE_STRMAX
                 '' ストレングス最大値減少：力が湧かない
                 chara.StrengthMax -= value
                 '' ５はストレングス
-                msg = cCommon.FormatString(MSG_(5), chara.Name, MSG_(7) & STS_(5), value)
+                msg = cCommon.FormatString(MSG_(MSG_NO.LOSE), chara.Name, MSG_(MSG_NO.MAX) & STS_(STS_NO.STRENGTH), value)
                 se_t = SE_TYPE.POWER_DOWN
 
             Case EFFECT_TYPE.GAIN_DEF
                 '' ディフェンス増加
                 chara.Def += value
                 '' ９はディフェンス
-                msg = cCommon.FormatString(MSG_(4), chara.Name, STS_(9), value)
+                msg = cCommon.FormatString(MSG_(MSG_NO.GAIN), chara.Name, STS_(STS_NO.DEFENCE), value)
                 se_t = SE_TYPE.POWER_UP
 
             ' RESET clears all five status groups and restores Strength. value 0 resets silently;
@@ -1393,7 +1393,7 @@ HandleAddEffectOut:
                 chara.SetHealthStatus(HEALTH_STATUS_TYPE.NONE, 0)
                 If chara.Strength < chara.StrengthMax Then chara.Strength = chara.StrengthMax
                 If value > 0 Then
-                    msg = cCommon.FormatString(MSG_(58), chara.Name)
+                    msg = cCommon.FormatString(MSG_(MSG_NO.STATUS_RESET), chara.Name)
                     se_t = SE_TYPE.HEAL
                 End If
             ' Unknown effect types return False without a message.
@@ -1461,7 +1461,7 @@ Last:
             '' とどめ
             r_chara.Hp -= dmg
             '' おながきぬけた
-            msg = cCommon.FormatString(MSG_(44), r_chara.Name, name)
+            msg = cCommon.FormatString(MSG_(MSG_NO.DAMAGE_BY), r_chara.Name, name)
             '' 攻撃アニメーション
             AnimationDamage(c_index, -1, SE_TYPE.NONE)
             '' 睡眠解除
@@ -1521,7 +1521,7 @@ Last:
             '' とどめ
             r_chara.Hp -= dmg
             '' やられた
-            msg = cCommon.FormatString(MSG_(39), r_chara.Name, dmg)
+            msg = cCommon.FormatString(MSG_(MSG_NO.FIRE_DAMAGE), r_chara.Name, dmg)
             '' 攻撃アニメーション
             AnimationDamage(c_index, CHIP_TYPE.FIRE, SE_TYPE.NONE)
             '' 睡眠解除
@@ -1580,7 +1580,7 @@ Last:
             '' とどめ
             r_chara.Hp -= dmg
             '' やられた
-            msg = cCommon.FormatString(MSG_(40), r_chara.Name, dmg)
+            msg = cCommon.FormatString(MSG_(MSG_NO.THUNDER_DAMAGE), r_chara.Name, dmg)
             '' 攻撃アニメーション
             AnimationDamage(c_index, CHIP_TYPE.THUNDER, SE_TYPE.NONE)
             '' 睡眠解除
@@ -1641,7 +1641,7 @@ Last:
             '' とどめ
             r_chara.Hp -= dmg
             '' やられた
-            msg = cCommon.FormatString(MSG_(43), r_chara.Name, dmg)
+            msg = cCommon.FormatString(MSG_(MSG_NO.DAMAGE), r_chara.Name, dmg)
             '' 攻撃アニメーション
             AnimationDamage(c_index, CHIP_TYPE.THUNDER, SE_TYPE.NONE)
             '' 睡眠解除
@@ -1668,7 +1668,7 @@ Last:
     '' c_index    : [I/O] ダメージ対象
     Public Function QuakeDamage(ByVal c_index As Byte) As Boolean
 
-        ' Flying characters take nothing and see MSG_(2). Others take DiceSum(12, 3) less magic
+        ' Flying characters take nothing and see MSG_(MSG_NO.INVALID). Others take DiceSum(12, 3) less magic
         ' defense; there is no resistance or side parameter.
         Dim dmg As Integer
         Dim r_chara As clsChara
@@ -1680,7 +1680,7 @@ Last:
             r_chara = cGD.htChara(c_index)
             '' 浮遊キャラなら被害なし
             If r_chara.Flight Then
-                msg = cCommon.FormatString(MSG_(2), r_chara.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.INVALID), r_chara.Name)
                 RegisterMsg(msg)
                 Return False
             End If
@@ -1696,7 +1696,7 @@ Last:
             '' メッセージ処理
             r_chara.Hp -= dmg
             '' やられた
-            msg = cCommon.FormatString(MSG_(41), r_chara.Name, dmg)
+            msg = cCommon.FormatString(MSG_(MSG_NO.QUAKE_DAMAGE), r_chara.Name, dmg)
             '' 攻撃アニメーション
             AnimationDamage(c_index, CHIP_TYPE.BOMB, SE_TYPE.NONE)
             '' 睡眠解除
@@ -1728,7 +1728,7 @@ Last:
         ' For index 1, the right-hand item with Entropy 0 is worn. Count drops by 1 first, and
         ' only reaching 0 counts as success; if Count is already 0, Ext drops by 1 instead.
         ' Indices 2 to 10 lose 1 Att, never going below 0, and any other index has Att set to 0.
-        ' Without success, MSG_(1) is shown and False is returned.
+        ' Without success, MSG_(MSG_NO.NO_EFFECT) is shown and False is returned.
         Dim flag As Boolean
         Dim i_item As clsItem
 
@@ -1741,13 +1741,13 @@ Last:
                     For Each i_item In chara.arItem
                         If i_item.EquipPart = EQUIP_PART.RIGHT_HAND And i_item.Entropy = 0 Then
                             If i_item.Count > 0 Then
-                                RegisterMsg(cCommon.FormatString(MSG_(2), i_item.DisplayName))
+                                RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.INVALID), i_item.DisplayName))
                                 i_item.Count -= 1
                                 If i_item.Count <= 0 Then
                                     flag = True
                                 End If
                             Else
-                                RegisterMsg(cCommon.FormatString(MSG_(5), i_item.DisplayName, STS_(8), ""))
+                                RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.LOSE), i_item.DisplayName, STS_(STS_NO.ATTACK), ""))
                                 i_item.Ext -= 1
                                 flag = True
                             End If
@@ -1758,14 +1758,14 @@ Last:
                     '' ＮＰＣ相手なら、ＮＰＣの攻撃力を減じる
                     If chara.Att > 0 Then
                         chara.Att -= 1
-                        RegisterMsg(cCommon.FormatString(MSG_(6), chara.Name, STS_(8), ""))
+                        RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.DOWN), chara.Name, STS_(STS_NO.ATTACK), ""))
                         flag = True
                     End If
                 Case Else
                     '' オブジェは初期化させる
                     If chara.Att > 0 Then
                         chara.Att = 0
-                        RegisterMsg(cCommon.FormatString(MSG_(6), chara.Name, STS_(8), ""))
+                        RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.DOWN), chara.Name, STS_(STS_NO.ATTACK), ""))
                         flag = True
                     End If
             End Select
@@ -1773,7 +1773,7 @@ Last:
                 chara.UpdateEquipEffect()
                 PlaySE(SE_TYPE.ITEM_P_DOWN)
             Else
-                RegisterMsg(MSG_(1))
+                RegisterMsg(MSG_(MSG_NO.NO_EFFECT))
             End If
 
         Catch ex As Exception
@@ -1819,13 +1819,13 @@ Last:
                         '' 先頭のアイテム取得
                         d_item = chara.arItem(arIndex(0))
                         If d_item.Count > 0 Then
-                            RegisterMsg(cCommon.FormatString(MSG_(2), d_item.DisplayName))
+                            RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.INVALID), d_item.DisplayName))
                             d_item.Count -= 1
                             If d_item.Count <= 0 Then
                                 flag = True
                             End If
                         Else
-                            RegisterMsg(cCommon.FormatString(MSG_(5), d_item.DisplayName, STS_(9), ""))
+                            RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.LOSE), d_item.DisplayName, STS_(STS_NO.DEFENCE), ""))
                             d_item.Ext -= 1
                             If d_item.Ext <= 0 And d_item.Prop <> 0 Then
                                 d_item.Prop = 0
@@ -1839,14 +1839,14 @@ Last:
                     '' ＮＰＣ相手なら、ＮＰＣの防御力を減じる
                     If chara.Def > 0 Then
                         chara.Def -= 1
-                        RegisterMsg(cCommon.FormatString(MSG_(6), chara.Name, STS_(9), ""))
+                        RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.DOWN), chara.Name, STS_(STS_NO.DEFENCE), ""))
                         flag = True
                     End If
                 Case Else
                     '' オブジェは初期化させる
                     If chara.Def > 0 Then
                         chara.Def = 0
-                        RegisterMsg(cCommon.FormatString(MSG_(6), chara.Name, STS_(9), ""))
+                        RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.DOWN), chara.Name, STS_(STS_NO.DEFENCE), ""))
                         flag = True
                     End If
             End Select
@@ -1854,7 +1854,7 @@ Last:
                 chara.UpdateEquipEffect()
                 PlaySE(SE_TYPE.ITEM_P_DOWN)
             Else
-                RegisterMsg(MSG_(1))
+                RegisterMsg(MSG_(MSG_NO.NO_EFFECT))
             End If
 
         Catch ex As Exception
@@ -1873,7 +1873,7 @@ Last:
     Public Function RemoveAttEffect(ByRef chara As clsChara) As Boolean
 
         ' For index 1, Prop is cleared on the first right-hand item that has one; every other
-        ' index loses its AttEffect. With nothing to remove, MSG_(1) is shown and False is
+        ' index loses its AttEffect. With nothing to remove, MSG_(MSG_NO.NO_EFFECT) is shown and False is
         ' returned.
         Dim flag As Boolean
         Dim i_item As clsItem
@@ -1887,7 +1887,7 @@ Last:
                     For Each i_item In chara.arItem
                         If i_item.EquipPart = EQUIP_PART.RIGHT_HAND Then
                             If i_item.Prop <> 0 Then
-                                RegisterMsg(cCommon.FormatString(MSG_(74), i_item.DisplayName))
+                                RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.REMOVE_PROP), i_item.DisplayName))
                                 i_item.Prop = 0
                                 flag = True
                                 Exit For
@@ -1898,7 +1898,7 @@ Last:
                     '' その他キャラは補正をなくす
                     If chara.AttEffect > 0 Then
                         chara.AttEffect = ATT_EFFECT_TYPE.NONE
-                        RegisterMsg(cCommon.FormatString(MSG_(76), chara.Name))
+                        RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.REMOVE_ATTEFFECT), chara.Name))
                         flag = True
                     End If
             End Select
@@ -1906,7 +1906,7 @@ Last:
                 chara.UpdateEquipEffect()
                 PlaySE(SE_TYPE.ITEM_P_DOWN)
             Else
-                RegisterMsg(MSG_(1))
+                RegisterMsg(MSG_(MSG_NO.NO_EFFECT))
             End If
 
         Catch ex As Exception
@@ -2003,7 +2003,7 @@ Last:
                 PlaySE(SE_TYPE.MONHOU)
                 ' Monhou 1 warns the player once on entering, and it is set to 0 so the warning
                 ' does not repeat.
-                RegisterMsg(MSG_(89))
+                RegisterMsg(MSG_(MSG_NO.ENTER_MONHOU))
                 area.Monhou = 0
             End If
 
@@ -2142,7 +2142,7 @@ Last:
                         .Hp += i_hpmax
                     Next
                     '' おめれ
-                    RegisterMsg(cCommon.FormatString(MSG_(93), chara.Name))
+                    RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.LEVEL_UP), chara.Name))
                     '' レベル更新
                     chara.Level = n_level
                     '' プレイヤーデータアップデート
@@ -2157,7 +2157,7 @@ Last:
                         '' 経験値はなおさない
                         .HpMax -= i_hpmax
                     Next
-                    RegisterMsg(cCommon.FormatString(MSG_(94), chara.Name))
+                    RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.LEVEL_DOWN), chara.Name))
                     '' レベル更新
                     chara.Level = n_level
                     '' プレイヤーデータアップデート
@@ -2222,7 +2222,7 @@ Last:
                     If r_chara.Flight Then Exit Try
                     '' 罠の対象勢力ならメッセージ
                     If r_chara.AttachType = r_plant.AttachTarget Then
-                        RegisterMsg(cCommon.FormatString(MSG_(95), r_chara.Name, r_plant.Name))
+                        RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.STEP_ON), r_chara.Name, r_plant.Name))
                     Else
                         Exit Try
                     End If
@@ -2248,7 +2248,7 @@ Last:
                     '' 入っちゃだめ
                     If cCommon.DiceEqual(6, 2, 2) Then
                         '' だめー
-                        RegisterMsg(MSG_(1))
+                        RegisterMsg(MSG_(MSG_NO.NO_EFFECT))
                         Exit Try
                     End If
                 End If
@@ -2381,7 +2381,7 @@ Last:
                             '' 別の位置へ移動
                             cGD.cFloor.GetAnotherPosition(x2, y2)
                             cGD.cFloor.SetChara(c_index, x2, y2, r_chara)
-                            RegisterMsg(cCommon.FormatString(MSG_(66), r_chara.Name))
+                            RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.WARP), r_chara.Name))
                             PlaySE(SE_TYPE.WARP)
                             '' 罠発動
                             flag_succses = True
@@ -2416,7 +2416,7 @@ Last:
                         If bresult Then
                             '' 効果音
                             PlaySE(SE_TYPE.EQUIP_OFF)
-                            RegisterMsg(cCommon.FormatString(MSG_(97), r_chara.Name))
+                            RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.REMOVEEQUIP), r_chara.Name))
                             '' その他データアップデート
                             r_chara.UpdateEquipEffect()
                             '' 主人公再描画
@@ -2427,7 +2427,7 @@ Last:
                             flag_succses = True
                         Else
                             '' 装備なし
-                            RegisterMsg(MSG_(1))
+                            RegisterMsg(MSG_(MSG_NO.NO_EFFECT))
                         End If
                     ' A non-player that falls is deleted and flag_succses stays False, so the
                     ' plant is not rolled for removal.
@@ -2619,7 +2619,7 @@ Last:
             Else
                 '' あるけねえ
                 If c_index = player_index Then
-                    RegisterMsg(cCommon.FormatString(MSG_(46), r_chara.Name))
+                    RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.SEAL_MOVE), r_chara.Name))
                 End If
                 Return result
             End If
@@ -2658,7 +2658,7 @@ Last:
         flag = False : msg = ""
         '' 封縛状態なら攻撃行為できない
         If cA.BindStatus = BIND_STATUS_TYPE.SEAL_ATTACK Then
-            msg = cCommon.FormatString(MSG_(45), cA.Name)
+            msg = cCommon.FormatString(MSG_(MSG_NO.SEAL_ATTACK), cA.Name)
             RegisterMsg(msg)
             GoTo ThroughAttack
         End If
@@ -2686,7 +2686,7 @@ Last:
             '' 命中判定
             If cCommon.DiceEqual(r_status, 2, 2) Then
                 '' 外れー
-                msg = cCommon.FormatString(MSG_(38), cB.Name, cA.Name)
+                msg = cCommon.FormatString(MSG_(MSG_NO.ESCAPE), cB.Name, cA.Name)
                 '' メッセージ表示
                 RegisterMsg(msg)
                 '' ジャンプ
@@ -2698,7 +2698,7 @@ Last:
             '' 交渉無効
             If cB.sEquipEffect.iHtEff = HTEFF_TYPE.ANTI_NEGO Then
                 '' 交渉してやんの
-                RegisterMsg(cCommon.FormatString(MSG_(99), cA.Name))
+                RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.SKILL_BLOCK), cA.Name))
                 ' ANTI_NEGO cancels the attack effect completely. No damage is dealt in its place
                 ' and flag stays False.
                 GoTo ThroughAttack
@@ -2758,7 +2758,7 @@ Last:
             r_final = r_ncr + cCommon.DiceSum(r_wsd, r_num) + cCommon.ShakeDice(r_rmd)
             If r_final < 1 Then r_final = 1
             '' 命中メッセージ
-            msg = cCommon.FormatString(MSG_(36), cA.Name, cB.Name, r_final)
+            msg = cCommon.FormatString(MSG_(MSG_NO.ATTACK), cA.Name, cB.Name, r_final)
             '' メッセージ表示
             RegisterMsg(msg)
             '' とどめ
@@ -2842,7 +2842,7 @@ ThroughAttack:
                 Return False
             End If
             '' 表示メッセージ設定
-            msg = cCommon.FormatString(MSG_(12), r_item.DisplayName)
+            msg = cCommon.FormatString(MSG_(MSG_NO.NOT_PICUP), r_item.DisplayName)
             '' マネー判定
             If r_item.Model = 2 Then
                 '' ゴゴゴゴールド！
@@ -2884,7 +2884,7 @@ ThroughAttack:
                             flag_pickup = True
                         Else
                             '' もう入らね
-                            msg = cCommon.FormatString(MSG_(13), temp_item.DisplayName)
+                            msg = cCommon.FormatString(MSG_(MSG_NO.WEIGHT_OVER), temp_item.DisplayName)
                         End If
                         '' 同じアイテムが見つかったので検索終了
                         is_mix = True
@@ -2898,7 +2898,7 @@ EndMixSearch:
                 '' アイテムがもう持ちきれないならば
                 If r_chara.arItem.Count >= 30 Then
                     ' A full inventory jumps to AddMoney with flag_pickup False. The item stays on
-                    ' the floor and the first message, MSG_(12), is the one shown.
+                    ' the floor and the first message, MSG_(MSG_NO.NOT_PICUP), is the one shown.
                     GoTo AddMoney
                 End If
                 '' 持ってない場合は無条件で最下段追加
@@ -2923,7 +2923,7 @@ EndMixSearch:
 AddMoney:
             If flag_pickup Then
                 '' メッセージ変更
-                msg = cCommon.FormatString(MSG_(11), r_item.DisplayName)
+                msg = cCommon.FormatString(MSG_(MSG_NO.PICKUP), r_item.DisplayName)
                 If r_item.Model = 1 Then
                     '' 効果音
                     PlaySE(SE_TYPE.TARGET)
@@ -3059,7 +3059,7 @@ HandlePickupOut:
                     ' fires it only for ENEMY-attached characters.
                     r_plant.AttachTarget = ATTACH_TYPE.ENEMY
                     '' 怪しいなにかが見えました
-                    RegisterMsg(cCommon.FormatString(MSG_(96), r_plant.Name))
+                    RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.FINDTRAP), r_plant.Name))
                     '' 更新
                     UpdateFloorBase(dy, dx)
                     UpdateMapBase(dy, dx)
@@ -3068,7 +3068,7 @@ HandlePickupOut:
                 ' item is dropped as well. The sound plays only when something came out.
                 If r_plant.Model = CHIP_TYPE.LOCKER Then '' ロッカー
                     '' 表示変更
-                    RegisterMsg(cCommon.FormatString(MSG_(101), r_chara.Name, r_plant.Name))
+                    RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.OPEN), r_chara.Name, r_plant.Name))
                     Dim iDropCount As Integer = 0
                     For Each iItem As clsItem In r_plant.arObj
                         If cGD.cFloor.PutItem(iItem, dy, dx, True) Then
@@ -3229,7 +3229,7 @@ HandleFootOut:
                         '' 移動が可能ならば、キャラを入れ替える
                         If cGD.cFloor.ChengeChara(cChara_Main, cChara_Sub) Then
                             '' メッセージ表示
-                            RegisterMsg(cCommon.FormatString(MSG_(14), cChara_Sub.Name))
+                            RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.CHANGE_CHARA), cChara_Sub.Name))
                             s_result = True
                         End If
                     End If
@@ -3267,7 +3267,7 @@ HandleFootOut:
                 Next
                 '' 発火物持ってなかったらあきらめる
                 If Not bHasTorch Then
-                    RegisterMsg(MSG_(106))
+                    RegisterMsg(MSG_(MSG_NO.NOT_HAVE_FIRE))
                     GoTo HandleKindleOut
                 End If
                 '' キャラ位置取得
