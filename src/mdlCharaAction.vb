@@ -128,7 +128,7 @@ Module mdlCharaAction
         End If
 
         '' ペット＆フレンドならえさ探し
-        If c_index >= 2 And c_index <= 10 Then
+        If c_index >= CHARA_INDEX.SUP_START And c_index <= CHARA_INDEX.SUP_END Then
             ' Indices 2 to 10 are pets and friends. Food comes first. The player is approached
             ' only when no food move was found and the player was in the scouted list. Feared or
             ' attack-sealed pets jump past this block.
@@ -229,7 +229,7 @@ DecideDirectionOut:
                 ' against the same limits below.
                 fx = x + i
                 '' 画面外ならスルー
-                If fx < 0 Or fx >= 80 Then Continue For
+                If fx < 0 Or fx >= FLOOR_HEIGHT Then Continue For
                 '' チップの上下座標算出
                 index1 = y - (level - Math.Abs(i))
                 index2 = y + (level - Math.Abs(i))
@@ -251,7 +251,7 @@ DecideDirectionOut:
                 ' When |i| equals level, index1 equals index2, so that tile is scanned once rather
                 ' than counted twice.
                 If index1 <> index2 Then
-                    If index2 < 80 Then
+                    If index2 < FLOOR_WIDTH Then
                         If chara.GetLook(fx, index2) > 0 Then '' 可視範囲内
                             If cGD.cFloor.CanBeing(fx, index2) Then
                                 j += 1 '' チップカウント
@@ -322,10 +322,10 @@ DecideDirectionOut:
                 '' 外なら周囲八近傍を見る
                 For i = cx - 1 To cx + 1
                     '' 画面外なら飛ばす
-                    If i < 0 Or i >= 80 Then Continue For
+                    If i < 0 Or i >= FLOOR_HEIGHT Then Continue For
                     For j = cy - 1 To cy + 1
                         '' 画面外なら飛ばす
-                        If j < 0 Or j >= 80 Then Continue For
+                        If j < 0 Or j >= FLOOR_WIDTH Then Continue For
                         '' アイテム該当なしなら飛ばす
                         If Not cGD.cFloor.GetItemIndex(i, j, i_index) Then Continue For
                         '' アイテム取得
@@ -493,7 +493,7 @@ SearchEnd:
                                 '' 攻撃アニメーション
                                 AnimationDamage(i_index, CHIP_TYPE.SLEEP_GAS, SE_TYPE.NONE)
                                 '' 失神
-                                EffectChara(r_chara, EFFECT_TYPE.DO_SLEEP, 30)
+                                EffectChara(r_chara, EFFECT_TYPE.DO_SLEEP, DEFAULT_SLEEPGAS_STR)
                             End If
                         Next
                     Next
@@ -821,21 +821,21 @@ Last:
                         result = True
                     End If
                 Case ATTPROP_TYPE.POISON
-                    If cCommon.DiceEqual(6, 2, 2) Then
+                    If cCommon.DiceEqual(ATT_WEAPON_RATE, 2, 2) Then
                         If EffectChara(d_chara, EFFECT_TYPE.HEALTH_POISON, a_chara.sEquipEffect.iAttPropValue) Then
                             '' 攻撃成功
                             result = True
                         End If
                     End If
                 Case ATTPROP_TYPE.PARALYZE
-                    If cCommon.DiceEqual(6, 2, 2) Then
+                    If cCommon.DiceEqual(ATT_WEAPON_RATE, 2, 2) Then
                         If EffectChara(d_chara, EFFECT_TYPE.DO_PARALYZE, a_chara.sEquipEffect.iAttPropValue) Then
                             '' 攻撃成功
                             result = True
                         End If
                     End If
                 Case ATTPROP_TYPE.SLEEP
-                    If cCommon.DiceEqual(6, 2, 2) Then
+                    If cCommon.DiceEqual(ATT_WEAPON_RATE, 2, 2) Then
                         If EffectChara(d_chara, EFFECT_TYPE.DO_SLEEP, a_chara.sEquipEffect.iAttPropValue) Then
                             '' 攻撃成功
                             result = True
@@ -881,21 +881,21 @@ HandleAddEffectOut:
         Try
             Select Case att
                 Case ATTPROP_TYPE.POISON
-                    If cCommon.DiceEqual(3, 2, 2) Then
+                    If cCommon.DiceEqual(ATT_ARROW_RATE, 2, 2) Then
                         If EffectChara(d_chara, EFFECT_TYPE.HEALTH_POISON, value) Then
                             '' 攻撃成功
                             result = True
                         End If
                     End If
                 Case ATTPROP_TYPE.PARALYZE
-                    If cCommon.DiceEqual(3, 2, 2) Then
+                    If cCommon.DiceEqual(ATT_ARROW_RATE, 2, 2) Then
                         If EffectChara(d_chara, EFFECT_TYPE.DO_PARALYZE, value) Then
                             '' 攻撃成功
                             result = True
                         End If
                     End If
                 Case ATTPROP_TYPE.SLEEP
-                    If cCommon.DiceEqual(3, 2, 2) Then
+                    If cCommon.DiceEqual(ATT_ARROW_RATE, 2, 2) Then
                         If EffectChara(d_chara, EFFECT_TYPE.DO_SLEEP, value) Then
                             '' 攻撃成功
                             result = True
@@ -1121,18 +1121,18 @@ HandleAddEffectOut:
                 '' スタミナ回復
                 EffectChara(chara, EFFECT_TYPE.RECOVER_STAMINA, item.Param1)
                 '' だけでなくＨＰもみじょっと回復
-                EffectChara(chara, EFFECT_TYPE.RECOVER_HP, 30)
+                EffectChara(chara, EFFECT_TYPE.RECOVER_HP, RAWMEAT_HP)
                 If item.Master = player_index Then
                     '' プレイヤーに対するなつき度増加
                     chara.FriendLevel += 1
                     '' たまにパワーアップ
-                    If cCommon.DiceEqual(2, 2, 2) Then
+                    If cCommon.DiceEqual(PETGROW_RATE, 2, 2) Then
                         EffectChara(chara, EFFECT_TYPE.GAIN_HPMAX, 5)
                     End If
-                    If cCommon.DiceEqual(2, 2, 2) Then
+                    If cCommon.DiceEqual(PETGROW_RATE, 2, 2) Then
                         EffectChara(chara, EFFECT_TYPE.GAIN_STR, 1)
                     End If
-                    If cCommon.DiceEqual(2, 2, 2) Then
+                    If cCommon.DiceEqual(PETGROW_RATE, 2, 2) Then
                         EffectChara(chara, EFFECT_TYPE.GAIN_DEF, 1)
                     End If
                 Else
@@ -1455,7 +1455,7 @@ Last:
                     iSide = side
             End Select
             '' ダメージ算出
-            dmg = cCommon.DiceSum(iSide, 5)
+            dmg = cCommon.DiceSum(iSide, PHYSICS_DICES)
             If dmg <= 0 Then Return False
 
             '' とどめ
@@ -1506,14 +1506,14 @@ Last:
             '' ダメージ量計算
             Select Case side
                 Case Is <= 0
-                    iSide = 6 - r_chara.sEquipEffect.iResistFire
+                    iSide = FIRE_SIDE - r_chara.sEquipEffect.iResistFire
                 Case Else
                     iSide = side - r_chara.sEquipEffect.iResistFire
             End Select
             '' 耐性が大きい場合被害がない
             If iSide <= 0 Then Return False
             '' ダメージ算出
-            dmg = cCommon.DiceSum(iSide, 6)
+            dmg = cCommon.DiceSum(iSide, FIRE_DICES)
             '' 魔法防御分値を減らす
             dmg -= r_chara.sEquipEffect.iMgcDef
             If dmg <= 0 Then Return False
@@ -1562,14 +1562,14 @@ Last:
             '' ダメージ量計算
             Select Case side
                 Case Is <= 0
-                    iSide = 3 - r_chara.sEquipEffect.iResistThunder
+                    iSide = THUNDER_SIDE - r_chara.sEquipEffect.iResistThunder
                 Case Else
                     iSide = side - r_chara.sEquipEffect.iResistThunder
             End Select
             '' 耐性が大きい場合被害がない
             If iSide <= 0 Then Return False
             '' ダメージ定数決定
-            iDices = 10
+            iDices = THUNDER_DICES
             If r_chara.RaceType = RACE_TYPE.MACHINE Then iDices *= 2
             '' ダメージ算出
             dmg = cCommon.DiceSum(iSide, iDices)
@@ -1624,14 +1624,14 @@ Last:
             '' ダメージ量計算
             Select Case side
                 Case Is <= 0
-                    iSide = 3
+                    iSide = WATER_SIDE
                 Case Else
                     iSide = side
             End Select
             '' 耐性が大きい場合被害がない
             If iSide <= 0 Then Return False
             '' ダメージ定数決定
-            iDices = 6
+            iDices = WATER_DICES
             '' ダメージ算出
             dmg = cCommon.DiceSum(iSide, iDices)
             '' 魔法防御分値を減らす
@@ -1685,8 +1685,8 @@ Last:
                 Return False
             End If
             '' ダメージ定数決定
-            iSide = 12
-            iDices = 3
+            iSide = QUAKE_SIDE
+            iDices = QUAKE_DICES
             '' ダメージ算出
             dmg = cCommon.DiceSum(iSide, iDices)
             '' 魔法防御分値を減らす
@@ -1736,7 +1736,7 @@ Last:
             '' 初期化
             flag = False
             Select Case chara.Index
-                Case 1
+                Case CHARA_INDEX.PLAYER
                     '' 主人公は使用した武器の強度を減少させる
                     For Each i_item In chara.arItem
                         If i_item.EquipPart = EQUIP_PART.RIGHT_HAND And i_item.Entropy = 0 Then
@@ -1754,7 +1754,7 @@ Last:
                             Exit For
                         End If
                     Next
-                Case 2 To 10
+                Case CHARA_INDEX.SUP_START To CHARA_INDEX.SUP_END
                     '' ＮＰＣ相手なら、ＮＰＣの攻撃力を減じる
                     If chara.Att > 0 Then
                         chara.Att -= 1
@@ -1802,7 +1802,7 @@ Last:
             '' 初期化
             flag = False
             Select Case chara.Index
-                Case 1
+                Case CHARA_INDEX.PLAYER
                     '' 主人公は使用した武具の強度を減少させる
                     arIndex = New ArrayList
                     For Each i_item In chara.arItem
@@ -1835,7 +1835,7 @@ Last:
 
                     End If
                     arIndex = Nothing
-                Case 2 To 10
+                Case CHARA_INDEX.SUP_START To CHARA_INDEX.SUP_END
                     '' ＮＰＣ相手なら、ＮＰＣの防御力を減じる
                     If chara.Def > 0 Then
                         chara.Def -= 1
@@ -1882,7 +1882,7 @@ Last:
             '' 初期化
             flag = False
             Select Case chara.Index
-                Case 1
+                Case CHARA_INDEX.PLAYER
                     '' 主人公は装備物のEffect属性を解除
                     For Each i_item In chara.arItem
                         If i_item.EquipPart = EQUIP_PART.RIGHT_HAND Then
@@ -1962,7 +1962,7 @@ Last:
                     '' 最低でも２ターンは寝ている
                     If r_chara.sEquipEffect.iHtEff <> HTEFF_TYPE.SILENT_STEP Then
                         '' 忍び足でない場合
-                        If cCommon.DiceEqual(2, 2, 2) Then
+                        If cCommon.DiceEqual(DEFAULT_WAKEUPRATE, 2, 2) Then
                             '' 起床判定
                             r_iChara.SetDoStatus(DO_STATUS_TYPE.NONE, 0)
                         End If
@@ -1989,7 +1989,7 @@ Last:
                         '' 最低でも２ターンは寝ている
                         If r_chara.sEquipEffect.iHtEff <> HTEFF_TYPE.SILENT_STEP Then
                             '' 忍び足でない場合
-                            If cCommon.DiceEqual(2, 2, 2) Then
+                            If cCommon.DiceEqual(DEFAULT_WAKEUPRATE, 2, 2) Then
                                 '' 起床判定
                                 r_iChara.SetDoStatus(DO_STATUS_TYPE.NONE, 0)
                             End If
@@ -1998,13 +1998,13 @@ Last:
                 Next
             Next
             '' ついでに侵入許可も解ってしまう
-            If c_index = player_index And area.Monhou = 1 Then
+            If c_index = player_index And area.Monhou = MONHOU_STATUS.HONHOU Then
                 '' 警告
                 PlaySE(SE_TYPE.MONHOU)
                 ' Monhou 1 warns the player once on entering, and it is set to 0 so the warning
                 ' does not repeat.
                 RegisterMsg(MSG_(MSG_NO.ENTER_MONHOU))
-                area.Monhou = 0
+                area.Monhou = MONHOU_STATUS.NONE
             End If
 
         Catch ex As Exception
@@ -2270,10 +2270,10 @@ Last:
                             ' Only model 11 items react. val = Entropy \ 20 copies of model 61 are
                             ' scattered; for example, Entropy 45 gives 2. With Entropy below 20,
                             ' nothing is scattered and the item stays.
-                            If r_item.Model = 11 Then
+                            If r_item.Model = ITEM_MODEL.WOOD_STICK Then
                                 flag_succses = True
                                 '' 大量消費
-                                n_item = New clsItem(61)
+                                n_item = New clsItem(ITEM_MODEL.WOOD_ARROW)
                                 GetItemProp(n_item)
                                 n_item.Number = 1
                                 val = r_item.Entropy \ 20
@@ -2844,7 +2844,7 @@ ThroughAttack:
             '' 表示メッセージ設定
             msg = cCommon.FormatString(MSG_(MSG_NO.NOT_PICUP), r_item.DisplayName)
             '' マネー判定
-            If r_item.Model = 2 Then
+            If r_item.Model = ITEM_MODEL.MONEY Then
                 '' ゴゴゴゴールド！
                 cGD.iFunds += r_item.Number
                 frmMain.Funds = cGD.iFunds
@@ -2896,7 +2896,7 @@ EndMixSearch:
             '' 同じアイテムを持っていない場合
             If Not is_mix Then
                 '' アイテムがもう持ちきれないならば
-                If r_chara.arItem.Count >= 30 Then
+                If r_chara.arItem.Count >= ITEM_MAX Then
                     ' A full inventory jumps to AddMoney with flag_pickup False. The item stays on
                     ' the floor and the first message, MSG_(MSG_NO.NOT_PICUP), is the one shown.
                     GoTo AddMoney
@@ -2924,7 +2924,7 @@ AddMoney:
             If flag_pickup Then
                 '' メッセージ変更
                 msg = cCommon.FormatString(MSG_(MSG_NO.PICKUP), r_item.DisplayName)
-                If r_item.Model = 1 Then
+                If r_item.Model = ITEM_MODEL.TARGET Then
                     '' 効果音
                     PlaySE(SE_TYPE.TARGET)
                 Else
@@ -2975,8 +2975,8 @@ HandlePickupOut:
         dy = ly + sDirection(dir).iY
         dx = lx + sDirection(dir).iX
         '' 範囲外なら調べない
-        If dy < 0 Or dy >= 80 Then Return False
-        If dx < 0 Or dx >= 80 Then Return False
+        If dy < 0 Or dy >= FLOOR_HEIGHT Then Return False
+        If dx < 0 Or dx >= FLOOR_WIDTH Then Return False
         Try
             '' 正面の調査
             If cGD.cFloor.CheckGoline(r_chara, eType, n_index) Then
@@ -3025,7 +3025,7 @@ HandlePickupOut:
                     If r_chara.GetEquipItem(EQUIP_PART.RIGHT_HAND, i_index) Then
                         '' 右手の装備品
                         Dim n_item As clsItem = CType(r_chara.arItem(i_index), clsItem)
-                        If n_item.Model = 11 Then
+                        If n_item.Model = ITEM_MODEL.WOOD_STICK Then
                             '' 松明なら火をつける
                             If IgniteItem(n_item, True) Then
                                 '' 状態変わるので再更新
@@ -3081,7 +3081,7 @@ HandlePickupOut:
                     UpdateFloorBase(dy, dx)
                     UpdateMapBase(dy, dx)
                     '' 空き箱
-                    Dim r_box As New clsItem(3)
+                    Dim r_box As New clsItem(ITEM_MODEL.EMPTY_BOX)
                     If GetItemProp(r_box) Then
                         cGD.cFloor.PutItem(r_box, dy, dx, True)
                     End If
@@ -3127,7 +3127,7 @@ HandleFaceOut:
                 '' 位置取得
                 .GetLocation(py, px)
                 '' プレイヤーなら
-                If c_index = 1 Then
+                If c_index = CHARA_INDEX.PLAYER Then
                     '' 落ちているアイテムを拾う
                     If pickup AndAlso cGD.cFloor.GetItemIndex(py, px, o_index) Then
                         If HandlePickup(c_index, py, px) Then
@@ -3220,12 +3220,12 @@ HandleFootOut:
                     '' 相手が同グループでなければ
                     If eNTyp_Main <> eNTyp_Sub And eNTyp_Sub <> ATTACH_TYPE.ETC Then
                         '' 方向キー攻撃が無効なら攻撃しない
-                        If cIndexMain = 1 And Not My.Settings.DirKeyAttack Then Exit Select
+                        If cIndexMain = CHARA_INDEX.PLAYER And Not My.Settings.DirKeyAttack Then Exit Select
                         If HandleAttack(cChara_Main, cChara_Sub) Then
                             DecideDoA(cIndexSub)
                         End If
                         s_result = True
-                    ElseIf cIndexMain = 1 Then
+                    ElseIf cIndexMain = CHARA_INDEX.PLAYER Then
                         '' 移動が可能ならば、キャラを入れ替える
                         If cGD.cFloor.ChengeChara(cChara_Main, cChara_Sub) Then
                             '' メッセージ表示
@@ -3260,7 +3260,7 @@ HandleFootOut:
                 '' 発火物を持っているか
                 bHasTorch = False
                 For Each n_item In .arItem
-                    If n_item.EquipPart = EQUIP_PART.RIGHT_HAND And n_item.Model = 12 Then
+                    If n_item.EquipPart = EQUIP_PART.RIGHT_HAND And n_item.Model = ITEM_MODEL.FIRE_STICK Then
                         bHasTorch = True
                         Exit For
                     End If
