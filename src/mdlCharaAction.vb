@@ -2773,7 +2773,7 @@ Last:
             '' 攻撃力消費
             If cA.Index = player_index Then
                 ' The player's weapon wear is r_num, plus 1 when a remainder die was still rolled
-                ' after armor. In the example above that is 3.
+                ' after armor.
                 If r_rmd > 0 Then
                     LoseWeponStrong(cA, r_num + 1)
                 Else
