@@ -231,15 +231,15 @@ Module mdlGame
             If cGD.cFloor.FloorNo <= -25 And Not mdlItemEffect.IsHavingTarget() Then
                 Dim wt As New clsItem(ITEM_MODEL.TARGET)
                 Call mdlStatic.GetItemProp(wt)
-                cGD.cFloor.GetSafePosition(wx, wy)
-                cGD.cFloor.PutItem(wt, wx, wy, True)
+                cGD.cFloor.GetSafePosition(wy, wx)
+                cGD.cFloor.PutItem(wt, wy, wx, True)
             End If
 
             With cGD.cFloor
                 'プレイヤーキャラの再配置
                 cPlayer.SetFloorScope(FLOOR_HEIGHT, FLOOR_WIDTH)
-                .GetSafePosition(wx, wy)
-                wSet = cGD.cFloor.SetChara(player_index, wx, wy, cPlayer)
+                .GetSafePosition(wy, wx)
+                wSet = cGD.cFloor.SetChara(player_index, wy, wx, cPlayer)
                 frmMain.LastDir = DIRECTION.C
                 '初期位置を記録
                 .UpdateFind(cPlayer)
@@ -253,8 +253,8 @@ Module mdlGame
                     With wf
                         If .FriendLevel > 0 Then
                             Call mdlCharaAction.EffectChara(wf, EFFECT_TYPE.RESET, 0)
-                            If cGD.cFloor.GetNearlyPosition(wx, wy) Then
-                                wSet = cGD.cFloor.SetChara(wc_index, wx, wy, wf)
+                            If cGD.cFloor.GetNearlyPosition(wy, wx) Then
+                                wSet = cGD.cFloor.SetChara(wc_index, wy, wx, wf)
                             End If
                         Else
                             '親密度1未満のキャラがいた場合はデータを消去する
@@ -274,8 +274,8 @@ Module mdlGame
                 If wc_index > 0 Then
                     Dim wm As clsChara = CType(cGD.htChara.Item(wc_index), clsChara)
                     With wm
-                        cGD.cFloor.GetSafePosition(wx, wy)
-                        cGD.cFloor.SetChara(wc_index, wx, wy, wm)
+                        cGD.cFloor.GetSafePosition(wy, wx)
+                        cGD.cFloor.SetChara(wc_index, wy, wx, wm)
                         If Not cCommon.DiceEqual(2, 2, 2) Then
                             .DoStatus = DO_STATUS_TYPE.SLEEP_NATURE
                         End If
@@ -330,7 +330,7 @@ Module mdlGame
             With area
                 Dim wx1 As Integer, wy1 As Integer
                 Dim wx2 As Integer, wy2 As Integer
-                Call .GetAreaScope(wx1, wy1, wx2, wy2)
+                Call .GetAreaScope(wy1, wx1, wy2, wx2)
                 Dim wAreaWidth As Integer = wx2 - wx1
                 Dim wAreaHeight As Integer = wy2 - wy1
                 If wAreaWidth * wAreaHeight <= 0 Then
@@ -344,14 +344,14 @@ Module mdlGame
                 Dim C_index As Byte
                 Dim wx As Integer, wy As Integer
                 For EnemyNo = 1 To wMonsters
-                    If cGD.cFloor.GetNPCPosition(wx, wy, wx1, wy1, wx2, wy2) Then
+                    If cGD.cFloor.GetNPCPosition(wy, wx, wy1, wx1, wy2, wx2) Then
                         C_index = CreateNPC(ATTACH_TYPE.ENEMY, 0)
                         If C_index <= 0 Then
                             Exit For
                         End If
                         Dim wc As clsChara = cGD.htChara.Item(C_index)
                         wc.DoStatus = DO_STATUS_TYPE.SLEEP_SWITCH
-                        cGD.cFloor.SetChara(C_index, wx, wy, wc)
+                        cGD.cFloor.SetChara(C_index, wy, wx, wc)
                     End If
                 Next
                 MakeMonhou = True
@@ -816,11 +816,11 @@ Module mdlGame
             Exit Sub
         End If
 
-        cPlayer.GetLocation(wx, wy)
-        If cGD.cFloor.GetAnotherPosition(wx, wy) Then
+        cPlayer.GetLocation(wy, wx)
+        If cGD.cFloor.GetAnotherPosition(wy, wx) Then
             Dim wc As clsChara = CType(cGD.htChara.Item(wc_index), clsChara)
             With wc
-                cGD.cFloor.SetChara(wc_index, wx, wy, wc)
+                cGD.cFloor.SetChara(wc_index, wy, wx, wc)
                 If Not cCommon.DiceEqual(2, 2, 2) Then
                     .DoStatus = DO_STATUS_TYPE.SLEEP_NATURE
                 End If
@@ -853,17 +853,17 @@ Module mdlGame
             '仲間かどうかで経験値数と死亡処理が異なるよ
             Dim wx As Integer, wy As Integer
             If c_index <> player_index Then
-                .GetLocation(wx, wy)
+                .GetLocation(wy, wx)
                 If .arItem.Count > 0 Then
                     Dim wi As clsItem
                     For Each wi In .arItem
-                        Call cGD.cFloor.PutItem(wi, wx, wy, True)
+                        Call cGD.cFloor.PutItem(wi, wy, wx, True)
                     Next
                     .arItem.Clear()
                 End If
                 If .sEquipEffect.eAttProp = ATTPROP_TYPE.FIRE Then
                     If cCommon.DiceEqual(6, 2, 2) Then
-                        Call cGD.cFloor.OnFire(wx, wy, 0)
+                        Call cGD.cFloor.OnFire(wy, wx, 0)
                     End If
                 End If
 
@@ -1229,16 +1229,16 @@ Module mdlGame
                 Call cPlayer.RecoverHp()
                 cPlayer.ReduceStamina(wct)
 
-                cPlayer.GetLocation(wx, wy)
+                cPlayer.GetLocation(wy, wx)
 
 
                 '○火がついている場合の処理 
-                If cGD.cFloor.FireValue(wx, wy) > 7 Then
+                If cGD.cFloor.FireValue(wy, wx) > 7 Then
                     If mdlCharaAction.FireDamage(player_index, 0) Then
                         Call DecideDoA(player_index)
                     End If
-                ElseIf cGD.cFloor.FireValue(wx, wy) > 0 Then
-                    Call cGD.cFloor.OffFire(wx, wy)
+                ElseIf cGD.cFloor.FireValue(wy, wx) > 0 Then
+                    Call cGD.cFloor.OffFire(wy, wx)
                 End If
 
                 Call DisplayPlayerInfo(PLAYER_INFO_TYPE.HP)
@@ -1313,8 +1313,8 @@ Module mdlGame
 
                     .ReduceStamina(wct)
                 End If
-                .GetLocation(wx, wy)
-                If cGD.cFloor.FireValue(wx, wy) > 0 Then
+                .GetLocation(wy, wx)
+                If cGD.cFloor.FireValue(wy, wx) > 0 Then
                     If mdlCharaAction.FireDamage(c_index, 0) Then
                         Call DecideDoA(c_index)
                     End If
@@ -1337,29 +1337,29 @@ Module mdlGame
 
         NextDash = False
         Try
-            cPlayer.GetLocation(wx, wy)
+            cPlayer.GetLocation(wy, wx)
 
-            If cGD.cFloor.GetItemIndex(wx, wy, wIndex) Then
+            If cGD.cFloor.GetItemIndex(wy, wx, wIndex) Then
                 Return False
             End If
 
-            If cGD.cFloor.GetPlantIndex(wx, wy, wIndex) Then
+            If cGD.cFloor.GetPlantIndex(wy, wx, wIndex) Then
                 Return False
             End If
 
-            If cGD.cFloor.Check8Way(wx, wy) Then
+            If cGD.cFloor.Check8Way(wy, wx) Then
                 Return False
             End If
 
             'それ以外なら進行方向に進行可能なタイルは一つしかない
-            Dim wmap As clsMakeMaze.MAP_TIP = cGD.cFloor.GetMap(wx, wy)
+            Dim wmap As clsMakeMaze.MAP_TIP = cGD.cFloor.GetMap(wy, wx)
             If wmap = clsMakeMaze.MAP_TIP.Room Then
 
-                If cGD.cFloor.CheckNearyMap(wx, wy, clsMakeMaze.MAP_TIP.Way) <> DIRECTION.C Then
+                If cGD.cFloor.CheckNearyMap(wy, wx, clsMakeMaze.MAP_TIP.Way) <> DIRECTION.C Then
                     Return False
                 End If
             ElseIf wmap = clsMakeMaze.MAP_TIP.Way Then
-                If cGD.cFloor.CheckNearyMap(wx, wy, clsMakeMaze.MAP_TIP.Room) <> DIRECTION.C Then
+                If cGD.cFloor.CheckNearyMap(wy, wx, clsMakeMaze.MAP_TIP.Room) <> DIRECTION.C Then
                     Return False
                 End If
             End If
