@@ -10,12 +10,12 @@ Module mdlItemEffect
         Dim drop As Boolean = False
         Dim cPlayer As clsChara
         Dim cItem As clsItem
-        Dim x As Int32, y As Int32
+        Dim y As Int32, x As Int32
 
         '位置取得
         cPlayer = cGD.htChara(player_index)
         cItem = cPlayer.arItem(act.ItemIndex)
-        cPlayer.GetLocation(x, y)
+        cPlayer.GetLocation(y, x)
 
         Select Case act.UseType
             Case clsConst.USE_TYPE.WEAR
@@ -88,7 +88,7 @@ Module mdlItemEffect
             Case clsConst.USE_TYPE.GRILL
                 If cItem.Model = clsConst.ITEM_MODEL.RAW_MEAT Then
                     'フライパン
-                    If cGD.cFloor.CheckNearyFire(x, y) = clsConst.DIRECTION.C Then
+                    If cGD.cFloor.CheckNearyFire(y, x) = clsConst.DIRECTION.C Then
                         RegisterMsg(MSG_(clsConst.MSG_NO.NO_FIRE))   '焚じがないといけない
                     Else
                         Dim bFound As Boolean = False
@@ -156,7 +156,7 @@ Module mdlItemEffect
                         PlaySE(SE_TYPE.JET)
                         ' Spray contents fly with strength 0, so they hit only through EffectItem
                         ' or base item power.
-                        ThrowItem(u_item, x, y, cPlayer.Dir, 0, True)
+                        ThrowItem(u_item, y, x, cPlayer.Dir, 0, True)
                         u_item = Nothing
                     End If
                 End If
@@ -166,7 +166,7 @@ Module mdlItemEffect
             Case clsConst.USE_TYPE.SUPPLY
                 If cItem.Model = clsConst.ITEM_MODEL.SPR_EMPTY Then
                     '水タンク
-                    If cGD.cFloor.CheckNearyMap(x, y, clsMakeMaze.MAP_TIP.Water) = clsConst.DIRECTION.C Then
+                    If cGD.cFloor.CheckNearyMap(y, x, clsMakeMaze.MAP_TIP.Water) = clsConst.DIRECTION.C Then
                         '水辺にいない場合
                         RegisterMsg(MSG_(clsConst.MSG_NO.NO_WATER))
                     Else
@@ -213,7 +213,7 @@ Module mdlItemEffect
                     DisplayPlayerInfo(clsConst.PLAYER_INFO_TYPE.EQUIP)
                     RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.THROW_ITEM), cPlayer.Name, u_item.DisplayName))
                     PlaySE(SE_TYPE.THROW_ITEM)
-                    ThrowItem(u_item, x, y, cPlayer.Dir, cPlayer.sEquipEffect.iStrength, True)
+                    ThrowItem(u_item, y, x, cPlayer.Dir, cPlayer.sEquipEffect.iStrength, True)
                     u_item = Nothing
                 End If
 
@@ -237,7 +237,7 @@ Module mdlItemEffect
                     ' The item leaves the inventory right here while success stays False, so the
                     ' success block does not remove it a second time. drop is set only when the
                     ' floor accepted the item.
-                    If cGD.cFloor.PutItem(cItem, x, y, False) Then
+                    If cGD.cFloor.PutItem(cItem, y, x, False) Then
                         '持ち物から削除
                         cPlayer.arItem.RemoveAt(act.ItemIndex)
                         RegisterMsg(cCommon.FormatString(MSG_(clsConst.MSG_NO.PUT_ITEM), cItem.DisplayName))
@@ -289,7 +289,7 @@ Module mdlItemEffect
             Dim cChara As clsChara
             Dim ibow As Int32 = -1
             Dim iarrow As Int32 = -1
-            Dim ix As Int32, iy As Int32
+            Dim iy As Int32, ix As Int32
             Dim cItemBow As clsItem
             Dim cItemArrow As clsItem
             cChara = cGD.htChara(c_index)
@@ -318,13 +318,13 @@ Module mdlItemEffect
                 RegisterMsg(MSG_(clsConst.MSG_NO.NO_ARROW))
                 Return success
             End If
-            cChara.GetLocation(ix, iy)
+            cChara.GetLocation(iy, ix)
             cItemBow = cChara.arItem(ibow)
             cItemArrow = cChara.arItem(iarrow)
             Dim u_arrow As clsItem
             ' Model 61 fired next to fire is replaced by a fresh model 236, which takes the bow's
             ' Range but not its Side.
-            If cItemArrow.Model = clsConst.ITEM_MODEL.WOOD_ARROW And cGD.cFloor.CheckNearyFire(ix, iy) <> clsConst.DIRECTION.C Then
+            If cItemArrow.Model = clsConst.ITEM_MODEL.WOOD_ARROW And cGD.cFloor.CheckNearyFire(iy, ix) <> clsConst.DIRECTION.C Then
                 'ペットボトルロケット
                 u_arrow = New clsItem(clsConst.ITEM_MODEL.NFM_FIRE_ARROW)
                 GetItemProp(u_arrow)
@@ -346,7 +346,7 @@ Module mdlItemEffect
                 'ロックオンの場合ホーミングする
                 HomingItem(u_arrow, cChara, u_str)
             Else
-                ThrowItem(u_arrow, ix, iy, cChara.Dir, u_str, True)
+                ThrowItem(u_arrow, iy, ix, cChara.Dir, u_str, True)
             End If
             '使用数を減らす
             cItemArrow.Number -= 1
@@ -378,16 +378,16 @@ Module mdlItemEffect
         Dim arlist As ArrayList = New ArrayList
         Try
             Dim t_index As Byte
-            Dim x As Int32, y As Int32
-            Dim t_x As Int32, t_y As Int32  'ターゲットの位置
-            Dim i_x As Int32 '目標地点x
+            Dim y As Int32, x As Int32
+            Dim t_y As Int32, t_x As Int32  'ターゲットの位置
             Dim i_y As Int32 '目標地点y
+            Dim i_x As Int32 '目標地点x
             Dim target As clsChara
             Dim dir As clsConst.DIRECTION
             Dim dir_current As clsConst.DIRECTION
             Dim length As Int32 '現在の距離
             Dim length_a As Int32
-            chara.GetLocation(x, y)
+            chara.GetLocation(y, x)
             dir_current = chara.Dir
             '効力範囲内のキャラを検出する
             ScoutChara(chara, item.Range, arlist)
@@ -407,74 +407,74 @@ Module mdlItemEffect
             ' Index 0 stands for no target, so the arrow flies straight in the shooter's facing.
             If t_index = 0 Then
                 '誰もいない場合　標準処理へ
-                ThrowItem(item, x, y, dir_current, str, True)
+                ThrowItem(item, y, x, dir_current, str, True)
                 Exit Sub
             End If
             '初期アイテムの移動地点
             '方向の導出
-            target.GetLocation(t_x, t_y)
+            target.GetLocation(t_y, t_x)
             ' A target with a smaller first coordinate maps to the N side, and a smaller second
             ' coordinate maps to the W side.
-            If t_x < x Then
-                If t_y < y Then
+            If t_y < y Then
+                If t_x < x Then
                     dir = clsConst.DIRECTION.NW
-                ElseIf t_y > y Then
+                ElseIf t_x > x Then
                     dir = clsConst.DIRECTION.NE
                 Else
                     dir = clsConst.DIRECTION.N
                 End If
-            ElseIf t_x > x Then
-                If t_y < y Then
+            ElseIf t_y > y Then
+                If t_x < x Then
                     dir = clsConst.DIRECTION.SW
-                ElseIf t_y > y Then
+                ElseIf t_x > x Then
                     dir = clsConst.DIRECTION.SE
                 Else
                     dir = clsConst.DIRECTION.S
                 End If
             Else
-                If t_y < y Then
+                If t_x < x Then
                     dir = clsConst.DIRECTION.W
                 Else
                     dir = clsConst.DIRECTION.E
                 End If
             End If
             'まず目標地点の導出を行う
-            i_x = x
             i_y = y
+            i_x = x
             dir_current = clsConst.DIRECTION.C
             ' Step from the shooter along dir until the target lies on a straight or diagonal line
             ' from (i_x, i_y). That square is the turn point, and dir_current is the direction
             ' from it to the target.
             Do
-                Dim temp_x As Int32
                 Dim temp_y As Int32
-                temp_x = t_x - i_x
+                Dim temp_x As Int32
                 temp_y = t_y - i_y
+                temp_x = t_x - i_x
                 ' A target on the starting line leaves i_x, i_y at the shooter. Reaching the
                 ' target exactly leaves dir_current as C.
-                If temp_x = 0 Or temp_y = 0 Or Math.Abs(temp_x) = Math.Abs(temp_y) Then
-                    If temp_x = 0 And temp_y = 0 Then
+                If temp_y = 0 Or temp_x = 0 Or Math.Abs(temp_y) = Math.Abs(temp_x) Then
+                    If temp_y = 0 And temp_x = 0 Then
                         Exit Do
                     End If
                     '方向の導出
-                    If t_x < i_x Then
-                        If t_y < i_y Then
+                    If t_y < i_y Then
+                        If t_x < i_x Then
                             dir_current = clsConst.DIRECTION.NW
-                        ElseIf t_y > i_y Then
+                        ElseIf t_x > i_x Then
                             dir_current = clsConst.DIRECTION.NE
                         Else
                             dir_current = clsConst.DIRECTION.N
                         End If
-                    ElseIf t_x > i_x Then
-                        If t_y < i_y Then
+                    ElseIf t_y > i_y Then
+                        If t_x < i_x Then
                             dir_current = clsConst.DIRECTION.SW
-                        ElseIf t_y > i_y Then
+                        ElseIf t_x > i_x Then
                             dir_current = clsConst.DIRECTION.SE
                         Else
                             dir_current = clsConst.DIRECTION.S
                         End If
                     Else
-                        If t_y < i_y Then
+                        If t_x < i_x Then
                             dir_current = clsConst.DIRECTION.W
                         Else
                             dir_current = clsConst.DIRECTION.E
@@ -482,28 +482,25 @@ Module mdlItemEffect
                     End If
                     Exit Do
                 End If
-                ' The first coordinate is stepped with iY and the second with iX. This matches how
-                ' x, y are passed positionally into ThrowItem's (y, x) parameters, so both
-                ' pairings must change together.
-                i_x += sDirection(dir).iY
-                i_y += sDirection(dir).iX
+                i_y += sDirection(dir).iY
+                i_x += sDirection(dir).iX
             Loop
             '距離の導出
-            length = Math.Abs(i_x - x)
-            If length <= 0 Then length = Math.Abs(i_y - y)
-            length_a = Math.Abs(t_x - i_x)
-            If length_a <= 0 Then length_a = Math.Abs(t_y - i_y)
+            length = Math.Abs(i_y - y)
+            If length <= 0 Then length = Math.Abs(i_x - x)
+            length_a = Math.Abs(t_y - i_y)
+            If length_a <= 0 Then length_a = Math.Abs(t_x - i_x)
 
             'つぎに現在位置と目標位置の差分と距離を算出する
             item.Range = length
             ' With drop False, ThrowItem returns False unless the first leg hit a character or
             ' stopped on a MAP result with burst 1. Only the False case continues with the second
             ' leg from the turn point.
-            If Not ThrowItem(item, x, y, dir, str, False) Then
+            If Not ThrowItem(item, y, x, dir, str, False) Then
                 ' When the turn point is the target square itself, there is no second leg.
                 If length_a > 0 Then
                     item.Range = length_a
-                    ThrowItem(item, i_x, i_y, dir_current, str, True)
+                    ThrowItem(item, i_y, i_x, dir_current, str, True)
                 End If
             End If
         Catch ex As Exception
@@ -784,11 +781,11 @@ end_process:
     Function EffectItem(ByRef chara As clsChara, ByVal item As clsItem) As Boolean
         Dim ret_true As Boolean = True
         Dim msg As String = ""
-        Dim x As Int32, y As Int32
+        Dim y As Int32, x As Int32
         Try
             If item.Type = clsConst.ITEM_TYPE.BALL Then
-                chara.GetLocation(x, y)
-                CrackBall(item, x, y)
+                chara.GetLocation(y, x)
+                CrackBall(item, y, x)
             ElseIf item.Type = clsConst.ITEM_TYPE.FORMLESS AndAlso item.Prop = clsConst.ATTPROP_TYPE.FIRE Then
                 'fire
                 FireDamage(chara.Index, item.Param1)
@@ -930,15 +927,15 @@ end_process:
                 Case clsConst.ITEM_MODEL.LQD_TWIN '異世界の欠片
                     DefineUnknown(u_item.Model, True)
                     Dim iitem As clsItem
-                    Dim ix As Int32, iy As Int32
+                    Dim iy As Int32, ix As Int32
                     ' Duplicates the target as one unequipped unit onto the floor at cPlayer's
                     ' square. The target itself is left unchanged.
                     iitem = New clsItem(t_item.Model)
                     t_item.CopyTo(iitem)
                     iitem.EquipPart = clsConst.EQUIP_PART.NONE
                     iitem.Number = 1
-                    cPlayer.GetLocation(ix, iy)
-                    If cGD.cFloor.PutItem(iitem, ix, iy, True) Then
+                    cPlayer.GetLocation(iy, ix)
+                    If cGD.cFloor.PutItem(iitem, iy, ix, True) Then
                         'アイテム生成
                         msg = cCommon.FormatString(MSG_(clsConst.MSG_NO.TWIN_ITEM), iitem.DisplayName)
                         PlaySE(SE_TYPE.LUCKEY)
@@ -1706,18 +1703,17 @@ end_process:
             End If
 
             '位置の取得
-            Dim py As Int32, px As Int32
-            cChara.GetLocation(px, py)
+            Dim px As Int32, py As Int32
+            cChara.GetLocation(py, px)
 
             '向いている方向取得
             Dim dir As clsConst.DIRECTION = cChara.Dir
-            ' The first coordinate is stepped with iY, matching the GetLocation order used here.
-            px += sDirection(dir).iY
-            py += sDirection(dir).iX
+            py += sDirection(dir).iY
+            px += sDirection(dir).iX
 
             '罠が見える位置にあるか
             Dim pIndex As Byte
-            If Not cGD.cFloor.GetPlantIndex(px, py, pIndex) Then
+            If Not cGD.cFloor.GetPlantIndex(py, px, pIndex) Then
                 Exit Try
             End If
             Dim cPlant As clsPlant
