@@ -1199,7 +1199,7 @@ end_process:
         Dim ret_true As Boolean = False
         Dim drop As Boolean = False
         Dim c_index As Byte
-        Dim iy As Int32, ix As Int32, i_num As Int32
+        Dim iy As Int32, ix As Int32
         Dim t_index As Byte
         Try
             drop = False
@@ -1214,12 +1214,12 @@ end_process:
                     For i As Int32 = 1 To cCommon.DiceSum(item.Side, 1)
                         c_index = CreateNPC(clsConst.ATTACH_TYPE.ENEMY, item.Param1)
                         If c_index <= 0 Then Exit For
-                        i_num = x '発生位置
-                        ix = y
+                        ix = x '発生位置
+                        iy = y
                         Dim cChara As clsChara
                         cChara = cGD.htChara(c_index)
-                        If cGD.cFloor.GetNearlyPosition(ix, i_num) Then
-                            cGD.cFloor.SetChara(c_index, ix, i_num, cChara)
+                        If cGD.cFloor.GetNearlyPosition(iy, ix) Then
+                            cGD.cFloor.SetChara(c_index, iy, ix, cChara)
                         End If
                     Next
                     ret_true = True
@@ -1255,12 +1255,12 @@ end_process:
                     PlaySE(SE_TYPE.CRACK)
                     c_index = CreateNPC(clsConst.ATTACH_TYPE.ENEMY, item.Param1)
                     If c_index > 0 Then
-                        i_num = x '発生位置
-                        ix = y
+                        ix = x '発生位置
+                        iy = y
                         Dim cChara As clsChara
                         cChara = cGD.htChara(c_index)
-                        If cGD.cFloor.GetNearlyPosition(ix, i_num) Then
-                            cGD.cFloor.SetChara(c_index, ix, i_num, cChara)
+                        If cGD.cFloor.GetNearlyPosition(iy, ix) Then
+                            cGD.cFloor.SetChara(c_index, iy, ix, cChara)
                         End If
                     End If
                     ret_true = True
