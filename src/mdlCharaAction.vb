@@ -67,7 +67,7 @@ Module mdlCharaAction
         '' 明示参照
         cChara = cGD.htChara(c_index)
         '' 自己の位置取得
-        cChara.GetLocation(x, y)
+        cChara.GetLocation(y, x)
         eatt = cChara.AttachType
         '' 混乱・狂走、もしくはランダム行動中なら、完全ランダムに向きを決定
         If cChara.DoType = DO_TYPE.RANDOM Or cChara.DoStatus = DO_STATUS_TYPE.CONFUSION Then
@@ -88,20 +88,20 @@ Module mdlCharaAction
                 cTChara = cGD.htChara(t_index)
                 eTAtt = cTChara.AttachType
                 '' 対象位置取得
-                cTChara.GetLocation(tx, ty)
+                cTChara.GetLocation(ty, tx)
                 '' 対象次第でとる行動
                 Select Case cChara.DoStatus
                     ' Berserk charges the first reachable character in scan order (nearest ring
                     ' first), ally or not.
                     Case DO_STATUS_TYPE.BERSERK '' 狂走時
                         '' ただ突っ込む(かまれる)
-                        If cGD.cFloor.SeekDirection(cChara, tx, ty, eDir, OBJECT_TYPE.CHARA) Then cChara.Dir = eDir : GoTo DecideDirectionOut
+                        If cGD.cFloor.SeekDirection(cChara, ty, tx, eDir, OBJECT_TYPE.CHARA) Then cChara.Dir = eDir : GoTo DecideDirectionOut
                     ' Charm makes the character charge members of its own faction only; other
                     ' characters are passed over.
                     Case DO_STATUS_TYPE.CHARM '' 魅了時
                         '' 魅了主のほうのみ突っこむ
                         If eTAtt = eatt Then
-                            If cGD.cFloor.SeekDirection(cChara, tx, ty, eDir, OBJECT_TYPE.CHARA) Then cChara.Dir = eDir : GoTo DecideDirectionOut
+                            If cGD.cFloor.SeekDirection(cChara, ty, tx, eDir, OBJECT_TYPE.CHARA) Then cChara.Dir = eDir : GoTo DecideDirectionOut
                         End If
                     ' Same-faction and neutral (ETC) characters are never chased. A throw is tried
                     ' before walking, and only in this branch, never while berserk or charmed.
@@ -114,12 +114,12 @@ Module mdlCharaAction
                             GoTo DecideDirectionOut
                         End If
                         '' 対象の方向へ歩く
-                        If cGD.cFloor.SeekDirection(cChara, tx, ty, eDir, OBJECT_TYPE.CHARA) Then
+                        If cGD.cFloor.SeekDirection(cChara, ty, tx, eDir, OBJECT_TYPE.CHARA) Then
                             ' LEAVE_FIRE sets fire on the tile being left, passing AbilityRate,
                             ' before the move.
                             If cChara.Ability = ABILITY_TYPE.LEAVE_FIRE Then
                                 '' 放火魔なら、放火してすすむ
-                                cGD.cFloor.OnFire(x, y, cChara.AbilityRate)
+                                cGD.cFloor.OnFire(y, x, cChara.AbilityRate)
                             End If
                             cChara.Dir = eDir : GoTo DecideDirectionOut
                         End If
@@ -139,8 +139,8 @@ Module mdlCharaAction
                 act = eResult
                 GoTo DecideDirectionOut
             ElseIf arSearch.Contains(player_index) Then '' 偵察範囲にプレイヤーがいればお迎え(フレンドのみ)
-                cPlayer.GetLocation(tx, ty)
-                If cGD.cFloor.SeekDirection(cChara, tx, ty, eDir, OBJECT_TYPE.CHARA) Then cChara.Dir = eDir : GoTo DecideDirectionOut
+                cPlayer.GetLocation(ty, tx)
+                If cGD.cFloor.SeekDirection(cChara, ty, tx, eDir, OBJECT_TYPE.CHARA) Then cChara.Dir = eDir : GoTo DecideDirectionOut
             End If
         End If
 
@@ -148,12 +148,12 @@ Module mdlCharaAction
 ' the floor's goal is used.
 DefaultAction:
         '' 通路なら、ほかに道があるか探す
-        If cGD.cFloor.GetMap(x, y) = MAP_TIP.Way Then
+        If cGD.cFloor.GetMap(y, x) = MAP_TIP.Way Then
             If NextWay(c_index, cGD) Then GoTo DecideDirectionOut
         End If
         '' 目的地がある？
         cGD.cFloor.SeekGoal(cChara)
-        cChara.GetGoal(tx, ty)
+        cChara.GetGoal(ty, tx)
         '' 目的地が自己位置の場合
         If tx = x And ty = y Then
 
@@ -164,7 +164,7 @@ DefaultAction:
             ' the next call. The first choice is a corridor tile with nothing in the go-line.
             For Each sDir In arSearchDir
                 '' 歩けるマップチップなら、その方向へ
-                If cGD.cFloor.GetMap(x + sDir.iY, y + sDir.iX) = MAP_TIP.Way Then
+                If cGD.cFloor.GetMap(y + sDir.iY, x + sDir.iX) = MAP_TIP.Way Then
                     cChara.Dir = sDir.eDir
                     '' ゴーライン調査
                     cGD.cFloor.CheckGoline(cChara, eType, m_index)
@@ -190,7 +190,7 @@ DefaultAction:
                 End If
             Next
 
-        ElseIf cGD.cFloor.SeekDirection(cChara, tx, ty, eDir, OBJECT_TYPE.MAP) Then
+        ElseIf cGD.cFloor.SeekDirection(cChara, ty, tx, eDir, OBJECT_TYPE.MAP) Then
             cChara.Dir = eDir
             GoTo DecideDirectionOut
         End If
@@ -211,12 +211,12 @@ DecideDirectionOut:
         ' the first ring with no visible standable tile, so walls end it early. t is cleared
         ' first, and the return value equals t.Count.
         Dim t_index As Byte
-        Dim x, y, fx As Integer
+        Dim x, y, fy As Integer
         Dim index1, index2 As Integer
         Dim i, j, level As Integer
 
         '' [1] 初期化
-        chara.GetLocation(x, y)
+        chara.GetLocation(y, x)
         t.Clear()
         '' [2] 視界チップ周囲8方向にキャラがいればその数を足す
         '' チップのレベルごとに処理
@@ -227,22 +227,22 @@ DecideDirectionOut:
             For i = -level * 1 To level * 1
                 ' Tiles outside the 80 by 80 floor are skipped. index1 and index2 are checked
                 ' against the same limits below.
-                fx = x + i
+                fy = y + i
                 '' 画面外ならスルー
-                If fx < 0 Or fx >= FLOOR_HEIGHT Then Continue For
+                If fy < 0 Or fy >= FLOOR_HEIGHT Then Continue For
                 '' チップの上下座標算出
-                index1 = y - (level - Math.Abs(i))
-                index2 = y + (level - Math.Abs(i))
+                index1 = x - (level - Math.Abs(i))
+                index2 = x + (level - Math.Abs(i))
                 '' 可視範囲内をスキャン
                 '' indexが真ん中じゃなかったらそのindexでスキャン
                 '' indexが真ん中だったら上か下を一回だけスキャン
                 If index1 >= 0 Then
-                    If chara.GetLook(fx, index1) > 0 Then '' 可視範囲内
-                        If cGD.cFloor.CanBeing(fx, index1) Then
+                    If chara.GetLook(fy, index1) > 0 Then '' 可視範囲内
+                        If cGD.cFloor.CanBeing(fy, index1) Then
                             ' j counts visible tiles a character could stand on, not characters
                             ' found. An open ring with nobody in it still keeps the scan going.
                             j += 1 '' チップカウント
-                            If cGD.cFloor.GetCharaIndex(fx, index1, t_index) Then
+                            If cGD.cFloor.GetCharaIndex(fy, index1, t_index) Then
                                 t.Add(t_index) '' インデックス取得
                             End If
                         End If
@@ -252,10 +252,10 @@ DecideDirectionOut:
                 ' than counted twice.
                 If index1 <> index2 Then
                     If index2 < FLOOR_WIDTH Then
-                        If chara.GetLook(fx, index2) > 0 Then '' 可視範囲内
-                            If cGD.cFloor.CanBeing(fx, index2) Then
+                        If chara.GetLook(fy, index2) > 0 Then '' 可視範囲内
+                            If cGD.cFloor.CanBeing(fy, index2) Then
                                 j += 1 '' チップカウント
-                                If cGD.cFloor.GetCharaIndex(fx, index2, t_index) Then
+                                If cGD.cFloor.GetCharaIndex(fy, index2, t_index) Then
                                     t.Add(t_index) '' インデックス取得
                                 End If
                             End If
@@ -293,11 +293,11 @@ DecideDirectionOut:
         '' 初期化
         bFound = False
         '' 位置取得
-        chara.GetLocation(cx, cy)
+        chara.GetLocation(cy, cx)
         '' エリア内なら、エリア内への距離計算
         Try
-            If cGD.cFloor.GetMap(cx, cy) = MAP_TIP.Room Then
-                area = cGD.cFloor.GetArea(cx, cy)
+            If cGD.cFloor.GetMap(cy, cx) = MAP_TIP.Room Then
+                area = cGD.cFloor.GetArea(cy, cx)
                 area.GetAreaScope(arx, ary, arw, arh)
                 '' エリア内を検査
                 For i = arx To arw
@@ -320,10 +320,10 @@ DecideDirectionOut:
                 Next
             Else
                 '' 外なら周囲八近傍を見る
-                For i = cx - 1 To cx + 1
+                For i = cy - 1 To cy + 1
                     '' 画面外なら飛ばす
                     If i < 0 Or i >= FLOOR_HEIGHT Then Continue For
-                    For j = cy - 1 To cy + 1
+                    For j = cx - 1 To cx + 1
                         '' 画面外なら飛ばす
                         If j < 0 Or j >= FLOOR_WIDTH Then Continue For
                         '' アイテム該当なしなら飛ばす
@@ -430,7 +430,7 @@ SearchEnd:
             End If
             '' 発動対象タイプによる処理分け
             '' キャラ指定
-            chara.GetLocation(x, y)
+            chara.GetLocation(y, x)
             Select Case chara.Ability
                 ' Fission works only while alive. The clone gets the same Model and faction and is
                 ' placed next to the parent; with no room nearby, no clone is made.
@@ -440,7 +440,7 @@ SearchEnd:
                     '' キャラ生成
                     x2 = x : y2 = y
                     '' 自己周囲に生成位置を仮確保
-                    If Not cGD.cFloor.GetNearlyPosition(x2, y2) Then Exit Try
+                    If Not cGD.cFloor.GetNearlyPosition(y2, x2) Then Exit Try
                     '' 生成
                     i_index = CreateNPC(chara.AttachType, chara.Model)
                     ' CreateNPC returning 0 means no character was made, and result stays False.
@@ -451,7 +451,7 @@ SearchEnd:
                     ' parent has now.
                     a_chara.Hp = chara.Hp
                     '' キャラセット
-                    cGD.cFloor.SetChara(i_index, x2, y2, a_chara)
+                    cGD.cFloor.SetChara(i_index, y2, x2, a_chara)
                     '' 繁殖しました
                     RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.FISSION), chara.Name))
                     '' 複製成功
@@ -464,13 +464,13 @@ SearchEnd:
                     '' 救援キャラカウント
                     x2 = x : y2 = y
                     '' 自己以外の位置を仮確保
-                    If Not cGD.cFloor.GetAnotherPosition(x2, y2) Then Exit Try
+                    If Not cGD.cFloor.GetAnotherPosition(y2, x2) Then Exit Try
                     '' 生成
                     i_index = CreateNPC(chara.AttachType, chara.Param1)
                     If i_index <= 0 Then GoTo HandleAbilityEnd
                     '' キャラセット
                     a_chara = cGD.htChara(i_index)
-                    cGD.cFloor.SetChara(i_index, x2, y2, a_chara)
+                    cGD.cFloor.SetChara(i_index, y2, x2, a_chara)
                     '' 仲間を呼びました
                     RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.CALLING), chara.Name, a_chara.Name))
                     '' 救援成功
@@ -484,8 +484,8 @@ SearchEnd:
                     '' 音をたてて
                     PlaySE(SE_TYPE.CRACK)
                     '' 周辺にいるキャラは寝ちゃう
-                    For i = x - 1 To x + 1
-                        For j = y - 1 To y + 1
+                    For i = y - 1 To y + 1
+                        For j = x - 1 To x + 1
                             '' キャラのインデックス取得成功
                             If cGD.cFloor.GetCharaIndex(i, j, i_index) Then
                                 '' 明示参照
@@ -937,9 +937,9 @@ HandleAddEffectOut:
             '' 初期化
             bCanThrow = False
             '' 自己の位置取得
-            m_chara.GetLocation(m_x, m_y)
+            m_chara.GetLocation(m_y, m_x)
             '' ターゲットの位置取得
-            t_chara.GetLocation(t_x, t_y)
+            t_chara.GetLocation(t_y, t_x)
             '' 投射アイテムがあるか調査
             If m_chara.ThrowItem <= 0 Then Return False
             '' 特殊能力封印中なら処理対象外
@@ -961,10 +961,10 @@ HandleAddEffectOut:
                 '' 射程距離までチェック
                 For i_index = 1 To range
                     '' チップ移動
-                    tx = tx + sDirection(i).iY
-                    ty = ty + sDirection(i).iX
+                    ty = ty + sDirection(i).iY
+                    tx = tx + sDirection(i).iX
                     '' キャラの存在を確認
-                    If cGD.cFloor.GetCharaIndex(tx, ty, m_index) Then
+                    If cGD.cFloor.GetCharaIndex(ty, tx, m_index) Then
                         '' ターゲットならＧＯ
                         If m_index = t_chara.Index Then
                             ' dir_t is set even when the line is blocked, so finding the target
@@ -1024,9 +1024,9 @@ HandleAddEffectOut:
             pl = chara.PleyLevel
             If (pl = PLEY_LEVEL.NONE) Then Exit Try
             '' 対象の取得
-            chara.GetLocation(cx, cy)
+            chara.GetLocation(cy, cx)
             '' 足元の調査
-            If cGD.cFloor.GetItemIndex(cx, cy, i_index) Then
+            If cGD.cFloor.GetItemIndex(cy, cx, i_index) Then
                 i_item = cGD.cFloor.GetItem(i_index)
                 '' 肉なら食べる
                 If i_item.Type = ITEM_TYPE.RAW_MEAT Then
@@ -1040,10 +1040,10 @@ HandleAddEffectOut:
                 End If
             End If
             '' 偵察してみる
-            If ScoutFood(chara, pl, x, y) Then
+            If ScoutFood(chara, pl, y, x) Then
                 '' えさ発見
                 '' 一旦そこへ移動してみるにゃん
-                If cGD.cFloor.SeekDirection(chara, x, y, dir, OBJECT_TYPE.ETC) Then
+                If cGD.cFloor.SeekDirection(chara, y, x, dir, OBJECT_TYPE.ETC) Then
                     chara.Dir = dir
                     Return ACTION_TYPE.WALK
                 End If
@@ -2501,8 +2501,8 @@ Last:
     '' ACTION_RESULT
     Public Function HandleWalk(ByVal c_index As Byte) As ACTION_RESULT
 
-        ' Moves c_index one tile along its facing. In this function x changes for N and S, and y
-        ' changes for E and W. Returns COMP on a move, NEGO when a character blocks the way (the
+        ' Moves c_index one tile along its facing.
+        ' Returns COMP on a move, NEGO when a character blocks the way (the
         ' caller then negotiates or attacks), and INCOMP otherwise.
         Dim r_chara As clsChara
         Dim dir As DIRECTION
@@ -2516,96 +2516,96 @@ Last:
         '' 明示参照
         r_chara = cGD.htChara(c_index)
         '' 自己位置取得
-        r_chara.GetLocation(x, y)
+        r_chara.GetLocation(y, x)
         '' 向き取得
         dir = r_chara.Dir
         '' 自己位置のマップチップ取得
-        m_map = cGD.cFloor.GetMap(x, y)
+        m_map = cGD.cFloor.GetMap(y, x)
         '' 方向ならx,yずらす
         Select Case (dir)
             Case DIRECTION.N
-                x = x - 1
+                y = y - 1
             Case DIRECTION.NE
                 ' Diagonal step. Between two room tiles it is refused only when both orthogonal
                 ' neighbours are blocked. If either end is not a room tile, one blocked neighbour
                 ' is enough, so corners cannot be cut outside rooms.
-                t_map = cGD.cFloor.GetMap(x - 1, y + 1)
+                t_map = cGD.cFloor.GetMap(y - 1, x + 1)
                 '' 通路を除いたチップタイプが同じで室内なら外に投げられるかチェック
                 If m_map = MAP_TIP.Room And t_map = MAP_TIP.Room Then
                     '' 方向チップも空いていなければ投射はしない
-                    If Not cGD.cFloor.CanThrow(x - 1, y) And _
-                        Not cGD.cFloor.CanThrow(x, y + 1) Then
+                    If Not cGD.cFloor.CanThrow(y - 1, x) And _
+                        Not cGD.cFloor.CanThrow(y, x + 1) Then
                         Return result
                     End If
                 Else
                     '' 方向チップ空いていなければ投射はしない
-                    If Not cGD.cFloor.CanThrow(x - 1, y) Or _
-                        Not cGD.cFloor.CanThrow(x, y + 1) Then
+                    If Not cGD.cFloor.CanThrow(y - 1, x) Or _
+                        Not cGD.cFloor.CanThrow(y, x + 1) Then
                         Return result
                     End If
                 End If
-                x = x - 1
-                y = y + 1
+                y = y - 1
+                x = x + 1
             Case DIRECTION.E
-                y = y + 1
+                x = x + 1
             Case DIRECTION.SE
-                t_map = cGD.cFloor.GetMap(x + 1, y + 1)
+                t_map = cGD.cFloor.GetMap(y + 1, x + 1)
                 '' 通路を除いたチップタイプが同じで室内なら外に投げられるかチェック
                 If m_map = MAP_TIP.Room And t_map = MAP_TIP.Room Then
                     '' 方向チップも空いていなければ投射はしない
-                    If Not cGD.cFloor.CanThrow(x + 1, y) And _
-                        Not cGD.cFloor.CanThrow(x, y + 1) Then
+                    If Not cGD.cFloor.CanThrow(y + 1, x) And _
+                        Not cGD.cFloor.CanThrow(y, x + 1) Then
                         Return result
                     End If
                 Else
                     '' 方向チップ空いていなければ投射はしない
-                    If Not cGD.cFloor.CanThrow(x + 1, y) Or _
-                        Not cGD.cFloor.CanThrow(x, y + 1) Then
+                    If Not cGD.cFloor.CanThrow(y + 1, x) Or _
+                        Not cGD.cFloor.CanThrow(y, x + 1) Then
                         Return result
                     End If
                 End If
-                x = x + 1
                 y = y + 1
+                x = x + 1
             Case DIRECTION.S
-                x = x + 1
+                y = y + 1
             Case DIRECTION.SW
-                t_map = cGD.cFloor.GetMap(x + 1, y - 1)
+                t_map = cGD.cFloor.GetMap(y + 1, x - 1)
                 '' 通路を除いたチップタイプが同じで室内なら外に投げられるかチェック
                 If m_map = MAP_TIP.Room And t_map = MAP_TIP.Room Then
                     '' 方向チップも空いていなければ投射はしない
-                    If Not cGD.cFloor.CanThrow(x + 1, y) And _
-                        Not cGD.cFloor.CanThrow(x, y - 1) Then
+                    If Not cGD.cFloor.CanThrow(y + 1, x) And _
+                        Not cGD.cFloor.CanThrow(y, x - 1) Then
                         Return result
                     End If
                 Else
                     '' 方向チップ空いていなければ投射はしない
-                    If Not cGD.cFloor.CanThrow(x + 1, y) Or _
-                        Not cGD.cFloor.CanThrow(x, y - 1) Then
+                    If Not cGD.cFloor.CanThrow(y + 1, x) Or _
+                        Not cGD.cFloor.CanThrow(y, x - 1) Then
                         Return result
                     End If
                 End If
-                x = x + 1
-                y = y - 1
-            Case DIRECTION.W
-                y = y - 1
-            Case DIRECTION.NW
-                t_map = cGD.cFloor.GetMap(x - 1, y - 1)
-                '' 通路を除いたチップタイプが同じで室内なら外に投げられるかチェック
-                If m_map = MAP_TIP.Room And t_map = MAP_TIP.Room Then
-                    '' 方向チップも空いていなければ投射はしない
-                    If Not cGD.cFloor.CanThrow(x - 1, y) And _
-                        Not cGD.cFloor.CanThrow(x, y - 1) Then
-                        Return result
-                    End If
-                Else
-                    '' 方向チップ空いていなければ投射はしない
-                    If Not cGD.cFloor.CanThrow(x - 1, y) Or _
-                        Not cGD.cFloor.CanThrow(x, y - 1) Then
-                        Return result
-                    End If
-                End If
+                y = y + 1
                 x = x - 1
+            Case DIRECTION.W
+                x = x - 1
+            Case DIRECTION.NW
+                t_map = cGD.cFloor.GetMap(y - 1, x - 1)
+                '' 通路を除いたチップタイプが同じで室内なら外に投げられるかチェック
+                If m_map = MAP_TIP.Room And t_map = MAP_TIP.Room Then
+                    '' 方向チップも空いていなければ投射はしない
+                    If Not cGD.cFloor.CanThrow(y - 1, x) And _
+                        Not cGD.cFloor.CanThrow(y, x - 1) Then
+                        Return result
+                    End If
+                Else
+                    '' 方向チップ空いていなければ投射はしない
+                    If Not cGD.cFloor.CanThrow(y - 1, x) Or _
+                        Not cGD.cFloor.CanThrow(y, x - 1) Then
+                        Return result
+                    End If
+                End If
                 y = y - 1
+                x = x - 1
         End Select
         '' キャラ配置
         Dim i As Byte
@@ -2613,7 +2613,7 @@ Last:
         ' empty tile is refused, with a message only for the player.
         If r_chara.BindStatus = BIND_STATUS_TYPE.SEAL_MOVE Then
             '' 移動阻害中の移動
-            If cGD.cFloor.GetCharaIndex(x, y, i) Then
+            If cGD.cFloor.GetCharaIndex(y, x, i) Then
                 '' 通常衝突
                 s_result = SETCHARA_RESULT.CHARA
             Else
@@ -2625,7 +2625,7 @@ Last:
             End If
         Else
             '' 通常移動
-            s_result = cGD.cFloor.SetChara(c_index, x, y, r_chara)
+            s_result = cGD.cFloor.SetChara(c_index, y, x, r_chara)
         End If
         If s_result = SETCHARA_RESULT.OK Then
             result = ACTION_RESULT.COMP
