@@ -286,7 +286,7 @@ DecideDirectionOut:
         Dim i_index As Byte
         Dim cy, cx As Integer
         Dim i, j As Integer
-        Dim arx, ary, arw, arh As Integer
+        Dim y0, x0, y1, x1 As Integer
         Dim area As clsArea
         Dim i_item As clsItem
 
@@ -298,10 +298,10 @@ DecideDirectionOut:
         Try
             If cGD.cFloor.GetMap(cy, cx) = MAP_TIP.Room Then
                 area = cGD.cFloor.GetArea(cy, cx)
-                area.GetAreaScope(arx, ary, arw, arh)
+                area.GetAreaScope(y0, x0, y1, x1)
                 '' エリア内を検査
-                For i = arx To arw
-                    For j = ary To arh
+                For i = y0 To y1
+                    For j = x0 To x1
                         '' 視界内でなければスキップ
                         If chara.GetLook(i, j) <= 0 Then Continue For
                         '' アイテムの存在を確認
@@ -1930,7 +1930,7 @@ Last:
         Dim x, y, i, j As Integer
         Dim i_index As Byte
         Dim cy, cx As Integer
-        Dim arx, ary, arw, arh As Integer
+        Dim y0, x0, y1, x1 As Integer
         Dim area As clsArea
         Dim r_chara, r_iChara As clsChara
 
@@ -1973,12 +1973,12 @@ Last:
             '' ゴール端か調査
             If Not area.CheckGoal(y, x) Then Exit Sub
             '' ゴール端なら、エリア内のキャラを起こす
-            area.GetAreaScope(arx, ary, arw, arh)
+            area.GetAreaScope(y0, x0, y1, x1)
             '' エリア内を検査
-            For i = arx To arw
+            For i = y0 To y1
                 ' At an area's goal edge, the same wake rule covers every character in the area
                 ' rectangle.
-                For j = ary To arh
+                For j = x0 To x1
                     '' キャラがいるかどうか判定
                     If Not cGD.cFloor.GetCharaIndex(i, j, i_index) Then Continue For
                     r_iChara = cGD.htChara(i_index)
@@ -2379,8 +2379,8 @@ Last:
                         '' ターゲットがキャラであればワープ
                         If c_index > 0 Then
                             '' 別の位置へ移動
-                            cGD.cFloor.GetAnotherPosition(x2, y2)
-                            cGD.cFloor.SetChara(c_index, x2, y2, r_chara)
+                            cGD.cFloor.GetAnotherPosition(y2, x2)
+                            cGD.cFloor.SetChara(c_index, y2, x2, r_chara)
                             RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.WARP), r_chara.Name))
                             PlaySE(SE_TYPE.WARP)
                             '' 罠発動
