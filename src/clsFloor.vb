@@ -1358,9 +1358,9 @@ Public Class clsFloor
     'キャラからチェック
     Public Function CheckGoline(ByVal chara As clsChara, _
                             ByRef type As OBJECT_TYPE, ByRef index As Byte) As Boolean
-        Dim flg As Boolean
+        Dim bBlocked As Boolean
 
-        flg = True
+        bBlocked = True
         type = OBJECT_TYPE.ETC
 
         Try
@@ -1369,15 +1369,15 @@ Public Class clsFloor
             chara.GetLocation(iY, iX)
             iDir = chara.Dir
 
-            flg = CheckGoline(iY, iX, iDir, type, index)
+            bBlocked = CheckGoline(iY, iX, iDir, type, index)
 
             ' Characters with FireResist of 6 or more treat a burning cell as free.
             If type = OBJECT_TYPE.FIRE And chara.FireResist >= 6 Then
                 type = OBJECT_TYPE.NONE
-                flg = False
+                bBlocked = False
             End If
 
-            Return flg
+            Return bBlocked
         Catch e As Exception
 
             Throw e

@@ -365,11 +365,11 @@ SearchEnd:
         Dim x, y As Integer
         Dim m_index As Byte
         Dim eType As OBJECT_TYPE
-        Dim flag As Boolean
+        Dim bCanGo As Boolean
         Dim eTip As MAP_TIP
 
         '' 初期化
-        flag = False
+        bCanGo = False
         '' チップ取得
         Try
             '' 明示参照
@@ -382,17 +382,17 @@ SearchEnd:
                 '' 通路なら移動先を探す
                 If cGD.cFloor.SeekAnotherWay(cGD.htChara(c_index), True) Then
                     '' あればおｋ
-                    flag = True
+                    bCanGo = True
                 End If
             Else
-                flag = True
+                bCanGo = True
             End If
         Catch ex As Exception
             Return False
         End Try
 
         '' 戻り値設定
-        Return flag
+        Return bCanGo
 
     End Function
     ''-------------------------------------------------------------------
@@ -1729,12 +1729,12 @@ Last:
         ' only reaching 0 counts as success; if Count is already 0, Ext drops by 1 instead.
         ' Indices 2 to 10 lose 1 Att, never going below 0, and any other index has Att set to 0.
         ' Without success, MSG_(MSG_NO.NO_EFFECT) is shown and False is returned.
-        Dim flag As Boolean
+        Dim bLost As Boolean
         Dim i_item As clsItem
 
         Try
             '' 初期化
-            flag = False
+            bLost = False
             Select Case chara.Index
                 Case CHARA_INDEX.PLAYER
                     '' 主人公は使用した武器の強度を減少させる
@@ -1744,12 +1744,12 @@ Last:
                                 RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.INVALID), i_item.DisplayName))
                                 i_item.Count -= 1
                                 If i_item.Count <= 0 Then
-                                    flag = True
+                                    bLost = True
                                 End If
                             Else
                                 RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.LOSE), i_item.DisplayName, STS_(STS_NO.ATTACK), ""))
                                 i_item.Ext -= 1
-                                flag = True
+                                bLost = True
                             End If
                             Exit For
                         End If
@@ -1759,17 +1759,17 @@ Last:
                     If chara.Att > 0 Then
                         chara.Att -= 1
                         RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.DOWN), chara.Name, STS_(STS_NO.ATTACK), ""))
-                        flag = True
+                        bLost = True
                     End If
                 Case Else
                     '' オブジェは初期化させる
                     If chara.Att > 0 Then
                         chara.Att = 0
                         RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.DOWN), chara.Name, STS_(STS_NO.ATTACK), ""))
-                        flag = True
+                        bLost = True
                     End If
             End Select
-            If flag Then
+            If bLost Then
                 chara.UpdateEquipEffect()
                 PlaySE(SE_TYPE.ITEM_P_DOWN)
             Else
@@ -1782,7 +1782,7 @@ Last:
         End Try
 
         '' 戻り値設定
-        Return flag
+        Return bLost
 
     End Function
     '' 防御力を消費する
@@ -1794,13 +1794,13 @@ Last:
         ' Works like LoseAttak, but for index 1 it wears a random equipped LEFT_HAND or BODY item,
         ' and clears Prop once Ext reaches 0 or less. Other indices lose Def the same way Att is
         ' lost there.
-        Dim flag As Boolean
+        Dim bLost As Boolean
         Dim arIndex As ArrayList
         Dim i_item, d_item As clsItem
 
         Try
             '' 初期化
-            flag = False
+            bLost = False
             Select Case chara.Index
                 Case CHARA_INDEX.PLAYER
                     '' 主人公は使用した武具の強度を減少させる
@@ -1822,7 +1822,7 @@ Last:
                             RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.INVALID), d_item.DisplayName))
                             d_item.Count -= 1
                             If d_item.Count <= 0 Then
-                                flag = True
+                                bLost = True
                             End If
                         Else
                             RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.LOSE), d_item.DisplayName, STS_(STS_NO.DEFENCE), ""))
@@ -1830,7 +1830,7 @@ Last:
                             If d_item.Ext <= 0 And d_item.Prop <> 0 Then
                                 d_item.Prop = 0
                             End If
-                            flag = True
+                            bLost = True
                         End If
 
                     End If
@@ -1840,17 +1840,17 @@ Last:
                     If chara.Def > 0 Then
                         chara.Def -= 1
                         RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.DOWN), chara.Name, STS_(STS_NO.DEFENCE), ""))
-                        flag = True
+                        bLost = True
                     End If
                 Case Else
                     '' オブジェは初期化させる
                     If chara.Def > 0 Then
                         chara.Def = 0
                         RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.DOWN), chara.Name, STS_(STS_NO.DEFENCE), ""))
-                        flag = True
+                        bLost = True
                     End If
             End Select
-            If flag Then
+            If bLost Then
                 chara.UpdateEquipEffect()
                 PlaySE(SE_TYPE.ITEM_P_DOWN)
             Else
@@ -1863,7 +1863,7 @@ Last:
         End Try
 
         '' 戻り値設定
-        Return flag
+        Return bLost
 
     End Function
     '' 攻防補正を解除する
@@ -1875,12 +1875,12 @@ Last:
         ' For index 1, Prop is cleared on the first right-hand item that has one; every other
         ' index loses its AttEffect. With nothing to remove, MSG_(MSG_NO.NO_EFFECT) is shown and False is
         ' returned.
-        Dim flag As Boolean
+        Dim bRemoved As Boolean
         Dim i_item As clsItem
 
         Try
             '' 初期化
-            flag = False
+            bRemoved = False
             Select Case chara.Index
                 Case CHARA_INDEX.PLAYER
                     '' 主人公は装備物のEffect属性を解除
@@ -1889,7 +1889,7 @@ Last:
                             If i_item.Prop <> 0 Then
                                 RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.REMOVE_PROP), i_item.DisplayName))
                                 i_item.Prop = 0
-                                flag = True
+                                bRemoved = True
                                 Exit For
                             End If
                         End If
@@ -1899,10 +1899,10 @@ Last:
                     If chara.AttEffect > 0 Then
                         chara.AttEffect = ATT_EFFECT_TYPE.NONE
                         RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.REMOVE_ATTEFFECT), chara.Name))
-                        flag = True
+                        bRemoved = True
                     End If
             End Select
-            If flag Then
+            If bRemoved Then
                 chara.UpdateEquipEffect()
                 PlaySE(SE_TYPE.ITEM_P_DOWN)
             Else
@@ -1915,7 +1915,7 @@ Last:
         End Try
 
         '' 戻り値設定
-        Return flag
+        Return bRemoved
 
     End Function
     '' NPCのステータスを更新
@@ -2652,10 +2652,10 @@ Last:
         Dim r_num, r_rmd As Integer         '' 攻撃量数
         Dim r_strength, r_weapon As Integer
         Dim msg As String
-        Dim flag As Boolean
+        Dim bHit As Boolean
 
         '' 初期化
-        flag = False : msg = ""
+        bHit = False : msg = ""
         '' 封縛状態なら攻撃行為できない
         If cA.BindStatus = BIND_STATUS_TYPE.SEAL_ATTACK Then
             msg = cCommon.FormatString(MSG_(MSG_NO.SEAL_ATTACK), cA.Name)
@@ -2700,11 +2700,11 @@ Last:
                 '' 交渉してやんの
                 RegisterMsg(cCommon.FormatString(MSG_(MSG_NO.SKILL_BLOCK), cA.Name))
                 ' ANTI_NEGO cancels the attack effect completely. No damage is dealt in its place
-                ' and flag stays False.
+                ' and bHit stays False.
                 GoTo ThroughAttack
             End If
             '' 攻撃効果処理へ
-            flag = HandleAttEffect(cA, cB)
+            bHit = HandleAttEffect(cA, cB)
         Else
             '' クリティカルかどうか判定
             Dim isCritical As Boolean = False
@@ -2793,7 +2793,7 @@ Last:
         End If
         ' Every attack that gets this far reports True, whatever HandleAttEffect returned, so
         ' callers go on to run DecideDoA.
-        flag = True
+        bHit = True
 
 ' Every path, including a sealed attacker or a miss, wakes a sleeping defender and gives it the
 ' chance to trigger its ability. That means fission or calling, or sleep gas when its Hp is
@@ -2807,7 +2807,7 @@ ThroughAttack:
         '' アビリティの発動判定
         HandleAbility(cB)
 
-        Return flag
+        Return bHit
 
     End Function
     '' キャラが自己位置のアイテムを拾う
