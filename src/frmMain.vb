@@ -227,6 +227,12 @@ Public Class frmMain
         keyCode_Eat = Convert.ToInt32(My.Settings.KeyEat)
         keyCode_Jet = Convert.ToInt32(My.Settings.KeyJet)
         keyCode_Wear = Convert.ToInt32(My.Settings.KeyWear)
+        ' マップ表示：オプションの設定から
+        If My.Settings.MapDisplay = False Then
+            eMapMode = MAP_MODE.NONE
+        Else
+            eMapMode = MAP_MODE.HALF
+        End If
         mdlGame.Init()
         DisplayMenu(MENU_NO.TITLE)
         ' Input is accepted only from here on. ProcessDialogKey ignores keys until Init and
@@ -485,9 +491,9 @@ Public Class frmMain
                         KeyWait = True : Exit Sub
                 End Select
             Case GAME_STATUS.MAP
-                ' Any key in map status sets eMapMode from the option checkbox and redraws.
+                ' Any key in map status sets eMapMode from the Map Display setting and redraws.
                 ' Flow then runs with the WAIT command set above.
-                If frmOption.cbMapDisplay.Checked = True Then
+                If My.Settings.MapDisplay = True Then
                     eMapMode = MAP_MODE.HALF
                 Else
                     eMapMode = MAP_MODE.NONE
@@ -1190,6 +1196,9 @@ Public Class frmMain
                 ' array order must follow the DIRECTION values. The center was already sent as
                 ' Ok above.
                 InputKey(keyCode_Dir(dir))
+                ' Cleared again because a click sends no key-up, so its direction would stay
+                ' pending and turn the next key into a diagonal.
+                eLastDir = DIRECTION.C
             End If
         ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
             Select Case GameStatus

@@ -193,6 +193,8 @@ Public Class GameFlowTests
         raise(f.pbDirN, "OnClick", EventArgs.Empty)
         AssertAt(r, c + 1)
         Assert.Equal(DIRECTION.N, cPlayer.Dir)
+        Press(f.GetKeyCode(KEY_PART.DIR_N)) ' the click left no direction pending: north, not north-east
+        AssertAt(r - 1, c + 1)
         QuitGame()
     End Sub
 

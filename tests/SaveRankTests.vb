@@ -65,6 +65,20 @@ Public Class SaveRankTests
     End Sub
 
     <Fact>
+    Public Sub MapDisplayOffInSettingsHidesMapFromStart()
+        Global.prjDungeon.My.MySettings.Default.MapDisplay = False
+        GetType(Form).GetMethod("OnLoad", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty}) ' the program starts
+        NewGame()
+        Assert.Equal(mdlDraw.MAP_MODE.NONE, mdlDraw.eMapMode)
+        f.InputKey(f.GetKeyCode(KEY_PART.MAP))
+        f.InputKey(Keys.Enter) ' back from the whole map, before the option window was ever opened
+        Assert.Equal(mdlDraw.MAP_MODE.NONE, mdlDraw.eMapMode)
+        QuitGame()
+        Global.prjDungeon.My.MySettings.Default.MapDisplay = True
+        mdlDraw.eMapMode = mdlDraw.MAP_MODE.HALF
+    End Sub
+
+    <Fact>
     Public Sub SaveAndQuitWritesSaveFile()
         NewGame()
         SaveAndQuit()
